@@ -1,0 +1,50 @@
+Partial Class frmPrincipal
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents miApliOtros As System.Windows.Forms.MenuItem
+    Friend WithEvents miElimTodApli As System.Windows.Forms.MenuItem
+    Friend WithEvents miAdiApli As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem5 As System.Windows.Forms.MenuItem
+    Friend WithEvents miHipLink As System.Windows.Forms.MenuItem
+    Friend WithEvents miElimTodHip As System.Windows.Forms.MenuItem
+    Friend WithEvents miAdiHiper As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem8 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAyuda As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuContAyuda As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSep13 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuBusACT As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSep15 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuAcercaDe As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem7 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGenError As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEXPShaActual As System.Windows.Forms.MenuItem
+    Friend WithEvents tsmiAme As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiRie As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiVul As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiApli As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsmiHyp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents miApliVul As System.Windows.Forms.MenuItem
+    Friend WithEvents miElimTodVul As System.Windows.Forms.MenuItem
+    Friend WithEvents miAdiVul As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem19 As System.Windows.Forms.MenuItem
+    Friend WithEvents miApliRie As System.Windows.Forms.MenuItem
+    Friend WithEvents miElimTodRie As System.Windows.Forms.MenuItem
+    Friend WithEvents miAdiRie As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem20 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem14 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem13 As System.Windows.Forms.MenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents hpAyuda As System.Windows.Forms.HelpProvider
+    Friend WithEvents mnuVerAsisCalc As System.Windows.Forms.MenuItem
+    Friend WithEvents pnAsisCALC As System.Windows.Forms.Panel
+    Friend WithEvents ControlWIN4 As System.Windows.Forms.Label
+    Friend WithEvents tsbAsisCALC As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuRegistrarCOMs As System.Windows.Forms.MenuItem
+    Friend WithEvents btFindPath As System.Windows.Forms.Button
+    Friend WithEvents mnuTutor As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem12 As System.Windows.Forms.MenuItem
+    Friend WithEvents tsGoogleMaps As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbEnableMaps As System.Windows.Forms.ToolStripButton
+End Class
