@@ -64,6 +64,12 @@ Public Enum TiposPoliza As Integer
     SemiAgrupadas = 2
     ''' <summary>Prima, suma asegurada y retención se consideran agrupadas en un conjunto para todos los tipos de rubro.</summary>
     Agrupadas = 3
+    ''' <summary>La pérdida queda toda retenida: no se aplican capas.</summary>
+    Retenida = 4
+    ''' <summary>Las capas se aplican a la pérdida bruta.</summary>
+    Bruta = 5
+    ''' <summary>Las capas se aplican a la pérdida neta.</summary>
+    Neta = 6
 End Enum
 
 ''' <summary>QUIEN PAGA
