@@ -125,6 +125,11 @@ Public Structure ModeloAtenuacion
             End Get
         End Property
 
+        ' Deja el modelo vacío, sin períodos
+        Public Sub Initialize()
+            Initialize(0, 0, 0)
+        End Sub
+
         ' Dimensiona la tabla según los argumentos de entrada
         Public Sub Initialize(NPeriodos As Integer, NMagnitudes As Integer, NDistancias As Integer)
 
