@@ -32,14 +32,12 @@ Public Structure PrimaMultiple
 
 #Region " Constructores "
     Sub New(prima As PrimaMultiple)
-        Me = New PrimaMultiple
         mvarTotal = prima.mvarTotal
         mvarRetenida = prima.mvarRetenida
         mvarHumana = prima.mvarHumana
     End Sub
 
     Sub New(total As Double, retenida As Double, humana As Double)
-        Me = New PrimaMultiple
         mvarTotal = total
         mvarRetenida = retenida
         mvarHumana = humana

@@ -355,6 +355,10 @@ Public Enum ClaseDePerdida
     Total = 1
     Retenida = 2
     Humana = 3
+    ' Otros nombres de las mismas clases: Fisica (004), MP y MA (001, como 2^0 y 2^0 Or 2^1)
+    Fisica = 1
+    MP = 1
+    MA = 3
 End Enum
 ''' <summary>
 ''' Orders partial scenario results largest first by the expected loss of one loss class. With
@@ -373,8 +377,8 @@ Public Class ComparadorEscenariosParciales
         Dim er1 As ResultadosEscenarioParciales = DirectCast(x, ResultadosEscenarioParciales)
         Dim er2 As ResultadosEscenarioParciales = DirectCast(y, ResultadosEscenarioParciales)
 
-        Dim d1 As Double = er1.Perdida.Item(mvarClase).Esperanza
-        Dim d2 As Double = er2.Perdida.Item(mvarClase).Esperanza
+        Dim d1 As Double = er1.Perdida.PorClase(mvarClase).Esperanza
+        Dim d2 As Double = er2.Perdida.PorClase(mvarClase).Esperanza
 
         If mvarCriterio = Criterio.MayorPerdidaFrecuencia Then
             d1 = d1 * er1.Frecuencia
