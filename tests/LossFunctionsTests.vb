@@ -93,7 +93,7 @@ Public Class LossFunctionsTests
         amenaza.AgregaEscenario(2, esc2)
 
         Dim amenazas() As ResultadosAmenaza = {Nothing, amenaza.SuperClon()}
-        Dim tasas() As Double = BetaAnu(50, ClaseDePerdida.Fisica, amenazas, 1)
+        Dim tasas() As Double = BetaAnu(50, ClaseDePerdida.Total, amenazas, 1)
         Assert.Equal(0.0084, tasas(0), 1.0E-12)
         Assert.Equal(0.0084, tasas(1), 1.0E-12)
         Assert.Equal(0.01 + 0.002 * 0.8, BetaAnu(0, ClaseDePerdida.Total, amenazas, 1)(0), 1.0E-12)

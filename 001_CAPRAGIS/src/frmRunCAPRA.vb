@@ -148,8 +148,8 @@ Public Class frmRunCAPRA
         Me.lbMensaje.Text = My.Resources.ModVentanas.VenRunCAP2
         System.Windows.Forms.Application.DoEvents()
 
-        Cpr.ResultadosRiesgo.EscribeResultados(ArcErr, ClaseDePerdida.MP, True)
-        Cpr.ResultadosRiesgo.EscribeResultados(ArcErr, ClaseDePerdida.MA, True)
+        Cpr.ResultadosRiesgo.EscribeResultados(ArcErr, ClaseDePerdida.Total, True)
+        Cpr.ResultadosRiesgo.EscribeResultados(ArcErr, ClaseDePerdida.Humana, True)
         Me.lbTieAct.Text = Timer2Str(0)
 
         FinalCalc = True

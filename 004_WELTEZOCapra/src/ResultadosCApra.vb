@@ -108,7 +108,7 @@ Public Class ResultadosCapra
     Dim i, j, k As Integer
     Dim nombreArchivoSalida As String
 
-    ' Example: ArchivoBase "run" with ClaseDePerdida.Fisica writes "run_Fisica.res". An existing
+    ' Example: ArchivoBase "run" with ClaseDePerdida.Total writes "run_Total.res". An existing
     ' file is overwritten.
     nombreArchivoSalida = ArchivoBase & "_" & clase.ToString & ".res"
 
@@ -160,7 +160,7 @@ Public Class ResultadosCapra
 
     For i = 1 To NumPuntosDeCurva
       Select Case clase
-        Case ClaseDePerdida.Fisica
+        Case ClaseDePerdida.Total
           Print(nd, Format$(PerdidaAbscisasFis(i), "scientific"), Format(PerdidaTasasFis(i, 0), "scientific") & "   ")
         Case ClaseDePerdida.Humana
           Print(nd, Format$(PerdidaAbscisasHum(i), "scientific"), Format(PerdidaTasasHum(i, 0), "scientific") & "   ")
@@ -169,7 +169,7 @@ Public Class ResultadosCapra
       If PMLPorAmenaza Then
         For j = 1 To NumTemporalidades
           Select Case clase
-            Case ClaseDePerdida.Fisica
+            Case ClaseDePerdida.Total
               Print(nd, Format(PerdidaTasasFis(i, j), "scientific") & "   ")
 
             Case ClaseDePerdida.Humana
@@ -202,7 +202,7 @@ Public Class ResultadosCapra
 
 
       Select Case clase
-        Case ClaseDePerdida.Fisica
+        Case ClaseDePerdida.Total
           mejorEscenario = PeoresFisica(i - 1)
 
         Case ClaseDePerdida.Humana
@@ -230,7 +230,7 @@ Public Class ResultadosCapra
     Dim x(NumPuntosDeCurva) As Double, y(NumPuntosDeCurva) As Double
     For i As Integer = 1 To NumPuntosDeCurva
       Select Case clase
-        Case ClaseDePerdida.Fisica
+        Case ClaseDePerdida.Total
           x(i) = PerdidaAbscisasFis(i)
           y(i) = PerdidaTasasFis(i, indexCurva)
         Case ClaseDePerdida.Humana

@@ -355,10 +355,6 @@ Public Enum ClaseDePerdida
     Total = 1
     Retenida = 2
     Humana = 3
-    ' Otros nombres de las mismas clases: Fisica (004), MP y MA (001, como 2^0 y 2^0 Or 2^1)
-    Fisica = 1
-    MP = 1
-    MA = 3
 End Enum
 ''' <summary>
 ''' Orders partial scenario results largest first by the expected loss of one loss class. With
