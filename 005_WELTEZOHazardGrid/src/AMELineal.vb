@@ -114,7 +114,7 @@ Public Class AMELineal
 	End Function
 
 
-	Public Sub Close()
+	Public Sub Close() Implements IAME.Close
 		If mvarFs IsNot Nothing Then
 			If mvarFs.CanWrite Then
 				mvarFs.Position = 0

@@ -201,7 +201,7 @@ Public Class AMENormal
 		End Get
 	End Property
 
-	Public Sub Close()
+	Public Sub Close() Implements IAME.Close
 		If mvarFS IsNot Nothing Then
 			' Only a stream open for writing gets its header rewritten, recording the final
 			' scenario count and bounds.

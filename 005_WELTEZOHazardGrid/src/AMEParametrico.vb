@@ -23,7 +23,7 @@ Public Class AMEParametrico
     ''' <param name="newMetadatos">Metadata for the file</param>
     ''' <param name="Atmod">Attenuation models used, one for the \a Periodos requested as an input parameter</param>
     ''' <param name="Periodos">An array of periods. Spectral ordinates wil be computed for the periods included in this array.</param>
-    Public Sub New(ByVal newMetadatos As MetaDatosCAPRA, ByVal Atmod() As ModeloAtenuacion, ByVal Periodos() As Double)
+    Public Sub New(ByVal newMetadatos As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA, ByVal Atmod() As ModeloAtenuacion, ByVal Periodos() As Double)
         Atenua = New DatosExtraParametrico
         mvarMetaDatos = newMetadatos.SuperClon
 
@@ -131,7 +131,7 @@ Public Class AMEParametrico
     ''' Writes the head of the AME file
     ''' </summary>
     ''' <param name="bw">The binary writer used to write the head of the AME file</param>
-    Public Sub WriteHead(ByVal bw As BinaryWriter)
+    Public Sub WriteHead(ByVal bw As BinaryWriter) Implements IAME.WriteHead
         ' The field order here must match ReadHead exactly: class name, metadata, number of
         ' intensities, number of scenarios.
         bw.Write(MyClassName)
@@ -144,7 +144,7 @@ Public Class AMEParametrico
     ''' Reads the head of the AME file
     ''' </summary>
     ''' <param name="br">The binary reader used to read the head of the AMEfile</param>
-    Public Sub ReadHead(br As BinaryReader)
+    Public Sub ReadHead(br As BinaryReader) Implements IAME.ReadHead
         Dim Nombre As String = br.ReadString
         If Nombre <> MyClassName Then Throw New InvalidCastException("Trying to read an AME of the wrong type: " & Nombre)
         If Not mvarMetaDatos.leerBinario(br) Then Throw New InvalidCastException("Errors reading metadata: " & Nombre)
@@ -253,7 +253,7 @@ Public Class AMEParametrico
     ''' <summary>
     ''' Closes the file, dissociating it from the current object
     ''' </summary>
-    Public Overloads Sub Close()
+    Public Overloads Sub Close() Implements IAME.Close
 
         If mvarFs IsNot Nothing AndAlso mvarFs.CanWrite Then
             'Escribimos cabecera
@@ -285,7 +285,7 @@ Public Class AMEParametrico
     ''' </summary>
     ''' <param name="Archivo">Name of the AME to be read</param>
     ''' <returns>True if the file is read correctly, false otherwise.</returns>
-    Public Overloads Function OpenRead(Archivo As String) As Boolean
+    Public Overloads Function OpenRead(Archivo As String) As Boolean Implements IAME.OpenRead
         'Abre el archivo
         If Not IO.File.Exists(Archivo) Then Return False
 
