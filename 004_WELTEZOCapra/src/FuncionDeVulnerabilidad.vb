@@ -255,8 +255,8 @@ Public Class FuncionDeVulnerabilidad
 
         End If
 
-        ' Every result is tagged Betha, whichever branch set the values.
-        val.Tipo = TipoDistribucion.Betha
+        ' Every result is tagged Beta, whichever branch set the values.
+        val.Tipo = TipoDistribucion.Beta
 
         Return val
 
