@@ -940,7 +940,6 @@ Public Class HazardModel
     End Function
 #Region "Peligro"
     Public Function ValidarDatos(ByRef List1 As System.Windows.Forms.ListBox) As Boolean
-        Dim Checks(3, 2) As Boolean
         Dim Check As Integer, Checks1 As Integer, Checks2 As Integer, sMsg As String
 
         ' Checks
