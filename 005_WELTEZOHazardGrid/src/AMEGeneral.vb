@@ -283,20 +283,3 @@ Partial Class AMEParametrico
 	Protected Atenua As DatosExtraParametrico
 	Protected mvarEscPar As EscenarioParametrico
 End Class
-
-Friend Module Flujos
-	''' <summary>
-	''' Writes a grid header as GridHeader.Read reads it (Surfer 6 binary header, 56 bytes).
-	''' </summary>
-	Friend Sub EscribeCabecera(ByVal bw As IO.BinaryWriter, ByVal gh As GridHeader)
-		bw.Write(System.Text.Encoding.ASCII.GetBytes("DSBB"))
-		bw.Write(CShort(gh.Nx))
-		bw.Write(CShort(gh.Ny))
-		bw.Write(gh.Xlo)
-		bw.Write(gh.Xhi)
-		bw.Write(gh.Ylo)
-		bw.Write(gh.Yhi)
-		bw.Write(gh.Zlo)
-		bw.Write(gh.Zhi)
-	End Sub
-End Module

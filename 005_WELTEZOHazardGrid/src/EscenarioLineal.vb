@@ -112,7 +112,7 @@ Public Class EscenarioLineal
 		Dim bw As New IO.BinaryWriter(fs)
 		bw.Write(mvarNombre)
 		bw.Write(mvarFrecuencia)
-		Flujos.EscribeCabecera(bw, mvarCabeceras(1, 1))
+		mvarCabeceras(1, 1).Write(bw)
 		bw.Write(mvarNumPuntos)
 		bw.Write(mvarPorSeccion)
 		For k As Integer = 1 To mvarNumPuntos

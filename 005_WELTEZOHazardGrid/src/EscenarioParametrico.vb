@@ -141,7 +141,7 @@ Public Class EscenarioParametrico
 		Dim bw As New IO.BinaryWriter(fs)
 		bw.Write(mvarNombre)
 		bw.Write(mvarFrecuencia)
-		Flujos.EscribeCabecera(bw, mvarCabecera)
+		mvarCabecera.Write(bw)
 		bw.Write(mvarModelo)
 		bw.Write(mvarMagnitud)
 		bw.Write(mvarFoco.x)

@@ -43,7 +43,7 @@ Namespace WELTEZO.FileTypes
 			Return GH
 		End Function
 
-		Friend Sub Write(ByVal bw As IO.BinaryWriter)
+		Public Sub Write(ByVal bw As IO.BinaryWriter)
 			bw.Write(System.Text.Encoding.ASCII.GetBytes(Firma))
 			bw.Write(CShort(Nx))
 			bw.Write(CShort(Ny))
