@@ -361,7 +361,8 @@ Continua:
 
     Public Function NombreFILE(Archivo As String) As String
         Dim Px As Integer
-        Px = InStrRev(Archivo, "\")
+        ' Under Mono, GetTempFileName gives "/tmp/tmp1A2B.tmp", so "/" ends a folder too.
+        Px = InStrRev(Replace(Archivo, "/", "\"), "\")
         If Px > 0 Then
             NombreFILE = Mid(Archivo, Px + 1)
         Else
