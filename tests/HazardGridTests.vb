@@ -92,4 +92,38 @@ Public Class HazardGridTests
         End Try
     End Sub
 
+    ' A parametric AME with one attenuation table (magnitudes 5-7, rupture distance 1-100 km, one
+    ' period 0.1 s) and one scenario of magnitude 6.5 at depth 0: written, read back through the
+    ' factory, and at 10 km from the epicentre the median is the table's 200 and the sigma 0.5.
+    <Fact>
+    Public Sub AMEParametricoEscritoYLeido()
+        Dim tabla As String = Temporal() & ".ate"
+        Dim archivo As String = Temporal()
+        IO.File.WriteAllLines(tabla, {"5,7,3", "1 100 3 4", "0.1 0.5 0 0", "50,20,5", "200,100,30", "800,400,100"})
+        Try
+            Dim ord(1) As Crisis.Attenuation.Attenuation.Ordenadas
+            ord(1).Llena(1, 1000, 0.1, "gal")
+            Dim m As New Crisis.Attenuation.Attenuation.ModeloAtenuacion With {.NombreModelo = tabla}
+            Assert.Equal("", m.LeeTablaAtenuacion(ord))
+            Dim ame As New AMEParametrico(New MetaDatosCAPRA, {m, m}, {0, 0.1})
+            ame.OpenWrite(archivo)
+            Dim area As New GridHeader With {.Nx = 11, .Ny = 11, .Xlo = -1, .Xhi = 1, .Ylo = -1, .Yhi = 1}
+            ame.AddScenario(New EscenarioParametrico(Nothing, "M6.5", 0.003, area, 1, 6.5, New PointType(0, 0, 0)))
+            ame.Close()
+
+            Dim leido As IAME = AMEFactory.getAME(archivo)
+            Assert.IsType(Of AMEParametrico)(leido)
+            Assert.True(leido.OpenRead(archivo))
+            Assert.Equal(0.003, leido.Frequency(1))
+            Dim sitio As New PointType(10 / (6371 * System.Math.PI / 180), 0, 0)
+            Assert.Equal(200, leido.GetIntensidad(1, 1, 1, sitio, Nothing), 6)
+            Assert.Equal(0.5, leido.GetIntensidad(1, 1, 2, sitio, Nothing), 12)
+            Assert.True(Double.IsNaN(leido.GetIntensidad(1, 1, 1, New PointType(2, 0, 0), Nothing)))
+            leido.Close()
+        Finally
+            IO.File.Delete(tabla)
+            IO.File.Delete(archivo)
+        End Try
+    End Sub
+
 End Class
