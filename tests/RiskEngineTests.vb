@@ -113,17 +113,35 @@ Public Class RiskEngineTests
         End Try
     End Sub
 
-    ' The wizard's single-scenario run (scenario 2): each element's expected loss in that scenario.
+    ' The wizard's single-scenario run (scenario 2) with a seismic micro-zone around the first element
+    ' (site period 0.3, transfer function 2): its intensity doubles to 0.5, so its losses are 500 and
+    ' 2.5; the others keep 500 and 3000.
     <Fact>
-    Public Sub CalculoDeUnEscenario()
+    Public Sub CalculoDeUnEscenarioConEfectosDeSitio()
         Try
             Dim cpr As New ClaseProyectoCapra
             Assert.Single(cpr.Lee(Proyecto()))
+            Dim zona As String = IO.Path.Combine(Dir, "zona")
+            Dim g As New ModGRN(Enumeraciones.TipoVariable.Periodo, 2, 2, -0.5, 0.5, -0.5, 0.5, 1.0E+20, -1.0E+20)
+            Dim m As New WELTEZO.SiteEffects.MallaEfectosSitioSismo
+            m.OpenCreate(zona, 1, {0, 0.1}, {0, 0.5})
+            For c As Integer = 1 To 4
+                g.SetZValue((c - 1) Mod 2 + 1, (c - 1) \ 2 + 1, 0.3)
+                Dim ft As New WELTEZO.SiteEffects.FTSitioSismo(1, {0, 0.1}, {0, 0.5})
+                ft.SetFTValue(1, 1, 1, 2)
+                m.AddEfectosPunto(ft)
+            Next
+            m.Close()
+            g.WriteToFile(zona & ".grd", VersionesGRNSoportadas.v11)
+            m = New WELTEZO.SiteEffects.MallaEfectosSitioSismo
+            Assert.Empty(m.OpenRead(zona))
+            cpr.AddMicroZonaSismo(m)
+
             Assert.Single(cpr.ComputeRisk(0.5, 2, ""))
             cpr.Close()
             Dim res As New Shape
             Assert.True(res.OpenRead(IO.Path.Combine(Dir, "edificios_Escenario 2")))
-            Dim pe() As Double = {250, 500, 3000}, peh() As Double = {1.25, 0, 0}
+            Dim pe() As Double = {500, 500, 3000}, peh() As Double = {2.5, 0, 0}
             For e As Integer = 1 To 3
                 Assert.Equal(pe(e - 1), Campo(res, e, "PE_FIS"), 5)
                 Assert.Equal(0, Campo(res, e, "DE_FIS"), 5)

@@ -532,6 +532,7 @@ Public Class ClaseProyectoCapra
     If Peligro IsNot Nothing Then
       For h As Integer = 1 To UBound(Peligro)
         If Peligro(h) IsNot Nothing Then Peligro(h).Close()
+        Peligro(h) = Nothing
       Next
     End If
     For Each Mz As MallaEfectosSitioSismo In MicroZonas
