@@ -6,11 +6,16 @@ Imports Xunit
 ' 010 FormatDBF: the repair of a DBF table (read through the dBASE IV provider, rebuilt in an
 ' Access file made from TmpAcc.tmd, written back with SELECT INTO) on files the tests write.
 Public Class FormatDBFTests
+    Implements IDisposable
 
     Private ReadOnly Carpeta As String = Path.Combine(Path.GetTempPath(), "FormatDBFTests_" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         Directory.CreateDirectory(Carpeta)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Carpeta, True)
     End Sub
 
     ' A dBASE III file: fields given as "NAME,type,width,decimals"; each record is its flag
