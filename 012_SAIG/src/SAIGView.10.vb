@@ -129,8 +129,8 @@ Partial Public Class SAIGView
 
 #Region " Base de Datos usada para asociar datos a las capas "
 
-        Private BaseCon As System.Data.OleDb.OleDbConnection
-        Private SQLComan As System.Data.OleDb.OleDbCommand
+        Private BaseCon As OleDbConnection
+        Private SQLComan As OleDbCommand
         Private SETDatos As System.Data.DataSet, NomTab As String
 
 #End Region
@@ -208,9 +208,527 @@ Partial Public Class SAIGView
 
         End Sub
 
+        'Constructor de una capa sin datos (objetos adicionales, isolíneas)
+        Public Sub New()
+            CapLap = New Pen(Color.Black)
+            Broc = New SolidBrush(Color.Transparent)
+            CapFuente = New Font("Arial", 10)
+            PalCOL.CapaAsociada = Me
+            PalESC.CapaAsociada = Me
+            Me.VarCapaId = Capa.IdCap
+            Capa.IdCap += 1
+            Me.CapaHandle = ((Now.ToOADate - 40177.5) + (10.0F * Rnd())) * 1000000000
+        End Sub
+
+        'Constructor de una capa leída de un archivo SHP (con su DBF si existe)
+        Public Sub New(ByVal ArchivoShape As String)
+            Me.New()
+            CapNam = NombreRAIZ(NombreFILE(ArchivoShape))
+            PalCOL.Nombre = CapNam
+            ' Shape is set before Open because each figure created by Open reads ShapeAsoc.
+            Shape = New clsShapeFile
+            If Shape.Open(ArchivoShape, Me) Then
+                OrigenDatos = ArchivoShape
+                If Shape.TablaNom <> "" Then
+                    BaseCon = Shape.ConectorBase
+                    SQLComan = Shape.RecordSQL
+                    NomTab = Shape.TablaNom
+                    SETDatos = Shape.DBFDataSET
+                    ActualizarCampos()
+                End If
+                LimMinX = Shape.ShapeMIN.X
+                LimMinY = Shape.ShapeMIN.Y
+                LimMaxX = Shape.ShapeMAX.X
+                LimMaxY = Shape.ShapeMAX.Y
+            Else
+                Shape.Close()
+                Shape = Nothing
+                CapCar = False
+            End If
+            ConfOBJETOS()
+        End Sub
+
 #End Region
 
 #Region " Propiedades de la CAPA "
+
+        'Objetos de datos y dibujo que solo usa la capa
+        Private WithEvents ShapeTable As clsTablaDatos
+        Private NewIma As Image
+        Private GrillaDatos As DataGrid
+        Private AncDegradar As Single = 0
+        Protected Friend ConObjs, ToTObjs As Integer
+
+        Public Property Nombre() As String
+            Get
+                Return CapNam
+            End Get
+            Set(ByVal Valor As String)
+                CapNam = Valor
+                PalCOL.Nombre = Valor
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        Public Property Descripcion() As String
+            Get
+                Return CapDes
+            End Get
+            Set(ByVal Valor As String)
+                CapDes = Valor
+                CamCONF = True
+            End Set
+        End Property
+
+        ' Nombre del campo de DatCol asociado (índice -1: sin campo)
+        Private Function NomCampo(ByVal Indice As Integer, ByVal Campos() As String) As String
+            If IsNothing(Campos) OrElse Indice < 0 OrElse Indice > Campos.Length - 1 Then Return ""
+            Return Campos(Indice)
+        End Function
+
+        ' Asocia un campo por su nombre y vuelve a aplicar los datos a los objetos
+        Private Sub AsociarCampo(ByRef Indice As Integer, ByVal Valor As String, ByVal Campos() As String)
+            Indice = -1
+            If Not IsNothing(Campos) AndAlso Valor <> "" Then
+                For i As Integer = 0 To Campos.Length - 1
+                    If UCase(Campos(i)) = UCase(Valor) Then Indice = i : Exit For
+                Next
+            End If
+            CamCONF = True
+            BoolSaveUndo = True
+            AplicarDatos()
+        End Sub
+
+        Public Property FondoAsoc() As String
+            Get
+                Return NomCampo(IDCampoColor, DatCol)
+            End Get
+            Set(ByVal Valor As String)
+                AsociarCampo(IDCampoColor, Valor, DatCol)
+            End Set
+        End Property
+
+        Public Property BordeAsoc() As String
+            Get
+                Return NomCampo(IDCampoBorde, DatCol)
+            End Get
+            Set(ByVal Valor As String)
+                AsociarCampo(IDCampoBorde, Valor, DatCol)
+            End Set
+        End Property
+
+        Public Property EscalaAsoc() As String
+            Get
+                Return NomCampo(IDCampoEsc, DatCol)
+            End Get
+            Set(ByVal Valor As String)
+                AsociarCampo(IDCampoEsc, Valor, DatCol)
+            End Set
+        End Property
+
+        Public Property CenXAsoc() As String
+            Get
+                Return NomCampo(IDCampoCenX, DatCol)
+            End Get
+            Set(ByVal Valor As String)
+                AsociarCampo(IDCampoCenX, Valor, DatCol)
+            End Set
+        End Property
+
+        Public Property CenYAsoc() As String
+            Get
+                Return NomCampo(IDCampoCenY, DatCol)
+            End Get
+            Set(ByVal Valor As String)
+                AsociarCampo(IDCampoCenY, Valor, DatCol)
+            End Set
+        End Property
+
+        ' El campo de texto es un ordinal de la tabla completa (DatColTot), como lo lee ConfigurarTextosID
+        Public Property TextoAsoc() As String
+            Get
+                Return NomCampo(IDCampoTag, DatColTot)
+            End Get
+            Set(ByVal Valor As String)
+                AsociarCampo(IDCampoTag, Valor, DatColTot)
+            End Set
+        End Property
+
+        Public ReadOnly Property NomDatos() As String()
+            Get
+                If IsNothing(DatCol) Then Return New String() {}
+                Return DatCol
+            End Get
+        End Property
+
+        Public ReadOnly Property FieldNamID() As String
+            Get
+                If IsNothing(Shape) Then Return ""
+                Return Shape.IdField
+            End Get
+        End Property
+
+        Public ReadOnly Property FieldNamVIS() As String
+            Get
+                If IsNothing(Shape) Then Return ""
+                Return Shape.VisField
+            End Get
+        End Property
+
+        'Imagen de fondo de la capa, ajustada a sus límites
+        Public Property Fotos() As String
+            Get
+                Return ArcFot
+            End Get
+            Set(ByVal Valor As String)
+                ArcFot = Valor
+                If Not IsNothing(NewIma) Then NewIma.Dispose()
+                NewIma = Nothing
+                If ArcFot <> "" AndAlso IO.File.Exists(ArcFot) Then NewIma = Image.FromFile(ArcFot)
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        Public Property EscalaGlo() As Single
+            Get
+                Return EscGlo
+            End Get
+            Set(ByVal Valor As Single)
+                EscGlo = Valor
+                CalLimites()
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        'Ancho del halo que se dibuja alrededor de los polígonos (0: sin halo)
+        Public Property Degradar() As Single
+            Get
+                Return AncDegradar
+            End Get
+            Set(ByVal Valor As Single)
+                AncDegradar = Valor
+                CamCONF = True
+            End Set
+        End Property
+
+        'Opacidad del relleno y de la imagen de fondo (0 a 1)
+        Public Property Transparencia() As Single
+            Get
+                Return TransFondo
+            End Get
+            Set(ByVal Valor As Single)
+                TransFondo = Valor
+                Dim Matriz As New Imaging.ColorMatrix
+                Matriz.Matrix33 = TransFondo
+                attr.SetColorMatrix(Matriz)
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        Public Property Ancho() As Single
+            Get
+                Return CapLap.Width
+            End Get
+            Set(ByVal Valor As Single)
+                CapLap.Width = Valor
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        Public Property Ocultar() As Boolean
+            Get
+                Return Ocul
+            End Get
+            Set(ByVal Valor As Boolean)
+                Ocul = Valor
+                CamCONF = True
+            End Set
+        End Property
+
+        Public Property Aerea() As Boolean
+            Get
+                Return VerAerea
+            End Get
+            Set(ByVal Valor As Boolean)
+                VerAerea = Valor
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        Public Property Visible() As YesNo
+            Get
+                Return CType(CInt(EsVis), YesNo)
+            End Get
+            Set(ByVal Valor As YesNo)
+                EsVis = CBool(Valor)
+                ' Las paletas de una capa oculta se ocultan con ella
+                If Not EsVis Then
+                    PalCOL.Visible = YesNo.No
+                    PalESC.Visible = YesNo.No
+                End If
+                CamCONF = True
+                BoolSaveUndo = True
+                CambioCapa(Me)
+            End Set
+        End Property
+
+        Public ReadOnly Property Cargado() As Boolean
+            Get
+                Return CapCar
+            End Get
+        End Property
+
+        Public ReadOnly Property DatosAsociados() As Boolean
+            Get
+                If IsNothing(Shape) Then Return False
+                Return Shape.DatosAsociados
+            End Get
+        End Property
+
+        Public ReadOnly Property LMinX() As Single
+            Get
+                Return LimMinX
+            End Get
+        End Property
+
+        Public ReadOnly Property LMinY() As Single
+            Get
+                Return LimMinY
+            End Get
+        End Property
+
+        Public ReadOnly Property LMaxX() As Single
+            Get
+                Return LimMaxX
+            End Get
+        End Property
+
+        Public ReadOnly Property LMaxY() As Single
+            Get
+                Return LimMaxY
+            End Get
+        End Property
+
+        Public Property Brocha() As Brush
+            Get
+                Return Broc
+            End Get
+            Set(ByVal Valor As Brush)
+                Broc = Valor
+                CamCONF = True
+            End Set
+        End Property
+
+        Public Property Lapiz() As Pen
+            Get
+                Return CapLap
+            End Get
+            Set(ByVal Valor As Pen)
+                CapLap = Valor
+                CamCONF = True
+            End Set
+        End Property
+
+        Public ReadOnly Property TextoBrocha() As Brush
+            Get
+                Return ColTexto
+            End Get
+        End Property
+
+        Public Property TextoColor() As Color
+            Get
+                Return CType(ColTexto, SolidBrush).Color
+            End Get
+            Set(ByVal Valor As Color)
+                CType(ColTexto, SolidBrush).Color = Valor
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        'Color de las líneas (el lápiz es compartido por los objetos de la capa)
+        Public Property Color() As Color
+            Get
+                Return CapLap.Color
+            End Get
+            Set(ByVal Valor As Color)
+                CapLap.Color = Valor
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        'Color de relleno (la brocha es compartida por los objetos de la capa)
+        Public Property Relleno() As Color
+            Get
+                Return CType(Broc, SolidBrush).Color
+            End Get
+            Set(ByVal Valor As Color)
+                ColRelleno = Valor
+                CType(Broc, SolidBrush).Color = Valor
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        Public Property Fuente() As Font
+            Get
+                Return CapFuente
+            End Get
+            Set(ByVal Valor As Font)
+                CapFuente = Valor
+                CamCONF = True
+                BoolSaveUndo = True
+            End Set
+        End Property
+
+        Public Property Dibujar_TAG() As YesNo
+            Get
+                Return CType(CInt(VerTag), YesNo)
+            End Get
+            Set(ByVal Valor As YesNo)
+                VerTag = CBool(Valor)
+                CamCONF = True
+            End Set
+        End Property
+
+        Public Property Dibujar_ID() As YesNo
+            Get
+                Return CType(CInt(VerID), YesNo)
+            End Get
+            Set(ByVal Valor As YesNo)
+                VerID = CBool(Valor)
+                CamCONF = True
+            End Set
+        End Property
+
+        Public Property BordeFondo() As YesNo
+            Get
+                Return CType(CInt(BorFon), YesNo)
+            End Get
+            Set(ByVal Valor As YesNo)
+                BorFon = CBool(Valor)
+                CamCONF = True
+                BoolSaveUndo = True
+                AplicarDatos(False)
+            End Set
+        End Property
+
+        Public Property ShapeAsoc() As clsShapeFile
+            Get
+                Return Shape
+            End Get
+            Set(ByVal Valor As clsShapeFile)
+                Shape = Valor
+            End Set
+        End Property
+
+        Public ReadOnly Property TablaObjetos() As DataTable
+            Get
+                If IsNothing(SETDatos) OrElse SETDatos.Tables.Count = 0 Then Return Nothing
+                Return SETDatos.Tables(0)
+            End Get
+        End Property
+
+        'Control de la aplicación que muestra la tabla de la capa
+        Public Property TablaAsociada() As DataGrid
+            Get
+                Return GrillaDatos
+            End Get
+            Set(ByVal Valor As DataGrid)
+                GrillaDatos = Valor
+            End Set
+        End Property
+
+        Public Property VerTabla() As Boolean
+            Get
+                Return TABLA_VIS
+            End Get
+            Set(ByVal Valor As Boolean)
+                TABLA_VIS = Valor
+                CamCONF = True
+            End Set
+        End Property
+
+        Public Property Seleccionable() As Boolean
+            Get
+                Return Sel
+            End Get
+            Set(ByVal Valor As Boolean)
+                Sel = Valor
+                CamCONF = True
+            End Set
+        End Property
+
+        Public Property SelRiesgo() As Boolean
+            Get
+                Return RiesgoSel
+            End Get
+            Set(ByVal Valor As Boolean)
+                RiesgoSel = Valor
+                CamCONF = True
+            End Set
+        End Property
+
+        'Capa de infraestructura expuesta (TipInfra 255: sin asignar)
+        Public Property Infraestructura() As Boolean
+            Get
+                Return TipInfra <> 255
+            End Get
+            Set(ByVal Valor As Boolean)
+                TipInfra = If(Valor, 0, 255)
+                CamCONF = True
+            End Set
+        End Property
+
+        Public ReadOnly Property ID() As Integer
+            Get
+                Return VarCapaId
+            End Get
+        End Property
+
+        Public ReadOnly Property Handle() As Long
+            Get
+                Return CapaHandle
+            End Get
+        End Property
+
+        Protected Friend Property PosIniArc() As Long
+            Get
+                Return IniArch
+            End Get
+            Set(value As Long)
+                IniArch = value
+            End Set
+        End Property
+
+        Protected Friend Property PosFinArc() As Long
+            Get
+                Return FinArch
+            End Get
+            Set(value As Long)
+                FinArch = value
+            End Set
+        End Property
+
+        Public ReadOnly Property PalCOLOR() As Paleta
+            Get
+                Return PalCOL
+            End Get
+        End Property
+
+        Public ReadOnly Property PalESCALA() As PaletaEscala
+            Get
+                Return PalESC
+            End Get
+        End Property
+
 
 #Region " Métodos Propios de la capa "
 

@@ -13,15 +13,9 @@ Partial Public Class SAIGView
 
         'Origen datos capa
         Private BorFon As Boolean      ' Indica si el borde de las poligonales es el mismo color que el fondo
-        Private WithEvents PalCOL As Paleta    ' Paleta de colores
-        Private WithEvents PalESC As PaletaEscala  ' Paleta de escalas
+        Private WithEvents PalCOL As New Paleta    ' Paleta de colores
+        Private WithEvents PalESC As New PaletaEscala  ' Paleta de escalas
 
-        Private DatTip() As System.Type
-        ''' <summary>
-        ''' Highest valid index into DatCol and DatTip. The field indices are checked against it.
-        ''' </summary>
-        Private ConDatCol As Integer
-        Private DatColTot() As String
 
 #Region " Conexion con datos "
         Public Function AplicarDatos(Optional ByVal CamPalFondo As Boolean = True) As Boolean
@@ -476,7 +470,7 @@ Otro:
             FilePut(Archivo, FinArch)
         End Sub
 
-        Protected Function ConecBas() As OleDb.OleDbDataReader
+        Protected Function ConecBas() As OleDbDataReader
             Try
                 ' The table name is bracketed with any ] doubled, so "Zona]A" becomes [Zona]]A]
                 ' and names with spaces or brackets stay one identifier.

@@ -494,7 +494,7 @@ Partial Public Class SAIGView
                     End If
                 End Set
             End Property
-            Public Sub Remove(ByRef Value As Grilla)
+            Public Sub Remove(ByRef Value As Circulo)
                 Dim Coinc As Integer = -1
                 'Reviso si es Nulo
                 If Not IsNothing(ACirculos) Then

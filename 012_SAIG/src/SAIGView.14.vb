@@ -51,7 +51,7 @@ Partial Public Class SAIGView
                 End Set
             End Property
 
-            Public Sub Remove(ByRef Value As Grilla)
+            Public Sub Remove(ByRef Value As PoliLinea)
                 Dim Indice As Integer = -1
                 Dim Cont As Integer
 
@@ -321,7 +321,7 @@ Partial Public Class SAIGView
                 End Set
             End Property
 
-            Public Sub Remove(ByRef Value As Grilla)
+            Public Sub Remove(ByRef Value As Texto)
                 Dim Indice As Integer = -1
                 Dim Cont As Integer
 

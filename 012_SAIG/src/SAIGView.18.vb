@@ -139,7 +139,7 @@ Partial Public Class SAIGView
         Private Sub GrillPal_CambioConf() Handles GrillPal.CambioConf
             ' Any palette configuration change recomputes the grid and redraws everything.
             Recalcular()
-            Redibujar(True, True, True, True, True)
+            SAIGView.Redibujar(True, True, True, True, True)
 
         End Sub
 #Region "Delegados"

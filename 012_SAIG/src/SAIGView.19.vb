@@ -91,7 +91,7 @@ Partial Public Class SAIGView
                 End If
 
                 If AGrillas(i).Open(Archivo) = False Then
-                    PosArchivos(TipoDato.Coleccion_Grillas, i, AGrillas(i).PosIniArc, AGrillas(i).PosFinArc)
+                    PosArchivos(TipoDato.Grid, i, AGrillas(i).PosIniArc, AGrillas(i).PosFinArc)
                 End If
 
 

@@ -65,6 +65,12 @@ Partial Public Class SAIGView
         MoverVenta = 6
         MoverBotCentral = 7
         MedirDistancia = 8
+        ' Nombres con que la aplicación llama a los mismos comandos
+        SinComando = Ninguno
+        ComandoNADA = Ninguno
+        ObtenerDatos = Seleccion
+        Zoom = ZoomVentana
+        Medir = MedirDistancia
 
     End Enum
 
@@ -92,6 +98,8 @@ Partial Public Class SAIGView
         Amarillo_Rojo
         Verde_Rojo
         Verde_Amarillo
+        Colores     ' Tres colores (inicial, medio y final) repartidos por posición
+        Rangos      ' Tres colores (inicial, medio y final) repartidos por el valor de cada rango
     End Enum
 
     Public Enum TipoPaleta
@@ -101,6 +109,10 @@ Partial Public Class SAIGView
         Lineal_Máximo_Mínimo
         Exponencial_Creciente
         Exponencial_Decreciente
+        Actual = Manual
+        Discreta = Manual
+        Lineal = Lineal_Extremos
+        SinOrden = Lineal_Máximo_Mínimo
     End Enum
 
     Public Enum TipoEscala
@@ -124,6 +136,9 @@ Partial Public Class SAIGView
         Palette
         Palalette_Scale
         Icon_Information
+        Recorte
+        Capa = Layer
+        Grilla = Grid
     End Enum
 #End Region
 
@@ -132,6 +147,10 @@ Partial Public Class SAIGView
         None
         Side
         Background
+        No = None
+        Normal = Side
+        Edición = Side
+        Total = Background
     End Enum
 #End Region
 
@@ -139,8 +158,16 @@ Partial Public Class SAIGView
     Public Enum EscPlano
         Kilometers = -1
         Grades = 0
+        Pixel = Kilometers
     End Enum
 #End Region
+
+    ''' <summary>
+    ''' Niveles de Grilla.Ponderado (1 es sin suavizado)
+    ''' </summary>
+    Public Enum resSAIG
+        Media = 2
+    End Enum
 
 #Region "Eventos"
     Public Delegate Sub RedibujadoEventHandler()

@@ -2,8 +2,6 @@ Partial Public Class SAIGView
     Inherits System.Windows.Forms.UserControl
 
 
-    Public Shared WithEvents GeoIconos As ColeccionGeoIconos
-    Public Shared WithEvents VistaAerea As VisAer
 
 
 

@@ -16,23 +16,39 @@ Partial Public Class SAIGView
 #Region "Propiedades"
 
     ''' <summary>
-    ''' Habilita desabilita el redibujado de la ventana
-    ''' </summary>
-    Public Shared Property NoRedibujar As Boolean
-
-    ''' <summary>
     ''' PRopiedad que se usa para saber si se muestra o no un Mapa de GoogleMaps 
     ''' </summary>
     Public Shared Property GoogleMap() As GoogleMAPS
+        Get
+            Return _GoogleMap
+        End Get
+        Set(ByVal value As GoogleMAPS)
+            _GoogleMap = value
+        End Set
+    End Property
     ''' <summary>
     ''' Coleccion con todas las capas del proyecto
     ''' </summary>
     Public Shared Property Capas() As ColeccionCapas
+        Get
+            Return _Capas
+        End Get
+        Set(ByVal value As ColeccionCapas)
+            _Capas = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Colleccion con todas las Grillas Cargadas en el proyecto. 
     ''' </summary>
     Public Shared Property Grillas() As ColeccionGrillas
+        Get
+            Return _Grillas
+        End Get
+        Set(ByVal value As ColeccionGrillas)
+            _Grillas = value
+        End Set
+    End Property
 
     ''' <summary>
     ''' Vista aerea del proyecto
@@ -44,13 +60,15 @@ Partial Public Class SAIGView
     ''' como Puntos, Lineas, Circulos y 
     ''' Poligonos)
     ''' </summary>
-    Public Shared Property GeoIconos As ColeccionGeoIconos
+    Public Shared Property GeoIconos() As ColeccionGeoIconos
+        Get
+            Return _GeoIconos
+        End Get
+        Set(ByVal value As ColeccionGeoIconos)
+            _GeoIconos = value
+        End Set
+    End Property
 
-
-    ''' <summary>
-    ''' Determina si el objeto se redibujara o no.    
-    ''' </summary>
-    Public Property HabilitarRedibujado() As Boolean
 
 #End Region
 

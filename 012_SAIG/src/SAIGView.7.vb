@@ -19,7 +19,6 @@ Partial Public Class SAIGView
     'Atributo: Factor de escala máximo
     'Atributo: Vista en reducción
     'Atributo: Última zona definida para el graficador
-    Public Shared Property GoogleMap As GoogleMAPS
 
     'Atributos utilizados para el Buffer
     'Atributo.Mantiene la ultima imagen generada por el sistema gráfico
@@ -41,11 +40,14 @@ Partial Public Class SAIGView
     'Atributo:Define la escala grafica de trabajo
     'Atributo: Contenedor para las variables que se crearán en tiempo de diseño
     'Atributo: Cantidad de variables que se crearán en tiempo ejecución
-    Public Shared Property Capas As ColeccionCapas
-    Public Shared Property GeoIconos As ColeccionGeoIconos
-    Public Shared Property Grillas As ColeccionGrillas
-    Public Shared Property VistaAerea As VisAer
-    Public Shared Property BuscarLocal As Boolean
+    Public Shared Property BuscarLocal() As Boolean
+        Get
+            Return _BuscarLocal
+        End Get
+        Set(ByVal value As Boolean)
+            _BuscarLocal = value
+        End Set
+    End Property
 
 #Region "Listado de Eventos del Sistema"
 #End Region

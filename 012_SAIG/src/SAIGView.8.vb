@@ -626,9 +626,6 @@ Partial Public Class SAIGView
             End Select
         End Sub
 
-        Private Sub ControlGraf_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ControlGraf.Resize
-
-        End Sub
 
 
 #End Region

@@ -31,6 +31,9 @@ Partial Public Class SAIGView
             ZoomVentana = 1
             MoverVenta = 6
             PuntoVisual = 8
+            Zoom = ZoomVentana
+            Desplazar = MoverVenta
+            Coordenadas = PuntoVisual
         End Enum
 
         ''' <summary>
@@ -291,7 +294,7 @@ Partial Public Class SAIGView
             End Get
             Set(ByVal Valor As String)
                 ' Surrounding spaces are dropped, and Trim turns Nothing into an empty string.
-                Nom = Trim(Valor)
+                Nom = Strings.Trim(Valor)
                 CamCONF = True
                 BoolSaveUndo = True
             End Set
@@ -304,7 +307,7 @@ Partial Public Class SAIGView
                 Return Desc
             End Get
             Set(ByVal Valor As String)
-                Desc = Trim(Valor)
+                Desc = Strings.Trim(Valor)
                 CamCONF = True
             End Set
         End Property

@@ -482,11 +482,11 @@ Partial Public Class SAIGView
             IdCap = 0
         End Sub
 
-        Private Sub Shape_Avance(Porc As Single)
+        Private Sub Shape_Avance(Porc As Single) Handles Shape.Avance
             EnviarAvance(Porc)
         End Sub
 
-        Private Sub Shape_CambioOrigen()
+        Private Sub Shape_CambioOrigen() Handles Shape.CambioOrigen
             ' The references to the old source are dropped before the collection so it can reclaim
             ' them, and then they are rebound to the new source.
             SQLComan = Nothing
@@ -505,7 +505,7 @@ Partial Public Class SAIGView
             ActualizarCampos()
         End Sub
 
-        Private Sub PalCOL_CambioConf()
+        Private Sub PalCOL_CambioConf() Handles PalCOL.CambioConf
             ' The handler does nothing unless the palette's GenEvento is set.
             If PalCOL.GenEvento Then
                 AplicarDatos(False)
@@ -657,7 +657,7 @@ Partial Public Class SAIGView
                     ' Any selection makes this circle the layer's SelPol, and clearing it resets
                     ' SelPol only while it still points at this ID, so clearing another circle
                     ' leaves the current one selected.
-                    If value <> TipoSelección.Seleccion_Ninguna Then
+                    If value <> TipoSelección.None Then
                         Cap.SelPol = ID
                     Else
                         If Cap.SelPol = ID Then

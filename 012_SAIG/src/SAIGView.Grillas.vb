@@ -10,8 +10,6 @@ Partial Public Class SAIGView
 
     Partial Public Class Grilla
 
-        Public Const Tipo = SAIGView.TipoDato.Grid
-
         <SRCategory("Configuracion")>
         <Browsable(False)>
         <SRDisplayName("ProGriTxt87")>
@@ -214,7 +212,7 @@ Partial Public Class SAIGView
                     GrillPal(i) = Rango
                 Next
                 BoolSaveUndo = True
-                Redibujar(True, True, True, True, True)
+                SAIGView.Redibujar(True, True, True, True, True)
                 ' Pumps pending window messages so the redraw is processed before the setter
                 ' returns.
                 Application.DoEvents()
@@ -410,7 +408,7 @@ Partial Public Class SAIGView
             Set(ByVal value As YesNo)
                 VistaRef = CType(value, Boolean)
                 BoolSaveUndo = True
-                Redibujar(True, True, True, True, True)
+                SAIGView.Redibujar(True, True, True, True, True)
                 CamCONF = True
             End Set
         End Property
@@ -552,10 +550,10 @@ Partial Public Class SAIGView
                 ' of recomputed.
                 If Valor = 0 Then
                     CapIso.CapPoliLineas.Clear()
-                    Redibujar(True, True, True, True, True)
+                    SAIGView.Redibujar(True, True, True, True, True)
                 Else
                     RecalISOlineas()
-                    Redibujar(True, True, True, True, True)
+                    SAIGView.Redibujar(True, True, True, True, True)
                 End If
 
                 CamCONF = True
@@ -577,7 +575,7 @@ Partial Public Class SAIGView
                 IsolForText = Valor
                 BoolSaveUndo = True
                 RecalISOlineas()
-                Redibujar(True, True, True, True, True)
+                SAIGView.Redibujar(True, True, True, True, True)
                 CamCONF = True
             End Set
         End Property
@@ -603,7 +601,7 @@ Partial Public Class SAIGView
 
                 BoolSaveUndo = True
                 ActivarREDIB = val
-                Redibujar(True, True, True, True, True)
+                SAIGView.Redibujar(True, True, True, True, True)
                 CamCONF = True
             End Set
         End Property
@@ -639,7 +637,7 @@ Partial Public Class SAIGView
             Set(ByVal Valor As Integer)
                 CapIso.Lapiz.Width = Valor
                 BoolSaveUndo = True
-                Redibujar(True, True, True, True, True)
+                SAIGView.Redibujar(True, True, True, True, True)
                 CamCONF = True
             End Set
         End Property
@@ -664,7 +662,7 @@ Partial Public Class SAIGView
                 BoolSaveUndo = True
 
                 ActivarREDIB = val
-                Redibujar(True, True, True, True, True)
+                SAIGView.Redibujar(True, True, True, True, True)
                 CamCONF = True
             End Set
         End Property

@@ -353,14 +353,14 @@ Public Class clsGRDFile
         Hilo.Priority = System.Threading.ThreadPriority.Normal
         Hilo.Start()
 
-        Duracion = Timer
+        Duracion = DateAndTime.Timer
         ' Busy-waits here, and every 0.5 s progress rises by 0.1 and wraps to 0 after passing 1,
         ' so it shows activity rather than real progress.
         Do Until LecFin
-            If Timer - Duracion > 0.5 Then
+            If DateAndTime.Timer - Duracion > 0.5 Then
                 AvancePorc = AvancePorc + 0.1
                 If AvancePorc > 1 Then AvancePorc = 0
-                Duracion = Timer
+                Duracion = DateAndTime.Timer
                 RaiseEvent Avance(AvancePorc)
             End If
         Loop

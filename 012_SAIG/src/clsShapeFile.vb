@@ -36,9 +36,9 @@ Public Class clsShapeFile
     'Total de datos en la tabla DBF
     Private NumShape As Integer = -1
 
-    Private BaseCon As OleDb.OleDbConnection
-    Private SQLComan As OleDb.OleDbCommand
-    Private AdaDATOS As OleDb.OleDbDataAdapter
+    Private BaseCon As OleDbConnection
+    Private SQLComan As OleDbCommand
+    Private AdaDATOS As OleDbDataAdapter
     Private SetDATOS As DataSet
     Private NumCam As Integer
     Private TablaDatos As Boolean
@@ -205,19 +205,19 @@ Public Class clsShapeFile
     ''' These objects belong to this instance; Close and Open dispose them, so references kept by
     ''' callers end up disposed.
     ''' </summary>
-    Public ReadOnly Property ConectorBase() As OleDb.OleDbConnection
+    Public ReadOnly Property ConectorBase() As OleDbConnection
         Get
             Return BaseCon
         End Get
     End Property
 
-    Public ReadOnly Property RecordSQL() As OleDb.OleDbCommand
+    Public ReadOnly Property RecordSQL() As OleDbCommand
         Get
             Return SQLComan
         End Get
     End Property
 
-    Public ReadOnly Property AdapBase() As OleDb.OleDbDataAdapter
+    Public ReadOnly Property AdapBase() As OleDbDataAdapter
         Get
             Return AdaDATOS
         End Get
@@ -515,8 +515,8 @@ SiguientePunto:
         NomDBF = Mid(NomDBF, 1, Len(NomDBF) - 4)
 
         Try
-            SQLComan = New OleDb.OleDbCommand
-            BaseCon = New OleDb.OleDbConnection
+            SQLComan = New OleDbCommand
+            BaseCon = New OleDbConnection
 
             ' The folder is quoted so paths with spaces survive in the connection string.
             BaseDatos = """" & DirNomDBF & """"
@@ -572,18 +572,18 @@ SiguientePunto:
         BaseDatos = NomSeguroDBF(BaseDatos, False)
         Dim Dire As String = NombreDIR(BaseDatos)
         Dim Base As String = NombreRAIZ(NombreFILE(BaseDatos))
-        Dim CONTA As OleDb.OleDbConnection
-        Dim ADAP As OleDb.OleDbDataAdapter
+        Dim CONTA As OleDbConnection
+        Dim ADAP As OleDbDataAdapter
         Dim SETDA As DataSet
 
-        CONTA = New OleDb.OleDbConnection
+        CONTA = New OleDbConnection
         Dim CadCon As String = """" & Dire & """"
         CadCon = "Provider=" & BaseMotor & ";Data Source=" & CadCon & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
 
         CONTA.Close()
         CONTA.ConnectionString = CadCon
         CONTA.Open()
-        ADAP = New OleDb.OleDbDataAdapter("SELECT * FROM [" & Base & "]", CONTA)
+        ADAP = New OleDbDataAdapter("SELECT * FROM [" & Base & "]", CONTA)
 
         SETDA = New DataSet
         SETDA.Clear()
@@ -812,8 +812,8 @@ SiguientePunto:
             DirNomDBF = NombreDIR(varAlginedFile)
             NomDBF = NombreRAIZ(NombreFILE(varAlginedFile))
 
-            SQLComan = New OleDb.OleDbCommand
-            BaseCon = New OleDb.OleDbConnection
+            SQLComan = New OleDbCommand
+            BaseCon = New OleDbConnection
 
             varAlginedFile = """" & DirNomDBF & """"
             varAlginedFile = "Provider=" & BaseMotor & ";Data Source=" & varAlginedFile & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -840,7 +840,7 @@ SiguientePunto:
 
             End Try
             ' The adapter is only prepared here; the table is filled on first use by LlenarTabla.
-            AdaDATOS = New OleDb.OleDbDataAdapter("SELECT * FROM [" & NomDBF & "]", BaseCon)
+            AdaDATOS = New OleDbDataAdapter("SELECT * FROM [" & NomDBF & "]", BaseCon)
             SetDATOS = New DataSet
         End If
 
@@ -1034,8 +1034,8 @@ SiguientePunto:
             DirNomDBF = NombreDIR(varAlginedFile)
             NomDBF = NombreRAIZ(NombreFILE(varAlginedFile))
 
-            SQLComan = New OleDb.OleDbCommand
-            BaseCon = New OleDb.OleDbConnection
+            SQLComan = New OleDbCommand
+            BaseCon = New OleDbConnection
 
             varAlginedFile = """" & DirNomDBF & """"
             varAlginedFile = "Provider=" & BaseMotor & ";Data Source=" & varAlginedFile & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -1061,7 +1061,7 @@ SiguientePunto:
             Catch
 
             End Try
-            AdaDATOS = New OleDb.OleDbDataAdapter("SELECT * FROM [" & NomDBF & "]", BaseCon)
+            AdaDATOS = New OleDbDataAdapter("SELECT * FROM [" & NomDBF & "]", BaseCon)
             SetDATOS = New DataSet
         End If
 
@@ -1126,8 +1126,8 @@ SiguientePunto:
             DirNomDBF = NombreDIR(SQL)
             NomDBF = NombreRAIZ(NombreFILE(SQL))
 
-            SQLComan = New OleDb.OleDbCommand
-            BaseCon = New OleDb.OleDbConnection
+            SQLComan = New OleDbCommand
+            BaseCon = New OleDbConnection
 
             SQL = """" & DirNomDBF & """"
             SQL = "Provider=" & BaseMotor & ";Data Source=" & SQL & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -1153,7 +1153,7 @@ SiguientePunto:
             Catch
 
             End Try
-            AdaDATOS = New OleDb.OleDbDataAdapter("SELECT * FROM [" & NomDBF & "]", BaseCon)
+            AdaDATOS = New OleDbDataAdapter("SELECT * FROM [" & NomDBF & "]", BaseCon)
             SetDATOS = New DataSet
         End If
     End Sub

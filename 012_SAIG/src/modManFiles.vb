@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-Module modManFiles
+Public Module modManFiles
     ''' <summary>
     ''' Base de motor (formato provider)
     ''' </summary>
@@ -21,6 +21,8 @@ Module modManFiles
         ElseIf Key = Keys.RButton AndAlso My.Computer.Mouse.ButtonsSwapped Then
             Key = Keys.LButton
         End If
+        ' Fuera de Windows no hay user32.dll: ninguna tecla se lee como pulsada.
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return False
         ' The high bit &H8000 of GetAsyncKeyState means the key is down at the moment of the call.
         Return (GetAsyncKeyState(Key) And &H8000&) <> 0
     End Function
@@ -252,7 +254,7 @@ Module modManFiles
             NombreRAIZ = Archivo
         End If
         ' A dot before the last backslash belongs to a folder, so the name is returned unchanged.
-        If InStrRev(Archivo, "\") > p Then
+        If Math.Max(InStrRev(Archivo, "\"), InStrRev(Archivo, "/")) > p Then
             NombreRAIZ = Archivo
         End If
         Return NombreRAIZ
@@ -261,7 +263,7 @@ Module modManFiles
         ' Devuelve el PATH. Ejemplo:
         ' "C:\dir1\dir2\archivo.ext" --> "C:\dir1\dir2"
         Dim p As Integer
-        p = InStrRev(Archivo, "\")
+        p = Math.Max(InStrRev(Archivo, "\"), InStrRev(Archivo, "/"))
         ' With no backslash, the input is returned whole rather than "".
         If p > 0 Then
             NombreDIR = Mid(Archivo, 1, p - 1)
@@ -274,7 +276,7 @@ Module modManFiles
         ' Devuelve el nombre del archivo y su extensión. Ejemplo:
         '  "C:\dir1\dir2\archivo.ext" --> "archivo.ext"   Al revés de NombreDIR
         Dim p As Integer
-        p = InStrRev(Archivo, "\")
+        p = Math.Max(InStrRev(Archivo, "\"), InStrRev(Archivo, "/"))
         If p > 0 Then
             NombreFILE = Mid(Archivo, p + 1)
         Else
@@ -603,11 +605,11 @@ Module modManFiles
         ' Retardo de X segundos. Permite, opcionalmente (Eventos = TRUE)
         ' que se ejecuten eventos relacionados con el archivo llamante
         Dim t0 As Single
-        t0 = Timer
+        t0 = DateAndTime.Timer
         ' Timer counts seconds since midnight. At rollover the difference turns large and
         ' negative, and Math.Abs makes it large, so the wait ends there. With Eventos, DoEvents
         ' lets other handlers, including reentrant calls, run during the busy wait.
-        While Math.Abs(Timer - t0) < Tiempo
+        While Math.Abs(DateAndTime.Timer - t0) < Tiempo
             If Eventos Then Application.DoEvents()
         End While
     End Sub
@@ -616,8 +618,8 @@ Module modManFiles
         ' t0 is one value shared by every caller, so a True for one caller restarts the interval
         ' for all. The first call compares against 0.
         Static t0 As Single
-        If (Timer - t0) > Tiempo Then
-            t0 = Timer
+        If (DateAndTime.Timer - t0) > Tiempo Then
+            t0 = DateAndTime.Timer
             Return True
         Else
             Return False
@@ -730,6 +732,7 @@ Module modManFiles
     End Function
     Public Enum TipErrorEvaluar As Short
         Ninguno = 0
+        SinError = Ninguno
         Numero_Invalido = -1
         Termino_No_Identificado = -2
         Parentesis_no_Cerrados = -3
@@ -1066,5 +1069,23 @@ Module modManFiles
             Evaluar = Trm(1)
         End If
     End Function
+
+    ''' <summary>
+    ''' Ancho en pixeles de un texto escrito con la fuente dada
+    ''' </summary>
+    Public Function AnchoTxt(Texto As String, Fuente As Font) As Integer
+        Return TextRenderer.MeasureText(Texto, Fuente).Width
+    End Function
+
+    ''' <summary>
+    ''' Ensancha la lista desplegable del combo hasta su elemento más largo
+    ''' </summary>
+    Public Sub AnchoCombo(Combo As ComboBox)
+        Dim Ancho As Integer = Combo.Width
+        For Each Item As Object In Combo.Items
+            Ancho = Math.Max(Ancho, AnchoTxt(Combo.GetItemText(Item), Combo.Font) + SystemInformation.VerticalScrollBarWidth)
+        Next
+        Combo.DropDownWidth = Ancho
+    End Sub
 
 End Module
