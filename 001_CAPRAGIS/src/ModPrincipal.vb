@@ -1127,8 +1127,8 @@ End Function
 ''' fails.
 ''' </summary>
 Public Function MDB2DBF(ByVal MBD As String, ByVal TablaMBD As String, ByVal DBF As String) As Boolean
-    Dim ConexionOLE As New System.Data.OleDb.OleDbConnection
-    Dim ComandoOLE As New System.Data.OleDb.OleDbCommand
+    Dim ConexionOLE As New OleDbConnection
+    Dim ComandoOLE As New OleDbCommand
     Dim ComCMD As String
     Dim BaseTmp As String
     Dim NameTab As String
@@ -1204,8 +1204,8 @@ Public Function Table2MDB(ByRef Tabla As DataTable, ByVal NomTabla As String, By
                           ByVal CamposExcluir() As String, Optional ByVal SobreEscribir As Boolean = True, Optional ByVal AnchoCOL As Object = Nothing) As Boolean
     Dim BaseTmp As String
     Dim Datostmp As String
-    Dim ComandoOLE As System.Data.OleDb.OleDbCommand
-    Dim ConexionOLE As System.Data.OleDb.OleDbConnection
+    Dim ComandoOLE As OleDbCommand
+    Dim ConexionOLE As OleDbConnection
     Dim ComandoCREA As String
     Dim CampoTmp() As Boolean
     Dim DCm As Integer
@@ -1263,8 +1263,8 @@ Public Function Table2MDB(ByRef Tabla As DataTable, ByVal NomTabla As String, By
     Datostmp = Datostmp & Chr(34) & BaseMotor & Chr(34) & ";Jet OLEDB:System database=;Jet OLEDB:SFP=False;Extended Properties=;"
     Datostmp = Datostmp & "Mode=ReadWrite;Jet OLEDB:New Database Password=;Jet OLEDB:Create System Database=False;Jet OLEDB:Don't Copy Locale on Compact=False;Jet OLEDB:Compact Without Replica Repair=False;User ID=Admin;Jet OLEDB:Encrypt Database=False"
 
-    ComandoOLE = New System.Data.OleDb.OleDbCommand
-    ConexionOLE = New System.Data.OleDb.OleDbConnection
+    ComandoOLE = New OleDbCommand
+    ConexionOLE = New OleDbConnection
 
     ConexionOLE.Close()
     ConexionOLE.ConnectionString = Datostmp
@@ -1527,9 +1527,9 @@ End Function
 ''' disposed at the end. Encontro True marks the second case. A missing file returns an empty array.
 ''' </summary>
 Public Function ValoresDBF(ByVal Archivo As String, ByVal Campo As String) As Double()
-    Dim ConexionOLE As System.Data.OleDb.OleDbConnection
-    Dim ComandoOLE As System.Data.OleDb.OleDbCommand
-    Dim DatosRead As System.Data.OleDb.OleDbDataReader
+    Dim ConexionOLE As OleDbConnection
+    Dim ComandoOLE As OleDbCommand
+    Dim DatosRead As OleDbDataReader
     Dim ComandoStr As String
     Dim BaseDir As String
     Dim NombBase As String
@@ -1559,8 +1559,8 @@ Public Function ValoresDBF(ByVal Archivo As String, ByVal Campo As String) As Do
         BaseDir = modManFiles.NombreDIR(Archivo)
         NombBase = modManFiles.NombreRAIZ(modManFiles.NombreFILE(Archivo))
 
-        ComandoOLE = New System.Data.OleDb.OleDbCommand
-        ConexionOLE = New System.Data.OleDb.OleDbConnection
+        ComandoOLE = New OleDbCommand
+        ConexionOLE = New OleDbConnection
 
         ComandoStr = Chr(34) & BaseDir & Chr(34)
         ComandoStr = "Provider=" & BaseMotor & ";Data Source=" & ComandoStr & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -1622,9 +1622,9 @@ End Function
 ''' them as Single.
 ''' </summary>
 Public Function IdFiltroDBF(ByVal Archivo As String, ByVal Campo As String, ByVal Comando As String, ByVal ValFiltro As String) As Integer()
-    Dim ConexionOLE As System.Data.OleDb.OleDbConnection
-    Dim ComandoOLE As System.Data.OleDb.OleDbCommand
-    Dim DatosRead As System.Data.OleDb.OleDbDataReader
+    Dim ConexionOLE As OleDbConnection
+    Dim ComandoOLE As OleDbCommand
+    Dim DatosRead As OleDbDataReader
     Dim ComandoStr As String
     Dim BaseDir As String
     Dim NombBase As String
@@ -1656,8 +1656,8 @@ Public Function IdFiltroDBF(ByVal Archivo As String, ByVal Campo As String, ByVa
         BaseDir = modManFiles.NombreDIR(Archivo)
         NombBase = modManFiles.NombreRAIZ(modManFiles.NombreFILE(Archivo))
 
-        ComandoOLE = New System.Data.OleDb.OleDbCommand
-        ConexionOLE = New System.Data.OleDb.OleDbConnection
+        ComandoOLE = New OleDbCommand
+        ConexionOLE = New OleDbConnection
 
         ComandoStr = Chr(34) & BaseDir & Chr(34)
         ComandoStr = "Provider=" & BaseMotor & ";Data Source=" & ComandoStr & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -1836,8 +1836,8 @@ End Function
 ''' </summary>
 Function LeerDatos(ByVal NomBase As String, ByRef Datos(,) As Single, ByRef NomCOL As String()) As Integer
     Dim BaseDir, NombBase, Comando As String
-    Dim DBCds As System.Data.OleDb.OleDbConnection
-    Dim AdapDATOS As System.Data.OleDb.OleDbDataAdapter
+    Dim DBCds As OleDbConnection
+    Dim AdapDATOS As OleDbDataAdapter
     Dim DatSET As System.Data.DataSet
     Dim TablaDatos As System.Data.DataTable
     Dim S, U As Integer
@@ -1851,7 +1851,7 @@ Function LeerDatos(ByVal NomBase As String, ByRef Datos(,) As Single, ByRef NomC
     BaseDir = modManFiles.NombreDIR(NomBase)
     NombBase = modManFiles.NombreRAIZ(modManFiles.NombreFILE(NomBase))
 
-    DBCds = New System.Data.OleDb.OleDbConnection
+    DBCds = New OleDbConnection
 
     Comando = Chr(34) & BaseDir & Chr(34)
     Comando = "Provider=" & BaseMotor & ";Data Source=" & Comando & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -1861,7 +1861,7 @@ Function LeerDatos(ByVal NomBase As String, ByRef Datos(,) As Single, ByRef NomC
     DBCds.Open()
 
     Comando = "SELECT * FROM [" & NombBase & "]"
-    AdapDATOS = New System.Data.OleDb.OleDbDataAdapter(Comando, DBCds)
+    AdapDATOS = New OleDbDataAdapter(Comando, DBCds)
     DatSET = New System.Data.DataSet
     AdapDATOS.Fill(DatSET, NombBase)
 
@@ -1959,8 +1959,8 @@ End Sub
 ''' or the objects of a loaded layer were handed back. In the second case they belong to that layer
 ''' and the caller must not close or dispose them.
 ''' </summary>
-Public Function ConectarDBF(ByVal Archivo As String, ByRef BaseCon As System.Data.OleDb.OleDbConnection, _
-                            ByRef DatSET As System.Data.DataSet, ByRef AdapDATOS As System.Data.OleDb.OleDbDataAdapter, _
+Public Function ConectarDBF(ByVal Archivo As String, ByRef BaseCon As OleDbConnection, _
+                            ByRef DatSET As System.Data.DataSet, ByRef AdapDATOS As OleDbDataAdapter, _
                             ByRef TablaDatos As System.Data.DataTable) As Boolean
     Dim S As Integer
     Dim BaseDir As String
@@ -1990,7 +1990,7 @@ Public Function ConectarDBF(ByVal Archivo As String, ByRef BaseCon As System.Dat
         BaseDir = modManFiles.NombreDIR(Archivo)
         NombBase = modManFiles.NombreRAIZ(modManFiles.NombreFILE(Archivo))
 
-        BaseCon = New System.Data.OleDb.OleDbConnection
+        BaseCon = New OleDbConnection
 
         ComandoDat = Chr(34) & BaseDir & Chr(34)
         ComandoDat = "Provider=" & BaseMotor & ";Data Source=" & ComandoDat & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -2020,7 +2020,7 @@ Public Function ConectarDBF(ByVal Archivo As String, ByRef BaseCon As System.Dat
 
         End Try
         
-        AdapDATOS = New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM [" & NombBase & "]", BaseCon)
+        AdapDATOS = New OleDbDataAdapter("SELECT * FROM [" & NombBase & "]", BaseCon)
         DatSET = New System.Data.DataSet
 
         DatSET.Clear()
@@ -2047,9 +2047,9 @@ End Function
 ''' are read. When that table is Nothing, the layer's own command is used through ObtenerCampos.
 ''' </summary>
 Public Function NomCamposDBF(ByVal Archivo As String, Optional ByVal Numericos As Boolean = True) As String()
-    Dim ConexionOLE As System.Data.OleDb.OleDbConnection
-    Dim ComandoOLE As System.Data.OleDb.OleDbCommand
-    Dim DatosRead As System.Data.OleDb.OleDbDataReader
+    Dim ConexionOLE As OleDbConnection
+    Dim ComandoOLE As OleDbCommand
+    Dim DatosRead As OleDbDataReader
     Dim ComandoStr As String
     Dim BaseDir As String
     Dim NombBase As String
@@ -2081,8 +2081,8 @@ Public Function NomCamposDBF(ByVal Archivo As String, Optional ByVal Numericos A
         BaseDir = modManFiles.NombreDIR(Archivo)
         NombBase = modManFiles.NombreRAIZ(modManFiles.NombreFILE(Archivo))
 
-        ComandoOLE = New System.Data.OleDb.OleDbCommand
-        ConexionOLE = New System.Data.OleDb.OleDbConnection
+        ComandoOLE = New OleDbCommand
+        ConexionOLE = New OleDbConnection
 
         ComandoStr = Chr(34) & BaseDir & Chr(34)
         ComandoStr = "Provider=" & BaseMotor & ";Data Source=" & ComandoStr & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -2151,9 +2151,9 @@ End Function
 ''' dbf returns an array of zeros.
 ''' </summary>
 Public Function CamposDBFSum(ByVal Archivo As String, ByVal Campos() As String) As Single()
-    Dim ConexionOLE As System.Data.OleDb.OleDbConnection
-    Dim ComandoOLE As System.Data.OleDb.OleDbCommand
-    Dim DatosRead As System.Data.OleDb.OleDbDataReader
+    Dim ConexionOLE As OleDbConnection
+    Dim ComandoOLE As OleDbCommand
+    Dim DatosRead As OleDbDataReader
     Dim ComandoStr As String
     Dim BaseDir As String
     Dim NombBase As String
@@ -2198,8 +2198,8 @@ Public Function CamposDBFSum(ByVal Archivo As String, ByVal Campos() As String) 
         UsoTMP = True
     End If
     
-    ComandoOLE = New System.Data.OleDb.OleDbCommand
-    ConexionOLE = New System.Data.OleDb.OleDbConnection
+    ComandoOLE = New OleDbCommand
+    ConexionOLE = New OleDbConnection
 
     ComandoStr = Chr(34) & BaseDir & Chr(34)
     ComandoStr = "Provider=" & BaseMotor & ";Data Source=" & ComandoStr & ";Extended Properties=dBASE IV;User ID=Admin;Password= "

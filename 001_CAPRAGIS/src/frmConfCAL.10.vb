@@ -20,9 +20,9 @@ Partial Public Class frmConfCAL
         Dim SisConError() As Boolean
         Dim MEC As ModManFiles.TipErrorEvaluar
         Dim TabVinDBF() As System.Data.DataTable
-        Dim MyConection() As System.Data.OleDb.OleDbConnection
+        Dim MyConection() As OleDbConnection
         Dim DsDatos() As System.Data.DataSet
-        Dim DadaptDatos() As System.Data.OleDb.OleDbDataAdapter
+        Dim DadaptDatos() As OleDbDataAdapter
         Dim tbGrid As DataGrid
         Dim FunsAgrup() As String = {"Prom(", "Max(", "Min(", "SDev(", "Suma(", "Contar("}
         Dim ShapesVin(-1) As clsShapeFile

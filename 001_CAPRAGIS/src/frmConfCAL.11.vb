@@ -102,7 +102,7 @@ Partial Public Class frmConfCAL
                 thExArcVen.Start()
                 Me.Refresh()
                 MyStartTime = Now
-                MyStartTimer = Timer
+                MyStartTimer = DateAndTime.Timer
                 Me.Cursor = Cursors.WaitCursor
                 btIniSHP2GRD.Cursor = Cursors.Hand
                 Me.ControlBox = False
@@ -112,7 +112,7 @@ Partial Public Class frmConfCAL
                 ' Finalizado, which ends this loop.
                 Do Until Finalizado
                     ' The check limits label and progress bar updates to about one per second.
-                    If Timer - MyStartTimer > 1 Then
+                    If DateAndTime.Timer - MyStartTimer > 1 Then
                         ' ToOADate counts days, so the difference times 86400 gives seconds. For
                         ' example, 0.0005 days rounds to 43 s.
                         Dim Tiempo As Integer = Math.Round((Now.ToOADate - MyStartTime.ToOADate) * 24 * 60 * 60)
@@ -122,7 +122,7 @@ Partial Public Class frmConfCAL
                         lbMensaje.Text = My.Resources.ModVentanas.ConPlayTxt80 & Format(PorINT, "0.00") & "% [" & Timer2Str(Tiempo) & "]" '"PROGRESO: "
                         FrmPrin.pbProgreso.Value = PorINT
                         Application.DoEvents()
-                        MyStartTimer = Timer
+                        MyStartTimer = DateAndTime.Timer
                     End If
                 Loop
 
@@ -290,19 +290,19 @@ Partial Public Class frmConfCAL
                 thExArcVen.Start()
                 Me.Refresh()
                 MyStartTime = Now
-                MyStartTimer = Timer
+                MyStartTimer = DateAndTime.Timer
                 Me.Cursor = Cursors.WaitCursor
                 btIniExpESC.Cursor = Cursors.Hand
                 Me.ControlBox = False
 
                 Do Until Finalizado
-                    If Timer - MyStartTimer > 1 Then
+                    If DateAndTime.Timer - MyStartTimer > 1 Then
                         Dim Tiempo As Integer = Math.Round((Now.ToOADate - MyStartTime.ToOADate) * 24 * 60 * 60)
                         If PorINT > 100 Then PorINT = 100
                         lbMensaje.Text = My.Resources.ModVentanas.ConPlayTxt80 & Format(PorINT, "0.00") & "% [" & Timer2Str(Tiempo) & "]" '"PROGRESO: "
                         FrmPrin.pbProgreso.Value = PorINT
                         Application.DoEvents()
-                        MyStartTimer = Timer
+                        MyStartTimer = DateAndTime.Timer
                     End If
                 Loop
 
@@ -460,19 +460,19 @@ Partial Public Class frmConfCAL
                 thExArcVen.Start()
                 Me.Refresh()
                 Dim MyStartTime As DateTime = Now
-                Dim MyStartTimer As Single = Timer
+                Dim MyStartTimer As Single = DateAndTime.Timer
                 Me.Cursor = Cursors.WaitCursor
                 btIniExpor.Cursor = Cursors.Hand
                 Me.ControlBox = False
 
                 Do Until Finalizado
-                    If Timer - MyStartTimer > 1 Then
+                    If DateAndTime.Timer - MyStartTimer > 1 Then
                         Dim Tiempo As Integer = Math.Round((Now.ToOADate - MyStartTime.ToOADate) * 24 * 60 * 60)
                         If PorINT > 100 Then PorINT = 100
                         lbMensaje.Text = My.Resources.ModVentanas.ConPlayTxt80 & Format(PorINT, "0.00") & "% [" & Timer2Str(Tiempo) & "]" '"PROGRESO: "
                         FrmPrin.pbProgreso.Value = PorINT
                         Application.DoEvents()
-                        MyStartTimer = Timer
+                        MyStartTimer = DateAndTime.Timer
                     End If
                 Loop
 

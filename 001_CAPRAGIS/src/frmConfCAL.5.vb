@@ -181,7 +181,7 @@ Partial Public Class frmConfCAL
       PORC = SAIGView.Grillas(cbAmeDeter.SelectedIndex).NumEsc + 1
       PORC = Math.Log10(PORC)
       PORC = Fix(PORC) + 1
-      mask = StrDup(PORC, "0"c)
+      mask = StrDup(CInt(PORC), "0"c)
       For BR = 0 To SAIGView.Grillas(cbAmeDeter.SelectedIndex).NumEsc
          PutESC = Format(BR + 1, mask) & " | " & SAIGView.Grillas(cbAmeDeter.SelectedIndex).NomEscenario(BR)
          ANCHO = AnchoTxt(PutESC, FrmPrin.tscAMEFile.Font)

@@ -234,9 +234,9 @@ Partial Public Class frmConfCAL
 100:    End Sub
 
     Public Sub EvenAct()
-        Static TiempoAnterior As Single = CSng(Timer)
-        If CSng(Math.Abs(Timer - TiempoAnterior)) >= 1 Then
-            TiempoAnterior = CSng(Timer)
+        Static TiempoAnterior As Single = CSng(DateAndTime.Timer)
+        If CSng(Math.Abs(DateAndTime.Timer - TiempoAnterior)) >= 1 Then
+            TiempoAnterior = CSng(DateAndTime.Timer)
             Application.DoEvents()
         End If
     End Sub
@@ -319,7 +319,7 @@ Partial Public Class frmConfCAL
 110:    End Sub
 
     Private Sub tmFinCal_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmFinCal.Tick
-        Dim SH As Shape
+        Dim SH As clsShapeFile
         Dim i As Integer
 
 10:         If CALCAPRA = 0 Then Exit Sub

@@ -141,9 +141,9 @@ Partial Public Class frmConfCAL
     Private Sub cbArcResul_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbArcResul.SelectedIndexChanged
         Dim h As Integer
         Dim NomFil As String
-        Dim CmDB As OleDb.OleDbCommand
-        Dim CoDB As OleDb.OleDbConnection
-        Dim RdDB As OleDb.OleDbDataReader
+        Dim CmDB As OleDbCommand
+        Dim CoDB As OleDbConnection
+        Dim RdDB As OleDbDataReader
 
         ' The old statistics and chart are cleared before any exit, so nothing stale remains when
         ' the selection is empty or invalid.
@@ -194,8 +194,8 @@ Partial Public Class frmConfCAL
             CmDB.CommandText = "SELECT * FROM [" & CapaBASE.ShapeAsoc.TablaNom & "]"
         Else
             BaseResul = NomSeguroDBF(BaseResul)
-            CmDB = New OleDb.OleDbCommand
-            CoDB = New OleDb.OleDbConnection
+            CmDB = New OleDbCommand
+            CoDB = New OleDbConnection
             ' The dBASE provider takes the folder as its data source; the file root is used as the
             ' table name.
             NomFil = Chr(34) & NombreDIR(BaseResul) & Chr(34)
@@ -242,9 +242,9 @@ Partial Public Class frmConfCAL
     Private Sub cbDatAnal_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbDatAnal.SelectedIndexChanged
         Dim CAMP As String
         Dim media As Double
-        Dim CmDB As OleDb.OleDbCommand
-        Dim CoDB As OleDb.OleDbConnection
-        Dim RdDB As OleDb.OleDbDataReader
+        Dim CmDB As OleDbCommand
+        Dim CoDB As OleDbConnection
+        Dim RdDB As OleDbDataReader
 
         gbComVisual.Enabled = False
         gbFigura.Enabled = False
@@ -268,8 +268,8 @@ Partial Public Class frmConfCAL
             CAMP = cbDatAnal.Items.Item(cbDatAnal.SelectedIndex)
             CmDB.CommandText = "SELECT MAX([" & CAMP & "]) AS MAXIMO, MIN([" & CAMP & "]) AS MINIMO, SUM([" & CAMP & "]) AS SUMA, VAR([" & CAMP & "]) AS VARIANZA, COUNT([" & CAMP & "]) AS CONTAR FROM [" & CapaBASE.ShapeAsoc.TablaNom & "]"
         Else
-            CmDB = New OleDb.OleDbCommand
-            CoDB = New OleDb.OleDbConnection
+            CmDB = New OleDbCommand
+            CoDB = New OleDbConnection
             CAMP = Chr(34) & NombreDIR(BaseResul) & Chr(34)
             CAMP = "Provider=" & BaseMotor & ";Data Source=" & CAMP
             CAMP = CAMP & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
@@ -317,15 +317,15 @@ Partial Public Class frmConfCAL
         WinLibre()
     End Sub
 
-    Private Sub DibrGrafFrec(Optional ByRef SQLComan As OleDb.OleDbCommand = Nothing)
+    Private Sub DibrGrafFrec(Optional ByRef SQLComan As OleDbCommand = Nothing)
         Dim h As Integer
         Dim AuxCad As String
         Dim NomFil As String
         Dim SEnt As Double
         Dim SSal As Double
 
-        Dim CoDB As OleDb.OleDbConnection = Nothing
-        Dim RdDB As OleDb.OleDbDataReader
+        Dim CoDB As OleDbConnection = Nothing
+        Dim RdDB As OleDbDataReader
         Dim UsaCod As Boolean = False
         ' NumDat is the non-null count from the last statistics query. With no data there is
         ' nothing to classify or draw.
@@ -368,8 +368,8 @@ Partial Public Class frmConfCAL
             If BaseMapa Then
                 SQLComan = CapaBASE.ShapeAsoc.RecordSQL
             Else
-                SQLComan = New OleDb.OleDbCommand
-                CoDB = New OleDb.OleDbConnection
+                SQLComan = New OleDbCommand
+                CoDB = New OleDbConnection
                 AuxCad = Chr(34) & NombreDIR(BaseResul) & Chr(34)
                 AuxCad = "Provider=" & BaseMotor & ";Data Source=" & AuxCad
                 AuxCad = AuxCad & ";Extended Properties=dBASE IV;User ID=Admin;Password= "

@@ -432,7 +432,7 @@ Partial Public Class frmPrincipal
     Private Sub btUbiReg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btUbiReg.Click
         Dim NumTab As Integer
         Dim Capa As Integer
-        Dim TablaObj As ShapeBBDD
+        Dim TablaObj As DataTable
         Dim RegOBJ As Integer
         Dim IdObjeto As Integer
         Dim XMin As Single
@@ -487,7 +487,7 @@ Partial Public Class frmPrincipal
     Private Sub btAnuSelReg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAnuSelReg.Click
         Dim NumTab As Integer
         Dim Capa As Integer
-        Dim TablaObj As ShapeBBDD
+        Dim TablaObj As DataTable
 
         If Not tabDatos.Visible Then Exit Sub
         NumTab = tabDatos.SelectedIndex

@@ -201,9 +201,9 @@ Public Class frmRunCAPRA
     Public Sub EvenAct()
         ' Runs at most once per second. Timer counts seconds since midnight. The remaining-time
         ' label is refreshed every few passes with an average of the accumulated estimates.
-        Static TimNow As Single = Timer, timpus As Single = 0, nn As Integer = 1
+        Static TimNow As Single = DateAndTime.Timer, timpus As Single = 0, nn As Integer = 1
         Dim tiem As Single, Cont As Single
-        If CSng(Math.Abs(Timer - TimNow)) >= 1 Then
+        If CSng(Math.Abs(DateAndTime.Timer - TimNow)) >= 1 Then
             ' OADate values are in days, so the result is converted to seconds.
             tiem = Now.ToOADate() - TNuevo.ToOADate
             tiem = tiem * 24
@@ -223,7 +223,7 @@ Public Class frmRunCAPRA
                 nn = 1
                 timpus = 0
             End If
-            TimNow = Timer
+            TimNow = DateAndTime.Timer
             Application.DoEvents()
             nn += 1
         End If
