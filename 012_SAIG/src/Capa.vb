@@ -407,11 +407,12 @@ Partial Public Class SAIGView
                 Next Y
             End Sub
             ''' <summary>
-            ''' The pen and brush belong to this object and are unusable after this call.
+            ''' The pen and brush are the layer's (or its palette's), shared with the other objects, so
+            ''' they are only released here, not disposed.
             ''' </summary>
             Public Sub Dispose()
-                If IsNothing(Lap) = False Then Lap.Dispose()
-                If IsNothing(Broc) = False Then Broc.Dispose()
+                Lap = Nothing
+                Broc = Nothing
 
             End Sub
             ''' <summary>

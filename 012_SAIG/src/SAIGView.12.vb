@@ -146,8 +146,9 @@ Partial Public Class SAIGView
 #End Region
 
             Public Sub Dispose()
-                If IsNothing(Lap) = False Then Lap.Dispose()
-                If IsNothing(Broc) = False Then Broc.Dispose()
+                ' Pen and brush are shared with the layer: released, not disposed.
+                Lap = Nothing
+                Broc = Nothing
             End Sub
 
 #Region "Propiedades Públicas"
@@ -330,8 +331,9 @@ Partial Public Class SAIGView
 #End Region
 
             Public Sub Dispose()
-                Fuen.Dispose()
-                Broc.Dispose()
+                ' The font may be the default one and the brush the layer's text brush: released, not disposed.
+                Fuen = Nothing
+                Broc = Nothing
             End Sub
 
 #Region "Propiedades Públicas"

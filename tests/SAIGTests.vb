@@ -1,0 +1,156 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports Crisis.Geometry
+Imports SAIG
+Imports WELTEZO.FileTypes
+Imports Xunit
+
+' The map control in a form (under Xvfb) with layers the tests write: two square polygons
+' (0..10 and 20..30 by 0..10, field VALOR 1 and 2), three points, and a 3 x 3 Surfer grid over
+' 0..40 x 0..20 with values 0..8.
+Public Class SAIGTests
+    Implements IDisposable
+
+    Private ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "saig" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly Frm As New Form
+    Private ReadOnly Vista As New SAIGView
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(Dir)
+        SAIGView.Capas.Clear()
+        SAIGView.Grillas.Clear()
+        Frm.ClientSize = New Size(420, 320)
+        Vista.Dock = DockStyle.Fill
+        Frm.Controls.Add(Vista)
+        Frm.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SAIGView.Capas.Clear()
+        SAIGView.Grillas.Clear()
+        Frm.Dispose()
+        Try
+            IO.Directory.Delete(Dir, True)
+        Catch
+        End Try
+    End Sub
+
+    Private Function EscribirShape(Nombre As String, Tipo As ShapeRecord.ShapeTypes, Figuras()() As PointType) As String
+        Dim b As String = IO.Path.Combine(Dir, Nombre)
+        Dim s As New Shape
+        s.OpenCreate(b, Tipo, {Nothing, New DBFFieldDescriptor("VALOR", "N"c, 10, 2)})
+        For i As Integer = 0 To Figuras.Length - 1
+            Dim r As New ShapeRecord(Tipo)
+            For Each p As PointType In Figuras(i)
+                r.AddPoint(p, 0)
+            Next
+            Dim d As New DBFRecord(True, 1)
+            d.Valor(1) = i + 1
+            s.AddRecord(d, r)
+        Next
+        s.Close()
+        Return b & ".shp"
+    End Function
+
+    Private Function Zonas() As String
+        Return EscribirShape("zonas", ShapeRecord.ShapeTypes.Polygon, {Cuadro(0), Cuadro(20)})
+    End Function
+
+    Private Shared Function Cuadro(X As Double) As PointType()
+        Return {New PointType(X, 0, 0), New PointType(X, 10, 0), New PointType(X + 10, 10, 0), New PointType(X + 10, 0, 0), New PointType(X, 0, 0)}
+    End Function
+
+    Private Function Pixel(X As Double, Y As Double) As Color
+        Dim pb As PictureBox = Vista.Controls.OfType(Of PictureBox)().First(Function(c) c.Name = "pbAreaGraf")
+        Return CType(pb.Image, Bitmap).GetPixel(CInt(SAIGView.Geo2DibX(X, Y)), CInt(SAIGView.Geo2DibY(Y, X)))
+    End Function
+
+    <Fact>
+    Public Sub CapaDeShapefileConSusObjetosLimitesYTabla()
+        Dim Cap As New SAIGView.Capa(Zonas())
+        Assert.Equal(New Single() {0, 0, 30, 10}, New Single() {Cap.LMinX, Cap.LMinY, Cap.LMaxX, Cap.LMaxY})
+        Assert.Equal(1, Cap.CapPoliLineas.Count)
+        Assert.Equal(2, Cap.TablaObjetos.Rows.Count)
+        Assert.Equal({"VALOR"}, Cap.NomDatos)
+        Dim Pun As New SAIGView.Capa(EscribirShape("puntos", ShapeRecord.ShapeTypes.Point,
+                                                   {({New PointType(1, 1, 0)}), ({New PointType(5, 2, 0)}), ({New PointType(3, 9, 0)})}))
+        Assert.Equal(2, Pun.CapCirculos.Count)
+        Assert.Equal(-1, Pun.CapPoliLineas.Count)
+        Assert.Equal(9, Pun.LMaxY)
+    End Sub
+
+    ' Redibujar fills each polygon with the layer's colour; a zoom onto the second square moves
+    ' it under the centre of the view, which was blank between the squares.
+    <Fact>
+    Public Sub RedibujarRellenaLosPoligonosYElZoomCambiaLaVista()
+        Dim Cap As New SAIGView.Capa(Zonas())
+        Cap.Relleno = Color.Red
+        SAIGView.Capas.Add(Cap)
+        SAIGView.CentrarVentana(-5, -5, 40, 20)
+        SAIGView.Redibujar()
+        Assert.Equal(Color.Red.ToArgb, Pixel(5, 5).ToArgb)
+        Assert.Equal(Color.White.ToArgb, Pixel(15, 5).ToArgb)
+        SAIGView.CentrarVentana(New PointF(20, 0), New PointF(30, 10))
+        SAIGView.Redibujar()
+        Assert.Equal(Color.Red.ToArgb, Pixel(25, 5).ToArgb)
+        Assert.NotEqual(Color.Red.ToArgb, Pixel(19, 5).ToArgb)
+    End Sub
+
+    ' A polygon removed from a layer drawn in memory (as the grid's isolines are) is no longer in
+    ' it and no longer drawn; the other one still is.
+    <Fact>
+    Public Sub QuitarUnaPolilineaLaSacaDeLaCapa()
+        Dim Cap As New SAIGView.Capa
+        Cap.Relleno = Color.Red
+        For Each X As Single In {0, 20}
+            Dim Pol As New SAIGView.Capa.PoliLinea(Cap)
+            For Each P As PointType In Cuadro(X)
+                Pol.Add(New PointF(CSng(P.X), CSng(P.Y)))
+            Next
+            Pol.Cerrado = True
+            Cap.CapPoliLineas.Add(Pol)
+        Next
+        Cap.CalLimites()
+        SAIGView.Capas.Add(Cap)
+        Dim Primera As SAIGView.Capa.PoliLinea = Cap.CapPoliLineas(0)
+        Dim Segunda As SAIGView.Capa.PoliLinea = Cap.CapPoliLineas(1)
+        Cap.CapPoliLineas.Remove(Primera)
+        Assert.Equal(0, Cap.CapPoliLineas.Count)
+        Assert.Same(Segunda, Cap.CapPoliLineas(0))
+        SAIGView.CentrarVentana(-5, -5, 40, 20)
+        SAIGView.Redibujar()
+        Assert.NotEqual(Color.Red.ToArgb, Pixel(5, 5).ToArgb)
+        Assert.Equal(Color.Red.ToArgb, Pixel(25, 5).ToArgb)
+    End Sub
+
+    ' A Surfer grid: its palette spreads the ranges linearly from the data minimum to the
+    ' maximum, and each cell is painted in the colour of its range.
+    <Fact>
+    Public Sub GrillaSurferConSuPaleta()
+        Dim Arch As String = IO.Path.Combine(Dir, "valores.grd")
+        Using w As New IO.BinaryWriter(IO.File.Create(Arch))
+            w.Write("DSBB".ToCharArray)
+            w.Write(CShort(3)) : w.Write(CShort(3))
+            For Each v As Double In {0, 40, 0, 20, 0, 8}
+                w.Write(v)
+            Next
+            For v As Single = 0 To 8
+                w.Write(v)
+            Next
+        End Using
+        Dim Gri As New SAIGView.Grilla(Arch)
+        SAIGView.Grillas.Add(Gri)
+        Gri.Visible = SAIGView.YesNo.Yes
+        Dim Ran() As Single = CType(Gri.Paleta.Rangos, Single())
+        Assert.Equal(10, Gri.Paleta.TotalRangos)
+        For i As Integer = 0 To 9
+            Assert.Equal(8 * i / 9, Ran(i), 4)
+        Next
+        SAIGView.CentrarVentana(-10, -10, 60, 40)
+        SAIGView.Redibujar()
+        ' The top right node holds 8, the top of range 8 (7.11..8)
+        Assert.Equal(Gri.Paleta.Brocha(8).Color.ToArgb, Pixel(39, 19).ToArgb)
+    End Sub
+
+End Class
