@@ -2361,7 +2361,7 @@ End Sub
 Private Sub Proyecto_Cerrado() Handles Proyecto.Cerrado
     Dim ArchTmp As String
     
-    FrmPrin.saigConPLANO.Borrar()
+    FrmPrin.saigConPLANO.Close()
     FrmPrin.tsbAMEAct.Tag = 0
     
     With FrmPrin

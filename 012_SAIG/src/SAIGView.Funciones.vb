@@ -54,6 +54,20 @@ Partial Public Class SAIGView
     End Sub
 
     ''' <summary>
+    ''' Vuelve a poner en el plano el cursor de la herramienta activa (el mismo que pone Herramienta),
+    ''' por ejemplo después de un cursor de espera.
+    ''' </summary>
+    Public Sub ActivarCursor()
+        Select Case ComAct
+            Case Comandos.ZoomDinamico : pbAreaGraf.Cursor = CurZoom
+            Case Comandos.MoverVenta : pbAreaGraf.Cursor = MovVen
+            Case Comandos.Seleccion : pbAreaGraf.Cursor = Cursors.Hand
+            Case Comandos.ZoomVentana, Comandos.MedirDistancia : pbAreaGraf.Cursor = Cursors.Cross
+            Case Else : pbAreaGraf.Cursor = CurVacio
+        End Select
+    End Sub
+
+    ''' <summary>
     ''' Dibuja el punto de cálculo (PCal; -1,-1 si no hay) como un punto rojo con borde blanco.
     ''' </summary>
     Protected Friend Shared Sub DibPunCal()
