@@ -427,7 +427,8 @@ Partial Public Class frmPrincipal
         End Try
     End Sub
 
-    Private Sub tsbAyuda_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAyuda.Click
+    Private Sub tsbAyuda_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAyuda.Click, mnuContAyuda.Click
+        Help.ShowHelp(Me, hpAyuda.HelpNamespace)
     End Sub
     Private Sub btUbiReg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btUbiReg.Click
         Dim NumTab As Integer
