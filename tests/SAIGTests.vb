@@ -153,4 +153,28 @@ Public Class SAIGTests
         Assert.Equal(Gri.Paleta.Brocha(8).Color.ToArgb, Pixel(39, 19).ToArgb)
     End Sub
 
+    ' The view saved to a project file and opened again: the shapefile layer comes back with its
+    ' name, fill and line colours, and its colour palette with its ranges and colours.
+    <Fact>
+    Public Sub ProyectoGuardadoYAbiertoConservaCapaYPaleta()
+        Dim Cap As New SAIGView.Capa(Zonas())
+        Cap.Relleno = Color.Red
+        Cap.Color = Color.FromArgb(10, 20, 30)
+        Cap.Nombre = "Zonas"
+        Cap.PalCOLOR.Rangos = New Single() {0, 1, 2, 3, 4, 5, 6, 7, 8, 9.5F}
+        Cap.PalCOLOR.Brocha(3).Color = Color.Blue
+        SAIGView.Capas.Add(Cap)
+        Dim Arch As String = IO.Path.Combine(Dir, "plano.saig")
+        Vista.Save(Arch, 1)
+        Vista.Close()
+        Assert.True(Vista.Open(Arch, 1, 2))
+        Dim Leida As SAIGView.Capa = SAIGView.Capas(0)
+        Assert.Equal("Zonas", Leida.Nombre)
+        Assert.Equal(1, Leida.CapPoliLineas.Count)
+        Assert.Equal(Color.Red.ToArgb, Leida.Relleno.ToArgb)
+        Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb, Leida.Color.ToArgb)
+        Assert.Equal(9.5F, CType(Leida.PalCOLOR.Rangos, Single())(9))
+        Assert.Equal(Color.Blue.ToArgb, Leida.PalCOLOR.Brocha(3).Color.ToArgb)
+    End Sub
+
 End Class
