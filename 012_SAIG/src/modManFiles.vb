@@ -104,7 +104,7 @@ Public Module modManFiles
             ' El archivo se ha actualizado o no existía
             If i > UBound(p, 2) Or Crear Then
                 ' El archivo se ha actualizado o es nuevo
-                DIRTMP = My.Computer.FileSystem.SpecialDirectories.Temp & "\CapraTmp" ' Path del Dir Temp
+                DIRTMP = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "CapraTmp") ' Path del Dir Temp
                 If Not My.Computer.FileSystem.DirectoryExists(DIRTMP) Then
                     '   El directorio temporal no existe. Se crea un nuevo directorio temporal
                     Try
@@ -115,7 +115,7 @@ Public Module modManFiles
                 End If
                 ' El directorio temporal existe o se ha creado uno nuevo
                 ArchTMP =
-                    DIRTMP & "\" & Format(Now, "HHmmssff") & ".dbf"    ' Path del archivo con el nombre temporal
+                    IO.Path.Combine(DIRTMP, Format(Now, "HHmmssff") & ".dbf")    ' Path del archivo con el nombre temporal
                 ' The temp name comes from the clock to hundredths of a second: 14:03:07.25 gives
                 ' "14030725.dbf".
                 My.Computer.FileSystem.CopyFile(Original, ArchTMP)           ' Se copia el archivo con el nuevo nombre
