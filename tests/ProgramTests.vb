@@ -1,0 +1,197 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports CAPRAGIS
+Imports Crisis.Geometry
+Imports SAIG
+Imports WELTEZO.Capra
+Imports WELTEZO.FileTypes
+Imports WELTEZO.HazardGrid
+Imports WELTEZO.LossFunctions
+Imports WELTEZO.MetadatosCAPRA
+Imports WELTEZO.RandomFunctions
+Imports Xunit
+
+' The program's own classes behind its licence check (which the tests never call), under Xvfb:
+' the project file (.cpv) with the map it holds, and the batch calculation with its results
+' window. The tests write their data: shapefiles, a Surfer grid, an AME, a library, a .cpr.
+Public Class ProgramTests
+    Implements IDisposable
+
+    Private ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "h10_" & Guid.NewGuid.ToString("N"))
+    Private ReadOnly Frm As New Form
+    Private ReadOnly Vista As New SAIGView
+
+    Public Sub New()
+        IO.Directory.CreateDirectory(Dir)
+        SAIGView.Capas.Clear()
+        SAIGView.Grillas.Clear()
+        Frm.ClientSize = New Size(320, 240)
+        Vista.Dock = DockStyle.Fill
+        Frm.Controls.Add(Vista)
+        Frm.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SAIGView.Capas.Clear()
+        SAIGView.Grillas.Clear()
+        Frm.Dispose()
+        Try
+            IO.Directory.Delete(Dir, True)
+        Catch
+        End Try
+    End Sub
+
+    Private Function Zonas() As String
+        Dim b As String = IO.Path.Combine(Dir, "zonas")
+        Dim s As New Shape
+        s.OpenCreate(b, ShapeRecord.ShapeTypes.Polygon, {Nothing, New DBFFieldDescriptor("VALOR", "N"c, 10, 2)})
+        For i As Integer = 0 To 1
+            Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Polygon)
+            Dim x As Double = 20 * i
+            For Each p As PointType In {New PointType(x, 0, 0), New PointType(x, 10, 0), New PointType(x + 10, 10, 0), New PointType(x + 10, 0, 0), New PointType(x, 0, 0)}
+                r.AddPoint(p, 0)
+            Next
+            Dim d As New DBFRecord(True, 1)
+            d.Valor(1) = i + 1
+            s.AddRecord(d, r)
+        Next
+        s.Close()
+        Return b & ".shp"
+    End Function
+
+    Private Function Malla() As String
+        Dim g As New ModGRN(Enumeraciones.TipoVariable.IntensidadesSismo, 3, 3, 0, 40, 0, 20, 0, 8)
+        For i As Integer = 1 To 3
+            For j As Integer = 1 To 3
+                g.SetZValue(i, j, 3 * (j - 1) + i - 1)
+            Next
+        Next
+        Dim a As String = IO.Path.Combine(Dir, "malla.grd")
+        g.WriteToFile(a, VersionesGRNSoportadas.v11)
+        Return a
+    End Function
+
+    ' A project with a layer and a grid is saved and opened back: the header alone (recent-projects
+    ' tree), then with its map; the result tables follow the calculation mode. A file that is not a
+    ' project is refused.
+    <Fact>
+    Public Sub ProyectoGuardadoYAbiertoConSuMapa()
+        Dim shp As String = Zonas(), grd As String = Malla()
+        SAIGView.Capas.Add(New SAIGView.Capa(shp))
+        SAIGView.Grillas.Add(New SAIGView.Grilla(grd))
+        Dim p As New ClsProyCAPRA(Vista)
+        Dim guardado As Integer = 0
+        AddHandler p.Guardado, Sub() guardado += 1
+        p.Usuar = "ana" : p.Pais = "Colombia" : p.Descrip = "Prueba"
+        p.MultiRiesgo = 0 : p.NumEven = 1 : p.EvenMulti(0, 1) = 1
+        p.EfecSitio = {grd} : p.MascaraCAL = shp : p.Totalcálculo = 12.5
+        Assert.True(p.Cambios)
+        Dim cpv As String = IO.Path.Combine(Dir, "proyecto.cpv")
+        Assert.True(p.Save(cpv))
+        Assert.Equal(1, guardado)
+        Assert.False(p.Cambios)
+        Assert.Equal(cpv, p.Archivo)
+
+        Vista.Close()
+        Dim cab As New ClsProyCAPRA(Vista)
+        Assert.True(cab.Open(cpv, False))
+        Assert.Equal(-1, SAIGView.Capas.Count)
+        Assert.Equal({"ana", "Colombia", "Prueba"}, {cab.Usuar, cab.Pais, cab.Descrip})
+        Assert.Equal(12.5F, cab.Totalcálculo)
+
+        Dim q As New ClsProyCAPRA(Vista)
+        Dim abierto As Integer = 0
+        AddHandler q.Abierto, Sub() abierto += 1
+        Assert.True(q.Open(cpv, True))
+        Assert.Equal(1, abierto)
+        Assert.Equal(0, q.MultiRiesgo)
+        Assert.Equal(1, q.NumEven)
+        Assert.Equal(1, q.EvenMulti(0, 1))
+        Assert.Equal({grd}, q.EfecSitio)
+        Assert.Equal(shp, q.MascaraCAL)
+        Assert.Equal(0, SAIGView.Capas.Count)
+        Assert.Equal(shp, SAIGView.Capas(0).ShapeAsoc.Archivo)
+        Assert.Equal(2, SAIGView.Capas(0).TablaObjetos.Rows.Count)
+        Assert.Equal(0, SAIGView.Grillas.Count)
+        Assert.Equal(grd, SAIGView.Grillas(0).Archivo)
+        Assert.Equal({IO.Path.Combine(Dir, "zonas_Escenario 1.dbf")}, q.ArchivoSalida(SAIGView.Capas(0)))
+        q.MultiRiesgo = ClsProyCAPRA.TipoRiesgo.Multiriesgo
+        Assert.Equal({IO.Path.Combine(Dir, "zonas_Riesgo.dbf")}, q.ArchivoSalida(SAIGView.Capas(0)))
+
+        Assert.False(New ClsProyCAPRA(Nothing).Open(shp, False))
+    End Sub
+
+    ' A .cpr of one hazard (one scenario, frequency 0.01, intensity 0.5 everywhere), a library whose
+    ' class A loses I (human I/2) and one element of value 1000 with 10 occupants: expected loss 500
+    ' at rate 0.01.
+    Private Function Calculo() As String
+        Dim ame As String = IO.Path.Combine(Dir, "sismo.ame")
+        Dim a As New AMENormal(TipoAmenaza.Sismo, 1, 1, TipoDistribucion.LogNormal, Enumeraciones.TipoVariable.IntensidadesSismo, New MetaDatosCAPRA)
+        a.OpenWrite(ame)
+        Dim g As New ModGRN(Enumeraciones.TipoVariable.IntensidadesSismo, 2, 2, 0, 2, 0, 2, 1.0E+20, -1.0E+20)
+        For c As Integer = 0 To 3
+            g.SetZValue(c Mod 2 + 1, c \ 2 + 1, 0.5)
+        Next
+        Dim esc As New EscenarioNormal With {.Nombre = "E1", .Frecuencia = 0.01}
+        ReDim esc.mvarGrids(1, 1)
+        esc.mvarGrids(1, 1) = g
+        a.AddScenario(esc)
+        a.Close()
+        Dim fvu As String = IO.Path.Combine(Dir, "a.fvu"), dat As String = IO.Path.Combine(Dir, "vul.dat")
+        IO.File.WriteAllLines(fvu, {"A", "Fisica", "2", "0 0 0", "1 1 0", "Humana", "2", "0 0 0", "1 0.5 0"})
+        IO.File.WriteAllLines(dat, {"Biblioteca", "1", "A, 1, " & fvu})
+        Dim expo As String = IO.Path.Combine(Dir, "edificios")
+        Dim sh As New Shape
+        sh.OpenCreate(expo, 1, {New DBFFieldDescriptor("VALFIS", "N"c, 12, 2), New DBFFieldDescriptor("VALHUM", "N"c, 8, 0), New DBFFieldDescriptor("SISTEMA", "C"c, 10, 0)})
+        Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Point)
+        r.AddPoint(New PointType(1, 1, 0), 0)
+        Dim d As New DBFRecord(True, 3)
+        d.Valor(1) = 1000.0 : d.Valor(2) = 10.0 : d.Valor(3) = "A"
+        sh.AddRecord(d, r)
+        sh.Close()
+        Dim cpr As String = IO.Path.Combine(Dir, "lote.cpr")
+        IO.File.WriteAllLines(cpr, {Mid("AMENAZAS" & Space(24), 1, 24) & "1", ame, dat, "1",
+                                    Mid("EXPOSICIÓN" & Space(24), 1, 24) & "1", expo & ".dbf",
+                                    Mid("MAPAS_VECTORIALES" & Space(24), 1, 24) & "0",
+                                    Mid("MAPAS_RASTER" & Space(24), 1, 24) & "0"}, System.Text.Encoding.Default)
+        Return cpr
+    End Function
+
+    ' The batch run (/R) after its licence check, as frmRunCAPRA.IniCAL_Tick does it: Lee,
+    ' ComputeRisk, both result files; then the results window reads them and draws the total
+    ' loss curve (red) with the premium of the physical losses.
+    <Fact>
+    Public Sub CalculoPorLotesYCurvaDeResultados()
+        Dim cpr As String = Calculo()
+        ' The results files show the premiums in the culture's currency; the window reads them after "$".
+        Dim Cultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Dim Calc As New ClaseProyectoCapra
+            Assert.Single(Calc.Lee(cpr))
+            Assert.Single(Calc.ComputeRisk(frmRunCAPRA.ParBus, 0, ""))
+            Dim raiz As String = NombreRAIZ(cpr)
+            Calc.ResultadosRiesgo.EscribeResultados(raiz, ClaseDePerdida.Total, True)
+            Calc.ResultadosRiesgo.EscribeResultados(raiz, ClaseDePerdida.Humana, True)
+            Calc.Close()
+
+            Using f As New frmResultados
+                f.Show()
+                Assert.True(f.Inicia(raiz))
+                Dim bm As Bitmap = CType(CType(f.Controls.Find("picRes", True)(0), PictureBox).Image, Bitmap)
+                Dim rojos As Integer = 0
+                For x As Integer = 0 To bm.Width - 1
+                    For y As Integer = 0 To bm.Height - 1
+                        If bm.GetPixel(x, y).ToArgb = Color.Red.ToArgb Then rojos += 1
+                    Next
+                Next
+                Assert.True(rojos > bm.Width \ 4)
+                Assert.Equal("$5.00", f.Controls.Find("txtPrima", True)(0).Text)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Cultura
+        End Try
+    End Sub
+
+End Class
