@@ -134,10 +134,10 @@ Public Class MainWindowTests
     End Function
 
     ' Files added to a new project appear in the layer tree; a selected layer goes to the property
-    ' grid and its zoom button frames it. The project saved (as Save As does), closed and opened
-    ' again through the automation class has its layers; saved under another name it opens from
-    ' that file. The export holds every file of the project and nothing else; the saved view shows
-    ' the layer's fill.
+    ' grid and its zoom button frames it; the saved view shows the layer's fill. The project saved
+    ' (as Save As does), closed and opened again through the automation class has its layers. The
+    ' export (zip or folder) holds every file of the project and nothing else. Saved under another
+    ' name, the project opens from that file.
     <Fact>
     Public Sub ProyectoConCapasGuardadoAbiertoYExportado()
         Dim Shp As String = Zonas(), Grd As String = Malla()
@@ -178,12 +178,16 @@ Public Class MainWindowTests
 
         Dim Zip As String = IO.Path.Combine(Dir, "exportado.zip")
         Assert.True(F.ExportarProyecto(Zip, True))
+        Dim Carpeta As String = IO.Path.Combine(Dir, "carpeta")
+        Assert.True(F.ExportarProyecto(Carpeta, False))
         Dim Salida As String = IO.Path.Combine(Dir, "salida")
         Modulo.Assembly.GetType("CAPRAGIS.modZIPs").GetMethod("UnZip").Invoke(Nothing, {Zip, Salida})
         Dim Esperados = {"proyecto.cpv", "zonas.shp", "zonas.shx", "zonas.dbf", "zonas.xml", "amenazas/malla.grd"}
-        Assert.Equal(Esperados.OrderBy(Function(X) X), IO.Directory.GetFiles(Salida, "*", IO.SearchOption.AllDirectories).Select(Function(X) X.Substring(Salida.Length + 1).Replace("\", "/")).OrderBy(Function(X) X))
-        For Each A As String In Esperados
-            Assert.Equal(IO.File.ReadAllBytes(IO.Path.Combine(Dir, A)), IO.File.ReadAllBytes(IO.Path.Combine(Salida, A)))
+        For Each Destino As String In {Salida, Carpeta}
+            Assert.Equal(Esperados.OrderBy(Function(X) X), IO.Directory.GetFiles(Destino, "*", IO.SearchOption.AllDirectories).Select(Function(X) X.Substring(Destino.Length + 1).Replace("\", "/")).OrderBy(Function(X) X))
+            For Each A As String In Esperados
+                Assert.Equal(IO.File.ReadAllBytes(IO.Path.Combine(Dir, A)), IO.File.ReadAllBytes(IO.Path.Combine(Destino, A)))
+            Next
         Next
 
         Dim Cpv2 As String = IO.Path.Combine(Dir, "copia.cpv")
