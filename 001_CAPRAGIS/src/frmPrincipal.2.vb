@@ -111,12 +111,16 @@ Partial Public Class frmPrincipal
         Me.mnuTutor.Tag = DIR_APP & "\" & Me.mnuTutor.Tag
 
         ' PageSettings margins are in hundredths of an inch, so 40 gives 0.4 inch on every side.
-        Dim configuracion As Drawing.Printing.PageSettings = pdoc.DefaultPageSettings
-        configuracion.Landscape = False
-        configuracion.Margins.Left = 40
-        configuracion.Margins.Top = 40
-        configuracion.Margins.Bottom = 40
-        configuracion.Margins.Right = 40
+        ' Mono refuses page settings when the machine has no printer; the defaults then stay.
+        Try
+            Dim configuracion As Drawing.Printing.PageSettings = pdoc.DefaultPageSettings
+            configuracion.Landscape = False
+            configuracion.Margins.Left = 40
+            configuracion.Margins.Top = 40
+            configuracion.Margins.Bottom = 40
+            configuracion.Margins.Right = 40
+        Catch ex As Drawing.Printing.InvalidPrinterException
+        End Try
 
         CrearListaEjemplos()
 

@@ -22,8 +22,8 @@ Partial Public Class frmPrincipal
     ''' follows whatever instance the field holds: assigning a new object moves the handlers to it,
     ''' and setting the field to Nothing detaches them.
     ''' </summary>
-    Private WithEvents ppd As System.Windows.Forms.PrintPreviewDialog
-    Private WithEvents pdoc As System.Drawing.Printing.PrintDocument
+    Private WithEvents ppd As New System.Windows.Forms.PrintPreviewDialog
+    Private WithEvents pdoc As New System.Drawing.Printing.PrintDocument
 
     ''' <summary>
     ''' Typed as Object, so every member access on ObjEdit is late-bound: a wrong member name or an

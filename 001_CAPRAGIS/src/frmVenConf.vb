@@ -57,7 +57,7 @@ Partial Public Class frmVenConf
     ''' Declared without bounds, the array is Nothing until a ReDim or an assignment gives it
     ''' elements, so indexing it earlier throws.
     ''' </summary>
-    Private CombDatos() As ComboBox
+    Private CombDatos(5) As ComboBox
 
     ''' <summary>
     ''' Both flags are Boolean and start as False.
