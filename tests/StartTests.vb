@@ -27,6 +27,8 @@ Public Class StartTests
 
     ' Main's steps after the licence check, up to its window loop, which shows the window.
     Private Shared Function Principal() As frmPrincipal
+        SAIGView.Capas.Clear()
+        SAIGView.Grillas.Clear()
         Fija("DIR_APP", IO.Path.GetDirectoryName(GetType(frmPrincipal).Assembly.Location))
         Dim Ini As New frmInicio
         Dim F As New frmPrincipal
@@ -129,7 +131,14 @@ Public Class StartTests
         Finally
             C(F, "saigConPLANO").Cambios = False
             F.Dispose()
+            ' The map control's events are Shared: the window lets go of them.
+            GetType(frmPrincipal).GetProperty("saigConPLANO").SetValue(F, Nothing)
+            Fija("Proyecto", Nothing)
             Fija("FrmPrin", Nothing)
+            Fija("PansCons", Nothing)
+            SAIGView.VistaAerea = Nothing
+            SAIGView.Capas.Clear()
+            SAIGView.Grillas.Clear()
         End Try
     End Sub
 
