@@ -67,8 +67,12 @@ Public Class MainWindowTests
     Public Sub Dispose() Implements IDisposable.Dispose
         F.Dispose()
         RemoveHandler Application.ThreadException, Anota
+        ' The map control's events are Shared: the window lets go of them.
+        GetType(frmPrincipal).GetProperty("saigConPLANO").SetValue(F, Nothing)
+        Fija("Proyecto", Nothing)
         Fija("FrmPrin", Nothing)
         Fija("PansCons", Nothing)
+        SAIGView.VistaAerea = Nothing
         SAIGView.Capas.Clear()
         SAIGView.Grillas.Clear()
         Try
