@@ -82,22 +82,24 @@ Public Class FormatDBFTests
     Public Sub Table2MDB_ExcludesAndShortensColumns_MDB2DBF_WritesThem()
         Dim Tabla As New DataTable("DATOS")
         Tabla.Columns.Add("PERD ANUAL(TOT)", GetType(Double))
+        Tabla.Columns.Add("PERD ANUAL(TOT)2", GetType(Double))
         Tabla.Columns.Add("VISHA314A", GetType(Integer))
         Tabla.Columns.Add("ZONA", GetType(String))
         Tabla.Columns.Add("AREA", GetType(Single))
         Tabla.Columns.Add("COSTO", GetType(Decimal))
-        Tabla.Rows.Add(1.25, 7, "Norte", 2.5F, 3.75D)
-        Tabla.Rows.Add(DBNull.Value, 8, "Sur", 4.0F, 1D)
+        Tabla.Rows.Add(1.25, 6.5, 7, "Norte", 2.5F, 3.75D)
+        Tabla.Rows.Add(DBNull.Value, 0.5, 8, "Sur", 4.0F, 1D)
         Dim Proc As New clProcesar, Mdb As String = Path.Combine(Carpeta, "datos.mdb"), Dbf As String = Path.Combine(Carpeta, "datos.dbf")
 
         Assert.True(Proc.Table2MDB(Tabla, "DATOS", Mdb, {"VISHA314*"}, "Microsoft.Jet.OLEDB.4.0", True, 10))
         Assert.True(Proc.MDB2DBF(Mdb, "DATOS", Dbf, "Microsoft.Jet.OLEDB.4.0"))
 
-        ' The excluded column gets no field and the values stay with their own columns.
+        ' The excluded column gets no field, a name that shortens to the one just before it ends in
+        ' "0" instead, and the values stay with their own columns.
         Dim Filas = LeeDBF(Dbf)
-        Assert.Equal({"PERDANUALT:N", "ZONA:C", "AREA:N", "COSTO:N"}, Filas(0).Keys.ToArray())
-        Assert.Equal({"1.25", "Norte", "2.5", "3.75"}, Filas(0).Values.Select(Function(V) If(V.Contains("."), V.TrimEnd("0"c), V)).ToArray())
-        Assert.Equal({"", "Sur", "4.", "1."}, Filas(1).Values.Select(Function(V) If(V.Contains("."), V.TrimEnd("0"c), V)).ToArray())
+        Assert.Equal({"PERDANUALT:N", "PERDANUAL0:N", "ZONA:C", "AREA:N", "COSTO:N"}, Filas(0).Keys.ToArray())
+        Assert.Equal({"1.25", "6.5", "Norte", "2.5", "3.75"}, Filas(0).Values.Select(Function(V) If(V.Contains("."), V.TrimEnd("0"c), V)).ToArray())
+        Assert.Equal({"", "0.5", "Sur", "4.", "1."}, Filas(1).Values.Select(Function(V) If(V.Contains("."), V.TrimEnd("0"c), V)).ToArray())
         ' Without the Access file there is nothing to export.
         Assert.False(Proc.MDB2DBF(Path.Combine(Carpeta, "falta.mdb"), "DATOS", Dbf, "Microsoft.Jet.OLEDB.4.0"))
     End Sub

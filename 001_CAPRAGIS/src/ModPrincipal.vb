@@ -1338,7 +1338,7 @@ Public Function Table2MDB(ByRef Tabla As DataTable, ByVal NomTabla As String, By
             End If
                         
             
-            For SGA = 0 To NomCols.Length - 2
+            For SGA = 0 To NomCols.Length - 1
                 NumC = 0
                 Do While UCase(Campo) = UCase(NomCols(SGA)) And CStr(CARADIVAL(NumC)) <> ""
                     Campo = Mid(Campo, 1, AnchoCOL - 1) & CARADIVAL(NumC)

@@ -209,7 +209,7 @@ Public Class clProcesar
                 If Len(Archiv) > AnchoCOL Then Archiv = Mid(Archiv, 1, AnchoCOL)
                 ' A clash with an earlier kept name is resolved by replacing the last character
                 ' with successive CARADIVAL values ("0", "1", ... "A", ...).
-                For h = 0 To NombCampos.Length - 2
+                For h = 0 To NombCampos.Length - 1
                     v = 0
                     While UCase(Archiv) = UCase(NombCampos(h)) And CARADIVAL(v) <> ""
                         Archiv = Mid(Archiv, 1, AnchoCOL - 1) & CARADIVAL(v)
