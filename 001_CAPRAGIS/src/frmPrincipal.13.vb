@@ -18,6 +18,7 @@ Partial Public Class frmPrincipal
             MsgBox(FormatStr(My.Resources.ModPrin.PrinAdiFilErr1 & Archivo & My.Resources.ModPrin.PrinAdiFilErr2, 50), MsgBoxStyle.Critical)
             Proyecto.Cerrar()
             ActualizarProyecto()
+            PROY_ACT = -1
             Exit Sub
         End If
         ActualizarProyecto()

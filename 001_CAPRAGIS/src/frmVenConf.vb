@@ -54,8 +54,7 @@ Partial Public Class frmVenConf
     ''' </summary>
     Private ConVisGri As Integer
     ''' <summary>
-    ''' Declared without bounds, the array is Nothing until a ReDim or an assignment gives it
-    ''' elements, so indexing it earlier throws.
+    ''' The six data combos (border, fill, X, Y, scale, text), set in the Load handler.
     ''' </summary>
     Private CombDatos(5) As ComboBox
 
