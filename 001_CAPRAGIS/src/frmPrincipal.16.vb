@@ -259,6 +259,7 @@ Partial Public Class frmPrincipal
             If Not Validate_url(Ruta) Then Exit Sub
         Else
             ofdOpenFile.Multiselect = False
+            ofdOpenFile.Title = ""
             ofdOpenFile.FileName = ""
             ofdOpenFile.Filter = "Programas (*.exe)|*.exe"
             If ofdOpenFile.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
