@@ -46,6 +46,15 @@ Public Class MapHazardTests
         Return {SAIGView.Dib2GeoX(0, Pb.Height), SAIGView.Dib2GeoY(Pb.Height, 0), SAIGView.Dib2GeoX(Pb.Width, 0), SAIGView.Dib2GeoY(0, Pb.Width)}
     End Function
 
+    ' The map redraws a changed view on its timer.
+    Private Shared Sub Esperar()
+        Dim Fin As Date = Now.AddMilliseconds(400)
+        While Now < Fin
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
     Private Sub Raton(ByVal Metodo As String, ByVal X As Integer, ByVal Y As Integer)
         Dim Pb As PictureBox = Plano.Controls.OfType(Of PictureBox)().First(Function(P) P.Name = "pbAreaGraf")
         GetType(Control).GetMethod(Metodo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Pb, {New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)})
@@ -86,6 +95,70 @@ Public Class MapHazardTests
         Assert.Equal(Color.Red.ToArgb, SAIGView.Capas(0).Relleno.ToArgb)
         C("tbsRehacer").PerformClick()
         Assert.Equal(V2, Vista())
+    End Sub
+
+    ' Colour drawn on the map at a point of the view.
+    Private Function ColorEn(ByVal X As Double, ByVal Y As Double) As Integer
+        Dim Png As String = IO.Path.Combine(Dir, "vista.png")
+        F.ExportarVista(Png)
+        Dim Pb As PictureBox = Plano.Controls.OfType(Of PictureBox)().First(Function(P) P.Name = "pbAreaGraf")
+        Using B As New Bitmap(Png)
+            Return B.GetPixel(Pb.Left + CInt(SAIGView.Geo2DibX(X, Y)), Pb.Top + CInt(SAIGView.Geo2DibY(Y, X))).ToArgb
+        End Using
+    End Function
+
+    ' The file chosen lists its scenarios, intensities and moments; applying a scenario shows its
+    ' values (palette 11..34 in nine bands: 21 and 24 fall in bands 3 and 5) and the next one
+    ' moves on (31 and 34: bands 7 and 8). A step typed with Enter draws isolines and the button
+    ' off clears them. The scenario exported is a Surfer grid of its values.
+    <Fact>
+    Public Sub BarraDeAmenazas()
+        F.LoadFiles({Amenaza()})
+        C("tsbZoomEXT").PerformClick()
+        Esperar()
+        Dim G As SAIGView.Grilla = SAIGView.Grillas(0)
+        Dim Esc As ToolStripComboBox = C("tscAMEEsc")
+        C("tscAMEFile").SelectedIndex = -1
+        C("tscAMEFile").SelectedIndex = 0
+        Assert.Equal({"1 | E1", "2 | E2", "3 | E3"}, Esc.Items.Cast(Of String))
+        Assert.Equal({"1"}, CType(C("tscAMEInt"), ToolStripComboBox).Items.Cast(Of String))
+        Assert.Equal(0, Esc.SelectedIndex)
+        Assert.True(C("tsbAMEAct").Enabled, "act")
+        Dim Bandas = Function(I As Integer) G.Paleta.Brocha(I).Color.ToArgb
+        Assert.Equal(Bandas(0), ColorEn(1, 5))
+
+        Esc.SelectedIndex = 1
+        C("tsbAMEAct").PerformClick()
+        Assert.Equal({1, 0, 0}, {G.Escenario, G.Intensidad, G.Momento})
+        Assert.Equal(23.0, G.Valor(20, 5))
+        Assert.Equal(Bandas(3), ColorEn(1, 5))
+        Assert.Equal(Bandas(5), ColorEn(29, 5))
+        C("tsbAMESig").PerformClick()
+        Assert.Equal(2, G.Escenario)
+        Assert.Equal(2, Esc.SelectedIndex)
+        Assert.Equal(Bandas(7), ColorEn(1, 5))
+        Assert.Equal(Bandas(8), ColorEn(29, 5))
+
+        Dim Paso As ToolStripTextBox = C("tstAMEPaso")
+        Dim Isolineas = Function() CType(GetType(SAIGView.Grilla).GetField("CapIso", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(G), SAIGView.Capa).CapPoliLineas.Count
+        Paso.Text = "0.5"
+        GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Paso.TextBox, {New KeyEventArgs(Keys.Enter)})
+        Assert.True(C("tsbAMElin").Checked, "lin")
+        Assert.Equal(0.5F, G.Paso)
+        Assert.True(Isolineas() >= 0, "iso")
+        C("tsbAMElin").PerformClick()
+        Assert.Equal(0.0F, G.Paso)
+        Assert.Equal(-1, Isolineas())
+
+        Dim Grd As String = IO.Path.Combine(Dir, "escenario.grd")
+        Assert.True(F.ExportarEscenario(Grd))
+        Using L As New IO.BinaryReader(IO.File.OpenRead(Grd))
+            Assert.Equal("DSBB", New String(L.ReadChars(4)))
+            Assert.Equal({4S, 2S}, {L.ReadInt16, L.ReadInt16})
+            L.ReadBytes(48)
+            Assert.Equal({31.0F, 32.0F, 33.0F, 34.0F, 31.0F, 32.0F, 33.0F, 34.0F}, Enumerable.Range(0, 8).Select(Function(K) L.ReadSingle))
+        End Using
+        Assert.Empty(Errores)
     End Sub
 
 End Class

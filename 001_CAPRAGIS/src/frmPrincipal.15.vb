@@ -127,7 +127,7 @@ Partial Public Class frmPrincipal
     ''' </summary>
     Public Function ExportarEscenario(ByVal Archivo As String) As Boolean
         Dim G As SAIGView.Grilla = SAIGView.Grillas(tscAMEFile.SelectedIndex)
-        Return G.ExportGRD(Archivo, tscAMEEsc.SelectedIndex, tscAMEInt.SelectedIndex, tscAMEMom.SelectedIndex, (G.LMaxX - G.LMinX) / (G.NumDATX - 1), (G.LMaxY - G.LMinY) / (G.NumDATY - 1))
+        Return G.ExportGRD(Archivo, tscAMEEsc.SelectedIndex, tscAMEInt.SelectedIndex, tscAMEMom.SelectedIndex, (G.LMaxX - G.LMinX) / G.NumDATX, (G.LMaxY - G.LMinY) / G.NumDATY)
     End Function
 
     ' The animation of the combinations chosen in the hazard panel, read as the point curve
