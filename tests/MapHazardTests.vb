@@ -1,6 +1,7 @@
 Imports System.Drawing
 Imports System.Windows.Forms
 Imports CAPRAGIS
+Imports Crisis.Geometry
 Imports SAIG
 Imports WELTEZO.FileTypes
 Imports WELTEZO.HazardGrid
@@ -55,9 +56,13 @@ Public Class MapHazardTests
         End While
     End Sub
 
+    ' Raises a control's event as Windows does (the control may sit on a hidden panel).
+    Private Shared Sub Invocar(ByVal Control As Control, ByVal Metodo As String, ByVal e As EventArgs)
+        Control.GetType().GetMethod(Metodo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(Control, {e})
+    End Sub
+
     Private Sub Raton(ByVal Metodo As String, ByVal X As Integer, ByVal Y As Integer)
-        Dim Pb As PictureBox = Plano.Controls.OfType(Of PictureBox)().First(Function(P) P.Name = "pbAreaGraf")
-        GetType(Control).GetMethod(Metodo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Pb, {New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0)})
+        Invocar(Plano.Controls.OfType(Of PictureBox)().First(Function(P) P.Name = "pbAreaGraf"), Metodo, New MouseEventArgs(MouseButtons.Left, 1, X, Y, 0))
     End Sub
 
     ' Zoom in shrinks the view about its centre and zoom out grows it; extents frame the layer and
@@ -142,7 +147,7 @@ Public Class MapHazardTests
         Dim Paso As ToolStripTextBox = C("tstAMEPaso")
         Dim Isolineas = Function() CType(GetType(SAIGView.Grilla).GetField("CapIso", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(G), SAIGView.Capa).CapPoliLineas.Count
         Paso.Text = "0.5"
-        GetType(Control).GetMethod("OnKeyUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Paso.TextBox, {New KeyEventArgs(Keys.Enter)})
+        Invocar(Paso.TextBox, "OnKeyUp", New KeyEventArgs(Keys.Enter))
         Assert.True(C("tsbAMElin").Checked, "lin")
         Assert.Equal(0.5F, G.Paso)
         Assert.True(Isolineas() >= 0, "iso")
@@ -158,6 +163,59 @@ Public Class MapHazardTests
             L.ReadBytes(48)
             Assert.Equal({31.0F, 32.0F, 33.0F, 34.0F, 31.0F, 32.0F, 33.0F, 34.0F}, Enumerable.Range(0, 8).Select(Function(K) L.ReadSingle))
         End Using
+        Assert.Empty(Errores)
+    End Sub
+
+    ' Scenarios "0;2" of the hazard panel's file, the first intensity and every moment give the
+    ' animation two frames, rendered at once. Double-clicking a result field of the calculation
+    ' tree colours its layer by that field (the result table joined to the layer), and a hazard
+    ' node takes it out of the calculation.
+    <Fact>
+    Public Sub AnimacionYArbolDelCalculo()
+        Dim Shp As String = Zonas()
+        F.LoadFiles({Shp, Amenaza()})
+        CType(C("cbArcAME"), ComboBox).SelectedIndex = 0
+        C("cbEscAME").Text = "0;2"
+        C("cbIntAME").Text = "PRIMERA"
+        C("cbMomAME").Text = ""
+        Dim DirApp As String = M("DIR_APP")
+        For I As Integer = 0 To 2
+            IO.File.Delete(DirApp & "\SalGraf" & I & ".tmp")
+        Next
+        Invocar(C("btAniAme"), "OnClick", EventArgs.Empty)
+        Dim Ani As frmAniAME = F.OwnedForms.OfType(Of frmAniAME).Single
+        Invocar(Ani, "OnActivated", EventArgs.Empty)
+        Assert.Equal(New Integer(,) {{0, 2}, {0, 0}, {0, 0}}, Ani.CombGraf)
+        Assert.True(IO.File.Exists(DirApp & "\SalGraf1.tmp") And Not IO.File.Exists(DirApp & "\SalGraf2.tmp"))
+        Ani.Close()
+
+        Dim Sh As New Shape
+        Sh.OpenCreate(IO.Path.Combine(Dir, "zonas_Riesgo"), ShapeRecord.ShapeTypes.Polygon, {Nothing, New DBFFieldDescriptor("ID", "N"c, 5, 0), New DBFFieldDescriptor("PERDIDA", "N"c, 10, 2)})
+        For I As Integer = 0 To 1
+            Dim D As New DBFRecord(True, 2)
+            D.Valor(1) = I
+            D.Valor(2) = 100 * I
+            Sh.AddRecord(D, New ShapeRecord(ShapeRecord.ShapeTypes.Polygon))
+        Next
+        Sh.Close()
+        SAIGView.Capas(0).Infraestructura = True
+        SAIGView.Capas(0).SelRiesgo = True
+        SAIGView.Grillas(0).Visible = SAIGView.YesNo.No
+        M("Proyecto").MultiRiesgo = ClsProyCAPRA.TipoRiesgo.Multiriesgo
+        M("Proyecto").Totalcálculo = 1
+        F.VINCULAR_RESULTADOS()
+        F.CrearArbolProyACT()
+        Dim Arbol As TreeView = C("tvExpCal")
+        Dim Nodo As TreeNode = Arbol.Nodes.Find("RESULTADOS_CAP_0_COLDAT_PERDIDA(TOT)", True).Single
+        Invocar(Arbol, "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(Nodo, MouseButtons.Left, 2, 0, 0))
+        Assert.Equal("PERDIDA(TOT)", SAIGView.Capas(0).FondoAsoc)
+        C("tsbZoomEXT").PerformClick()
+        Esperar()
+        Assert.NotEqual(ColorEn(5, 5), ColorEn(25, 5))
+        Nodo = Arbol.Nodes.Find("AMENAZA_1", True).Single
+        Invocar(Arbol, "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(Nodo, MouseButtons.Left, 2, 0, 0))
+        Assert.Equal(SAIGView.YesNo.No, SAIGView.Grillas(0).SelRiesgo)
+        Assert.Equal(48, Nodo.ImageIndex)
         Assert.Empty(Errores)
     End Sub
 

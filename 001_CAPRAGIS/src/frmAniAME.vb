@@ -89,7 +89,7 @@ Public Class frmAniAME
                 FrmPrin.EstimarEscala()
                 If Not CualGrilla.Visible Then CualGrilla.Visible = True
                 Redibujar(True, False, False, True, True)
-                FrmPrin.saigConPLANO.Picture(True).Save(DIR_APP & "\SalGraf" & i & ".tmp")
+                FrmPrin.saigConPLANO.Picture(True).Save(IO.Path.Combine(DIR_APP, "SalGraf" & i & ".tmp"))
                 ' Shows the share finished before this step. For example, step 2 of 4 gives 1 / 4
                 ' = "25.00 %".
                 lbMensaje.Text = My.Resources.ModVentanas.AniTxt1 & " " & CStr(i + 1) & " (" & Format((i / (UBound(CombGraf, 2) + 1)), "0.00 % )")
@@ -131,7 +131,7 @@ Public Class frmAniAME
         End If
         ' A frame that was never rendered leaves the map as it is.
         If My.Computer.FileSystem.FileExists(DIR_APP & "\SalGraf" & ConAct & ".tmp") Then
-            FrmPrin.saigConPLANO.Picture(False) = Image.FromFile(DIR_APP & "\SalGraf" & ConAct & ".tmp")
+            FrmPrin.saigConPLANO.Picture(False) = Image.FromFile(IO.Path.Combine(DIR_APP, "SalGraf" & ConAct & ".tmp"))
             FrmPrin.saigConPLANO.Refresh()
         End If
         ' Shown 1-based, while CombGraf holds 0-based values.
