@@ -168,8 +168,8 @@ Public Class MapHazardTests
 
     ' Scenarios "0;2" of the hazard panel's file, the first intensity and every moment give the
     ' animation two frames, rendered at once. Double-clicking a result field of the calculation
-    ' tree colours its layer by that field (the result table joined to the layer), and a hazard
-    ' node takes it out of the calculation.
+    ' tree colours its layer by that field (the result table joined to the layer), a hazard node puts
+    ' it into the calculation and the scenarios node sets that kind of analysis.
     <Fact>
     Public Sub AnimacionYArbolDelCalculo()
         Dim Shp As String = Zonas()
@@ -212,10 +212,12 @@ Public Class MapHazardTests
         C("tsbZoomEXT").PerformClick()
         Esperar()
         Assert.NotEqual(ColorEn(5, 5), ColorEn(25, 5))
-        Nodo = Arbol.Nodes.Find("AMENAZA_1", True).Single
+        Nodo = Arbol.Nodes.Find("AMENAZA_0", True).Single
         Invocar(Arbol, "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(Nodo, MouseButtons.Left, 2, 0, 0))
-        Assert.Equal(SAIGView.YesNo.No, SAIGView.Grillas(0).SelRiesgo)
-        Assert.Equal(48, Nodo.ImageIndex)
+        Assert.Equal(SAIGView.YesNo.Yes, SAIGView.Grillas(0).SelRiesgo)
+        Nodo = Arbol.Nodes.Find("MULTI-RIESGO_1", True).Single
+        Invocar(Arbol, "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(Nodo, MouseButtons.Left, 2, 0, 0))
+        Assert.Equal(ClsProyCAPRA.TipoRiesgo.SinEscenario, M("Proyecto").MultiRiesgo)
         Assert.Empty(Errores)
     End Sub
 

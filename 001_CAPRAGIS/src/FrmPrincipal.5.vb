@@ -280,9 +280,9 @@ Partial Public Class frmPrincipal
         If Proyecto.Totalcálculo <> 0 Then
             For i = 0 To NINF 'capas de infraestructura
                 ' Recorro todas las capas para revisar calculos
-                If IsNothing(Capas(VecI(0, i)).ShapeAsoc) = False Then
+                If IsNothing(Capas(CInt(VecI(0, i))).ShapeAsoc) = False Then
                     ' Revizo que capa tiene tableros de riesgos
-                    FqV = Proyecto.ArchivoSalida(Capas(VecI(0, i)))
+                    FqV = Proyecto.ArchivoSalida(Capas(CInt(VecI(0, i))))
                     For NumC = 0 To FqV.Length - 1
                         Capa = NombreFILE(FqV(NumC))
                         sTrozos = NomCamposDBF(FqV(NumC), True)
