@@ -128,7 +128,7 @@ Public Class MapHazardTests
         Assert.Equal({"1 | E1", "2 | E2", "3 | E3"}, Esc.Items.Cast(Of String))
         Assert.Equal({"1"}, CType(C("tscAMEInt"), ToolStripComboBox).Items.Cast(Of String))
         Assert.Equal(0, Esc.SelectedIndex)
-        Assert.True(C("tsbAMEAct").Enabled, "act")
+        Assert.True(C("tsbAMEAct").Enabled)
         Dim Bandas = Function(I As Integer) G.Paleta.Brocha(I).Color.ToArgb
         Assert.Equal(Bandas(0), ColorEn(1, 5))
 
@@ -148,9 +148,9 @@ Public Class MapHazardTests
         Dim Isolineas = Function() CType(GetType(SAIGView.Grilla).GetField("CapIso", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(G), SAIGView.Capa).CapPoliLineas.Count
         Paso.Text = "0.5"
         Invocar(Paso.TextBox, "OnKeyUp", New KeyEventArgs(Keys.Enter))
-        Assert.True(C("tsbAMElin").Checked, "lin")
+        Assert.True(C("tsbAMElin").Checked)
         Assert.Equal(0.5F, G.Paso)
-        Assert.True(Isolineas() >= 0, "iso")
+        Assert.True(Isolineas() >= 0)
         C("tsbAMElin").PerformClick()
         Assert.Equal(0.0F, G.Paso)
         Assert.Equal(-1, Isolineas())
@@ -172,8 +172,7 @@ Public Class MapHazardTests
     ' it into the calculation and the scenarios node sets that kind of analysis.
     <Fact>
     Public Sub AnimacionYArbolDelCalculo()
-        Dim Shp As String = Zonas()
-        F.LoadFiles({Shp, Amenaza()})
+        F.LoadFiles({Zonas(), Amenaza()})
         CType(C("cbArcAME"), ComboBox).SelectedIndex = 0
         C("cbEscAME").Text = "0;2"
         C("cbIntAME").Text = "PRIMERA"
