@@ -14,9 +14,9 @@ Imports Xunit
 ' Scenario 1: losses 125, 250, 1500 (1875), human 0.625; scenario 2: 250, 500, 3000 (3750), 1.25.
 Public Class RiskEngineTests
 
-    Private ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "h9_" & Guid.NewGuid().ToString("N"))
+    Friend ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "h9_" & Guid.NewGuid().ToString("N"))
 
-    Private Function Proyecto(Optional ByVal ConClase As Boolean = True) As String
+    Friend Function Proyecto(Optional ByVal ConClase As Boolean = True) As String
         IO.Directory.CreateDirectory(Dir)
         Dim ame As String = IO.Path.Combine(Dir, "sismo.ame")
         Dim a As New AMENormal(TipoAmenaza.Sismo, 1, 1, TipoDistribucion.LogNormal, Enumeraciones.TipoVariable.IntensidadesSismo, New MetaDatosCAPRA)

@@ -2325,7 +2325,8 @@ Public Sub Proyecto_Abierto() Handles Proyecto.Abierto
 End Sub
 
 ''' <summary>
-''' Stores the saved file, upper-cased, in the first empty PROY slot. A file already listed exits
+''' Stores the saved file, as named (upper-cased it names no file where names are case-sensitive),
+''' in the first empty PROY slot. A file already listed (ignoring case) exits
 ''' before the trees are rebuilt. For example, with A and B listed, saving C fills PROY3.
 ''' </summary>
 Private Sub Proyecto_Guardado() Handles Proyecto.Guardado
@@ -2336,10 +2337,10 @@ Private Sub Proyecto_Guardado() Handles Proyecto.Guardado
     Do
         ArchTmp = GetSetting("CAPRASIG", "PROYECTOS", "PROY" & I, "")
         If ArchTmp = "" Then
-            SaveSetting("CAPRASIG", "PROYECTOS", "PROY" & I, UCase(Proyecto.Archivo))
+            SaveSetting("CAPRASIG", "PROYECTOS", "PROY" & I, Proyecto.Archivo)
             Exit Do
         End If
-        If ArchTmp = UCase(Proyecto.Archivo) Then Exit Sub
+        If UCase(ArchTmp) = UCase(Proyecto.Archivo) Then Exit Sub
         I += 1
     Loop While ArchTmp <> ""
 

@@ -63,7 +63,7 @@ Partial Public Class frmPrincipal
         Dim I As Integer = 1, ArchTmp As String
         Do
             ArchTmp = GetSetting("CAPRASIG", "PROYECTOS", "PROY" & I, "")
-            If ArchTmp = "" Then SaveSetting("CAPRASIG", "PROYECTOS", "PROY" & I, UCase(Archivo))
+            If ArchTmp = "" Then SaveSetting("CAPRASIG", "PROYECTOS", "PROY" & I, Archivo)
             I += 1
         Loop Until ArchTmp = "" Or UCase(ArchTmp) = UCase(Archivo)
         AbrirPROYECTO(Archivo, True)

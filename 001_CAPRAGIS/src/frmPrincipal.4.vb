@@ -260,28 +260,30 @@ Partial Public Class frmPrincipal
     End Sub
 
     Private Sub btBuscarDat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btBuscarDat.Click
-        Dim x, y As Integer
-
         fbdBuscaDirs.Description = My.Resources.ModPrin.PrinDirBusTit
         fbdBuscaDirs.ShowNewFolderButton = True
-        If fbdBuscaDirs.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            y = GetSetting("CAPRASIG", "DIR_LOC", "TOTAL", 0)
-            For x = 0 To y - 1
-                ' The duplicate check ignores case.
-                If UCase(GetSetting("CAPRASIG", "DIR_LOC", "UBI" & x + 1, ":")) = UCase(fbdBuscaDirs.SelectedPath) Then
-                    MsgBox(modManFiles.FormatStr(My.Resources.ModPrin.PrinDirExiste, 50), MsgBoxStyle.Exclamation)
-                    Exit Sub
-                End If
-            Next
-            ' A new folder is appended as entry TOTAL + 1. An empty path is not saved, but the
-            ' tree is rebuilt anyway.
-            y = y + 1
-            If fbdBuscaDirs.SelectedPath <> "" Then
-                SaveSetting("CAPRASIG", "DIR_LOC", "UBI" & y, fbdBuscaDirs.SelectedPath)
-                SaveSetting("CAPRASIG", "DIR_LOC", "TOTAL", y)
+        If fbdBuscaDirs.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then RegistrarCarpeta(fbdBuscaDirs.SelectedPath)
+    End Sub
+
+    ''' <summary>Adds a folder to the data explorer (registry DIR_LOC) and rebuilds its tree.</summary>
+    Public Sub RegistrarCarpeta(ByVal Carpeta As String)
+        Dim x, y As Integer
+        y = GetSetting("CAPRASIG", "DIR_LOC", "TOTAL", 0)
+        For x = 0 To y - 1
+            ' The duplicate check ignores case.
+            If UCase(GetSetting("CAPRASIG", "DIR_LOC", "UBI" & x + 1, ":")) = UCase(Carpeta) Then
+                MsgBox(modManFiles.FormatStr(My.Resources.ModPrin.PrinDirExiste, 50), MsgBoxStyle.Exclamation)
+                Exit Sub
             End If
-            CrearArbolDatos()
+        Next
+        ' A new folder is appended as entry TOTAL + 1. An empty path is not saved, but the
+        ' tree is rebuilt anyway.
+        y = y + 1
+        If Carpeta <> "" Then
+            SaveSetting("CAPRASIG", "DIR_LOC", "UBI" & y, Carpeta)
+            SaveSetting("CAPRASIG", "DIR_LOC", "TOTAL", y)
         End If
+        CrearArbolDatos()
     End Sub
 
     Sub CrearArbolProyectos()
@@ -317,7 +319,7 @@ Partial Public Class frmPrincipal
                 Else
                     p(1, y) = clp.Pais
                 End If
-                nom = Mid(clp.Archivo, InStrRev(clp.Archivo, "\") + 1)
+                nom = NombreFILE(clp.Archivo)
                 p(2, y) = nom
                 p(3, y) = clp.Descrip
                 p(4, y) = clp.Archivo
@@ -380,7 +382,7 @@ Partial Public Class frmPrincipal
                     r1.ImageIndex = 54
                     r1.SelectedImageIndex = 54
                     f = Date.FromOADate(p(6, a))
-                    r1.Tag = Format(f, "dd/MM/yy")
+                    r1.Tag = f
                     r1.Text = "CRE: " & Format(f, "dd/MM/yy hh:mm")
                     r1.NodeFont = New Drawing.Font(twExpDatos.Font.FontFamily, twExpDatos.Font.SizeInPoints - 1, FontStyle.Regular)
                     r1.ToolTipText = My.Resources.ModPrin.PrinCreArbFec 'fecha creación
@@ -389,7 +391,7 @@ Partial Public Class frmPrincipal
                     r1.ImageIndex = 54
                     r1.SelectedImageIndex = 54
                     f = Date.FromOADate(p(7, a))
-                    r1.Tag = Format(f, "dd/MM/yy")
+                    r1.Tag = f
                     r1.Text = "EDI : " & Format(f, "dd/MM/yy hh:mm")
                     r1.NodeFont = New Drawing.Font(twExpDatos.Font.FontFamily, twExpDatos.Font.SizeInPoints - 1, FontStyle.Regular)
                     r1.ToolTipText = My.Resources.ModPrin.PrinCreArbEdi  'fecha edición

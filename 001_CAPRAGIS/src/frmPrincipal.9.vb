@@ -59,8 +59,24 @@ Partial Public Class frmPrincipal
             WinLibre()
             Exit Sub
         End If
+        GuardarShape(dataGrid, dataGridCap, sfdSaveFile.FileName)
+    End Sub
 
-        If FileDisponible(sfdSaveFile.FileName) = False Then
+    ''' <summary>Writes the layer's visible table (grid of the selected tab) as a new shapefile.</summary>
+    Private Sub GuardarShape(ByVal dataGrid As System.Windows.Forms.DataGrid, ByVal dataGridCap As SAIG.SAIGView.Capa, ByVal Archivo As String)
+        Dim I As Integer
+        Dim DR As System.Data.DataRow
+        Dim DT As System.Data.DataTable
+        Dim DC As System.Data.DataColumn
+        Dim strNomArchSHP As String
+        Dim strNomArchDBF As String
+        Dim arrArchivos() As String = {}
+        Dim numCol, numFil As Integer
+        Dim numColDG, numColDT As Integer
+        Dim nomCol As String
+        Dim blnExportCol() As Boolean
+
+        If FileDisponible(Archivo) = False Then
 
             EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt41
 
@@ -83,7 +99,7 @@ Partial Public Class frmPrincipal
         ' filter that btActDat_Click applies.
         dataGridCap.ShapeAsoc.Filtro = ""
 
-        strNomArchSHP = sfdSaveFile.FileName
+        strNomArchSHP = Archivo
         DT = New System.Data.DataTable
 
         ' blnExportCol keeps one flag per grid column style, in grid order. A style whose
@@ -209,8 +225,24 @@ Partial Public Class frmPrincipal
             WinLibre()
             Exit Sub
         End If
+        ExportarTabla(dataGrid, dataGridCap, sfdSaveFile.FileName)
+    End Sub
 
-        If FileDisponible(sfdSaveFile.FileName) = False Then
+    ''' <summary>Exports the visible table (grid of the selected tab) to DBF, CSV or MDB by the file's extension.</summary>
+    Private Sub ExportarTabla(ByVal dataGrid As System.Windows.Forms.DataGrid, ByVal dataGridCap As SAIG.SAIGView.Capa, ByVal Archivo As String)
+        Dim I As Integer
+        Dim strNomArchTAB As String
+        Dim arrArchivos() As String = {}
+        Dim resExport As Boolean
+        Dim DR As System.Data.DataRow
+        Dim DT As System.Data.DataTable
+        Dim DC As System.Data.DataColumn
+        Dim numCol, numFil As Integer
+        Dim numColDG, numColDT As Integer
+        Dim nomCol As String
+        Dim blnExportCol() As Boolean
+
+        If FileDisponible(Archivo) = False Then
 
             EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt41
 
@@ -227,7 +259,7 @@ Partial Public Class frmPrincipal
 
         WinOcupada()
 
-        strNomArchTAB = sfdSaveFile.FileName
+        strNomArchTAB = Archivo
         DT = New System.Data.DataTable
 
         numFil = -1
@@ -269,7 +301,7 @@ Partial Public Class frmPrincipal
 
         ' The extension of the chosen file picks the writer. Any other extension leaves resExport
         ' False and reports failure.
-        Select Case NombreEXT(UCase(sfdSaveFile.FileName))
+        Select Case NombreEXT(UCase(Archivo))
             Case "DBF"
                 resExport = Table2DBF(DT, strNomArchTAB, False)
             Case "CSV"
