@@ -33,6 +33,20 @@ Public Class PanelsTests
         Return O.GetType().GetProperty(Nombre, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(O, Nothing)
     End Function
 
+    ' The VALOR column of a table written beside the test's shapefile (zonas.shp is copied to its
+    ' name when it has none).
+    Private Function Valores(ByVal Base As String) As List(Of Double)
+        If Not IO.File.Exists(Base & ".shp") Then IO.File.Copy(IO.Path.Combine(Dir, "zonas.shp"), Base & ".shp")
+        Dim Tabla As New Shape, L As New List(Of Double)
+        Assert.True(Tabla.OpenRead(Base))
+        For R As Integer = 1 To Tabla.NumRecords
+            Tabla.LeeRecord(R, Nothing)
+            L.Add(CDbl(Tabla.RecordDBF.Valor(Tabla.GetFieldIndex("VALOR"))))
+        Next
+        Tabla.Close()
+        Return L
+    End Function
+
     Private Function Llama(ByVal Nombre As String, ByVal ParamArray Args() As Object) As Object
         Return GetType(frmPrincipal).GetMethod(Nombre, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).Invoke(F, Args)
     End Function
@@ -103,6 +117,84 @@ Public Class PanelsTests
         Llama("btEliProy_Click", Nothing, Nothing)
         Assert.Equal({"Colombia"}, Arbol.Nodes.Cast(Of TreeNode).Select(Function(N) N.Text))
         Assert.Equal("", GetSetting("CAPRASIG", "PROYECTOS", "PROY2", ""))
+    End Sub
+
+    ' A registered folder lists its shapefiles, grids and AME files; a shapefile and a grid chosen
+    ' in the tree are loaded; a project file given to ActProyectosArbol is listed and opened.
+    <Fact>
+    Public Sub ExploradorDeDatos()
+        Try
+            Dim Shp As String = Zonas(), Grd As String = Malla()
+            IO.File.Copy(Grd, IO.Path.Combine(Dir, "malla.grd"))
+            IO.File.WriteAllText(IO.Path.Combine(Dir, "sismo.ame"), "")
+            SaveSetting("CAPRASIG", "DIR_LOC", "TOTAL", "0")
+            F.RegistrarCarpeta(Dir)
+            Dim Arbol As TreeView = C("twExpDatos")
+            Dim Archivos = Nodos(Arbol).Where(Function(N) N.Name = "FILE").ToList
+            Assert.Equal({"malla.grd", "sismo.ame", "zonas.shp"}, Archivos.Select(Function(N) IO.Path.GetFileName(CStr(N.Tag))).OrderBy(Function(X) X))
+            For Each Nombre As String In {"zonas.shp", "malla.grd"}
+                Arbol.SelectedNode = Archivos.First(Function(N) CStr(N.Tag).EndsWith(Nombre))
+                Llama("btCargarDat_Click", Nothing, Nothing)
+            Next
+            Assert.Equal(Shp, SAIGView.Capas(0).ShapeAsoc.Archivo)
+            Assert.Equal(IO.Path.Combine(Dir, "malla.grd"), SAIGView.Grillas(0).Archivo)
+            Assert.Contains("CAPA_0", Etiquetas())
+
+            Dim Cpv As String = IO.Path.Combine(Dir, "datos.cpv")
+            Assert.True(M("Proyecto").Save(Cpv))
+            Assert.True(F.CerrarPROYECTO())
+            Assert.True(F.ActProyectosArbol(Cpv))
+            Assert.Equal(Shp, SAIGView.Capas(0).ShapeAsoc.Archivo)
+        Finally
+            DeleteSetting("CAPRASIG", "DIR_LOC")
+            For I As Integer = 0 To If(DirLoc Is Nothing, -1, DirLoc.GetUpperBound(0))
+                SaveSetting("CAPRASIG", "DIR_LOC", DirLoc(I, 0), DirLoc(I, 1))
+            Next
+        End Try
+    End Sub
+
+    ' A layer's table in its tab; the record's object is selected and framed; the layer is
+    ' coloured by a numeric column; the visible table exported to DBF, CSV and MDB and read back;
+    ' the layer saved as a new shapefile; a column dropped.
+    <Fact>
+    Public Sub TablaDeAtributos()
+        F.LoadFiles({Zonas()})
+        Dim Capa As SAIGView.Capa = SAIGView.Capas(0)
+        SAIGView.CentrarVentana(0, 0, 30, 10)
+        SAIGView.Redibujar(, True, True, True, True)
+        If Not C("pnGridDat").Visible Then C("tsbVisDat").PerformClick()
+        CType(C("tabDatos"), TabControl).SelectedIndex = 0
+        F.btActDat_Click(Nothing, Nothing)
+        Dim Grilla As DataGrid = Capa.TablaAsociada
+        Assert.Equal(2, CType(Grilla.DataSource, DataView).Count)
+        Application.DoEvents()
+
+        Grilla.CurrentCell = New DataGridCell(1, 0)
+        Llama("btUbiReg_Click", Nothing, Nothing)
+        Dim Id As Integer = Grilla.Item(1, 0)
+        Assert.Equal(SAIGView.TipoSelección.Total, Capa.CapPoliLineas(Id).Seleccionada)
+
+        Dim Menu As ContextMenuStrip = C("cmsMenuCols")
+        Llama("btCapaColor_Click", C("btCapaColor"), Nothing)
+        Menu.Items.Cast(Of ToolStripItem).First(Function(X) X.Text = "VALOR").PerformClick()
+        Menu.Close()
+        Assert.Equal("VALOR", Capa.FondoAsoc)
+
+        For Each Ext As String In {"dbf", "csv", "mdb"}
+            Llama("ExportarTabla", Grilla, Capa, IO.Path.Combine(Dir, "tabla." & Ext))
+        Next
+        Modulo.GetMethod("MDB2DBF").Invoke(Nothing, {IO.Path.Combine(Dir, "tabla.mdb"), "tabla", IO.Path.Combine(Dir, "mdb.dbf")})
+        Llama("GuardarShape", Grilla, Capa, IO.Path.Combine(Dir, "copia.shp"))
+        For Each Base As String In {"tabla", "mdb", "copia"}
+            Assert.Equal({1.0, 2.0}, Valores(IO.Path.Combine(Dir, Base)))
+        Next
+        Assert.Equal({"VALOR", "1", "2"}, IO.File.ReadAllLines(IO.Path.Combine(Dir, "tabla.csv")).Select(Function(L) L.Split(";"c)(1).Trim(""""c)))
+
+        Responde("MessageBoxForm", Nothing, DialogResult.Yes)
+        Llama("btCapaColor_Click", C("btElimCol"), Nothing)
+        Menu.Items.Cast(Of ToolStripItem).First(Function(X) X.Text = "VALOR").PerformClick()
+        Menu.Close()
+        Assert.False(Capa.TablaObjetos.Columns.Contains("VALOR"))
     End Sub
 
 End Class
