@@ -197,4 +197,94 @@ Public Class PanelsTests
         Assert.False(Capa.TablaObjetos.Columns.Contains("VALOR"))
     End Sub
 
+    ' Hazard at a point (RiskEngineTests' AME: intensity 0.125 x scenario x node column): the curve
+    ' over the two scenarios at (2, 1), and its data copied from GrafTmp.tmp.
+    <Fact>
+    Public Sub AmenazaEnUnPunto()
+        Dim Calc As New RiskEngineTests
+        Try
+            Calc.Proyecto()
+            Dim Ame As String = IO.Path.Combine(Calc.Dir, "sismo.ame")
+            F.LoadFiles({Ame})
+            F.SISINI = True
+            C("cbArcAME").SelectedIndex = 0
+            Assert.Equal(2, C("cbEscAME").Items.Count)
+            Llama("btUbicar_Click", Nothing, Nothing)
+            Assert.True(C("saigConPLANO").ActivarPunto)
+            C("tbLonPunCal").Text = "2"
+            C("tbLatPunCal").Text = "1"
+            C("cbEscAMEGra").Checked = True
+            C("cbIntAME").Text = "PRIMERA"
+            C("cbMomAME").Text = "PRIMERA"
+            Llama("btApliPunCal_Click", C("btApliPunCal"), Nothing)
+            Assert.NotNull(C("pbGrafEspectro").Image)
+            Llama("btCopDatAme_Click", C("btCopDatAme"), Nothing)
+            Dim Filas = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None).Reverse.Take(2).Reverse.Select(Function(L) L.Split(vbTab(0)))
+            Assert.Equal({"1", "2"}, Filas.Select(Function(X) X(0)))
+            Assert.Equal({0.375, 0.75}, Filas.Select(Function(X) CDbl(X(3))))
+        Finally
+            IO.Directory.Delete(Calc.Dir, True)
+        End Try
+    End Sub
+
+    ' The vulnerability viewer on RiskEngineTests' library (classes A and B) and on one function:
+    ' the listed functions and the points of the physical curve.
+    <Fact>
+    Public Sub VisorDeVulnerabilidad()
+        Dim Calc As New RiskEngineTests, Actual As String = Environment.CurrentDirectory
+        Try
+            Calc.Proyecto()
+            Dim Curvas As New Dictionary(Of String, Object)
+            Responde("frmExpVul", Sub(V)
+                                      For Each Archivo As String In {"vul.dat", "b.fvu"}
+                                          Assert.True(CType(V, frmExpVul).Open(IO.Path.Combine(Calc.Dir, Archivo)))
+                                          Dim Lista As ListView = D(V, "lvFunIndi")
+                                          Dim Biblio As Object = V.GetType.GetField("LibFunVul", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(V)
+                                          For Each Fila As ListViewItem In Lista.Items
+                                              Curvas.Add(Fila.Text, Biblio.Archivos(Fila.Tag).Fisica.Curva)
+                                          Next
+                                      Next
+                                  End Sub)
+            Llama("btExpFunVun_Click", Nothing, Nothing)
+            Assert.Equal({"0", "A", "B"}, Curvas.Keys.OrderBy(Function(X) X))
+            Assert.Equal(New Single(,) {{0, 1}, {0, 1}, {0, 0}}, Curvas("A"))
+            Assert.Equal(New Single(,) {{0, 1}, {0, 0.5}, {0, 0}}, Curvas("B"))
+            Assert.Equal(Curvas("B"), Curvas("0"))
+        Finally
+            Environment.CurrentDirectory = Actual
+            IO.Directory.Delete(Calc.Dir, True)
+        End Try
+    End Sub
+
+    ' The results window from the main window on a finished calculation's files: the overall
+    ' premium (the expected annual loss, 26.25) and one entry per time window besides the total.
+    ' The culture is one Main applies (the premiums are read after their "$").
+    <Fact>
+    Public Sub ResultadosDelCalculo()
+        Dim Calc As New RiskEngineTests, Cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Dim Cpr As New WELTEZO.Capra.ClaseProyectoCapra
+            Assert.Single(Cpr.Lee(Calc.Proyecto()))
+            Assert.Single(Cpr.ComputeRisk(0.5, 0, ""))
+            Dim Raiz As String = IO.Path.Combine(Calc.Dir, "proyecto")
+            Cpr.ResultadosRiesgo.EscribeResultados(Raiz, WELTEZO.LossFunctions.ClaseDePerdida.Total, True)
+            Cpr.ResultadosRiesgo.EscribeResultados(Raiz, WELTEZO.LossFunctions.ClaseDePerdida.Humana, True)
+            Cpr.Close()
+            M("Proyecto").Totalcálculo = 1
+            Assert.True(M("Proyecto").Save(Raiz & ".cpv"))
+            Dim Prima As String = "", Entradas As Integer
+            Responde("frmResultados", Sub(V)
+                                          Prima = D(V, "txtPrima").Text
+                                          Entradas = D(V, "ComboAmenaza").Items.Count
+                                      End Sub)
+            Llama("btGrafPML_Click", Nothing, Nothing)
+            Assert.Equal(Format(26.25, "currency"), Prima)
+            Assert.Equal(2, Entradas)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Cultura
+            IO.Directory.Delete(Calc.Dir, True)
+        End Try
+    End Sub
+
 End Class
