@@ -5,21 +5,9 @@ Partial Public Class frmPrincipal
     'Manejo opciones de guardado de datos en shape
     Private Sub tsmSoloShape_Click(sender As Object, e As System.EventArgs) Handles tsmSoloShape.Click, mnuEXPShaActual.Click
         Dim I As Integer
-        Dim DR As System.Data.DataRow
-        Dim DT As System.Data.DataTable
-        Dim DC As System.Data.DataColumn
-
         Dim dataGrid As System.Windows.Forms.DataGrid
         Dim dataGridCap As SAIG.SAIGView.Capa
-        Dim strNomArchSHP As String
-        Dim strNomArchDBF As String
         Dim Opcion As DialogResult
-        Dim arrArchivos() As String = {}
-
-        Dim numCol, numFil As Integer
-        Dim numColDG, numColDT As Integer
-        Dim nomCol As String
-        Dim blnExportCol() As Boolean
 
         For I = 0 To ConDatGrid
             ' The grid to export is the one placed on the selected tab. If none is found, a
@@ -177,19 +165,7 @@ Partial Public Class frmPrincipal
         Dim I As Integer
         Dim dataGrid As System.Windows.Forms.DataGrid
         Dim dataGridCap As SAIG.SAIGView.Capa
-        Dim strNomArchTAB As String
         Dim Opcion As DialogResult
-        Dim arrArchivos() As String = {}
-        Dim resExport As Boolean
-
-        Dim DR As System.Data.DataRow
-        Dim DT As System.Data.DataTable
-        Dim DC As System.Data.DataColumn
-
-        Dim numCol, numFil As Integer
-        Dim numColDG, numColDT As Integer
-        Dim nomCol As String
-        Dim blnExportCol() As Boolean
 
         For I = 0 To ConDatGrid
             If tabDatos.TabPages.Item(tabDatos.SelectedIndex) Is DataGrids(I).Parent Then
