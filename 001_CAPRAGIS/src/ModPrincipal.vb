@@ -1056,7 +1056,7 @@ End Function
 
 ''' <summary>
 ''' Export path: DataTable, then a temporary Access table, then a dBase IV table, then a copy at
-''' Archivo's root with ".DBF". Any existing file there is replaced. With ExclCols, columns matching
+''' Archivo's root with ".dbf" (the name the shapefile readers open). Any existing file there is replaced. With ExclCols, columns matching
 ''' "VISHA314*" or "IDSHA314*" are dropped. So are names ending in "(TOT)" and names containing
 ''' "(ESC " after the first character.
 ''' </summary>
@@ -1102,7 +1102,7 @@ Public Function Table2DBF(ByRef Tabla As DataTable, ByVal Archivo As String, Opt
     If Table2MDB(Tabla, NameTab, Temp, CamExcl, True, 10) Then
         TempName = My.Computer.FileSystem.GetTempFileName
         If MDB2DBF(Temp, NameTab, TempName) Then
-            NameTab = modManFiles.NombreRAIZ(Archivo) & ".DBF"
+            NameTab = modManFiles.NombreRAIZ(Archivo) & ".dbf"
             If My.Computer.FileSystem.FileExists(NameTab) Then
                 My.Computer.FileSystem.DeleteFile(NameTab)
             End If
@@ -2325,7 +2325,8 @@ Public Sub Proyecto_Abierto() Handles Proyecto.Abierto
 End Sub
 
 ''' <summary>
-''' Stores the saved file, upper-cased, in the first empty PROY slot. A file already listed exits
+''' Stores the saved file, as named (upper-cased it names no file where names are case-sensitive),
+''' in the first empty PROY slot. A file already listed (ignoring case) exits
 ''' before the trees are rebuilt. For example, with A and B listed, saving C fills PROY3.
 ''' </summary>
 Private Sub Proyecto_Guardado() Handles Proyecto.Guardado
@@ -2336,10 +2337,10 @@ Private Sub Proyecto_Guardado() Handles Proyecto.Guardado
     Do
         ArchTmp = GetSetting("CAPRASIG", "PROYECTOS", "PROY" & I, "")
         If ArchTmp = "" Then
-            SaveSetting("CAPRASIG", "PROYECTOS", "PROY" & I, UCase(Proyecto.Archivo))
+            SaveSetting("CAPRASIG", "PROYECTOS", "PROY" & I, Proyecto.Archivo)
             Exit Do
         End If
-        If ArchTmp = UCase(Proyecto.Archivo) Then Exit Sub
+        If UCase(ArchTmp) = UCase(Proyecto.Archivo) Then Exit Sub
         I += 1
     Loop While ArchTmp <> ""
 
