@@ -94,6 +94,45 @@ Public Class WizardTests
         Return Texto
     End Function
 
+    ' Lets the window's timers run until Listo holds (at most a minute).
+    Private Shared Sub Espera(ByVal Listo As Func(Of Boolean))
+        Dim Fin As Date = Now.AddMinutes(1)
+        While Not Listo() AndAlso Now < Fin
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(Listo())
+    End Sub
+
+    ' Page 1's run after its licence checks (btCAPPLAY's VerSystemTest and tmFinCal's SystemTest end
+    ' the program here): the calculation's body, then the end timer's joining of results; page 2 reads the result table's statistics
+    ' of PAE_FIS (1.75, 3.5, 21: see RiskEngineTests) and its histogram (3 classes by Sturges' rule:
+    ' 2/3, 0, 1/3), and colours the layer by that result field.
+    <Fact>
+    Public Sub CalculoYEstadisticas()
+        Dim A As frmConfCAL = Asistente()
+        W(A, "btSiguiente").PerformClick()
+        Dim T As Type = GetType(frmConfCAL)
+        T.GetProperty("Cpr", Inst).SetValue(A, New WELTEZO.Capra.ClaseProyectoCapra)
+        T.GetField("ArchSAL", Inst).SetValue(A, IO.Path.Combine(Dir, "proy.cpr"))
+        T.GetMethod("ProsCALCULO", Inst).Invoke(A, Nothing)
+        Assert.Equal(2, M("CALCAPRA"))
+        F.VINCULAR_RESULTADOS()
+        T.GetMethod("CrearListaSalidas", Inst).Invoke(A, Nothing)
+        Assert.True(M("Proyecto").Totalcálculo > 0)
+        Assert.True(IO.File.Exists(IO.Path.Combine(Dir, "edificios_Riesgo.dbf")))
+        W(A, "btSiguiente").PerformClick()
+        Assert.Equal(2, A.ContHOJA)
+        W(A, "cbArcResul").SelectedIndex = 0
+        W(A, "cbDatAnal").SelectedItem = "PAE_FIS"
+        Assert.Equal({"21.00", "1.75", "8.75", "10.64"}, {W(A, "tbMax").Text, W(A, "tbMin").Text, W(A, "tbProm").Text, W(A, "tbDesSt").Text})
+        Dim Frecs(,) As Single = GetType(frmConfCAL).GetField("Frecs", Inst).GetValue(A)
+        Assert.Equal({2 / 3.0F, 0, 1 / 3.0F}, Enumerable.Range(0, 3).Select(Function(i) Frecs(2, i)))
+        W(A, "btRegen").PerformClick()
+        Assert.Equal("PAE_FIS(TOT)", SAIGView.Capas(0).FondoAsoc)
+        A.Close()
+    End Sub
+
     ' Page 0: Next writes the .cpr from the project's hazard, its library and the exposure layer's
     ' table, and moves to page 1 (the log).
     <Fact>
