@@ -75,7 +75,7 @@ Public Class WizardTests
         Return A
     End Function
 
-    ' Runs Accion and returns the text of the message box it shows (closed by a timer).
+    ' Runs Accion and returns the text of the message box it shows (answered Yes by a timer).
     Private Shared Function Mensaje(ByVal Accion As Action) As String
         Dim Texto As String = Nothing
         Dim T As New Timer With {.Interval = 100}
@@ -83,7 +83,7 @@ Public Class WizardTests
                                For Each Fo As Form In Application.OpenForms.Cast(Of Form).ToList
                                    If Fo.GetType.Name = "MessageBoxForm" Then
                                        Texto = CStr(Fo.GetType.GetField("msgbox_text", Inst).GetValue(Fo))
-                                       Fo.Close()
+                                       Fo.DialogResult = DialogResult.Yes
                                    End If
                                Next
                            End Sub
@@ -108,6 +108,7 @@ Public Class WizardTests
     ' the program here): the calculation's body, then the end timer's joining of results; page 2 reads the result table's statistics
     ' of PAE_FIS (1.75, 3.5, 21: see RiskEngineTests) and its histogram (3 classes by Sturges' rule:
     ' 2/3, 0, 1/3), and colours the layer by that result field.
+    ' Discard results then removes the outputs.
     <Fact>
     Public Sub CalculoYEstadisticas()
         Dim A As frmConfCAL = Asistente()
@@ -131,6 +132,14 @@ Public Class WizardTests
         W(A, "btRegen").PerformClick()
         Assert.Equal("PAE_FIS(TOT)", SAIGView.Capas(0).FondoAsoc)
         A.Close()
+
+        ' Discarding the results (confirmed) deletes the outputs and keeps the inputs.
+        Dim Salidas = {"edificios_Riesgo.dbf", "proy_Total.res", "proy_Humana.res", "proy.log"}.Select(Function(X) IO.Path.Combine(Dir, X))
+        Assert.All(Salidas, Sub(X) Assert.True(IO.File.Exists(X), X))
+        Assert.NotNull(Mensaje(Sub() F.btCAPDESP_Click(Nothing, Nothing)))
+        Assert.Equal(0, M("Proyecto").Totalcálculo)
+        Assert.All(Salidas, Sub(X) Assert.False(IO.File.Exists(X), X))
+        Assert.True(IO.File.Exists(IO.Path.Combine(Dir, "edificios.dbf")) AndAlso IO.File.Exists(IO.Path.Combine(Dir, "proy.cpr")))
     End Sub
 
     ' Page 0: Next writes the .cpr from the project's hazard, its library and the exposure layer's
