@@ -75,24 +75,46 @@ Public Class WizardTests
         Return A
     End Function
 
-    ' Runs Accion and returns the text of the message box it shows (answered Yes by a timer).
+    ' Runs Accion while a timer works the first dialog of type T it opens with Llenar.
+    Private Shared Sub Dialogo(Of T As Form)(ByVal Accion As Action, ByVal Llenar As Action(Of T), Optional ByVal Nombre As String = Nothing)
+        Dim Hecho As Boolean = False
+        Dim Tm As New Timer With {.Interval = 100}
+        AddHandler Tm.Tick, Sub()
+                                Dim D As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(X) X.Visible And X.GetType.Name = If(Nombre, GetType(T).Name))
+                                If D Is Nothing Or Hecho Then Exit Sub
+                                Hecho = True
+                                Llenar(D)
+                            End Sub
+        Tm.Start()
+        Accion()
+        Tm.Dispose()
+        Assert.True(Hecho)
+    End Sub
+
+    ' Runs Accion and returns the text of the message box it shows (answered Yes).
     Private Shared Function Mensaje(ByVal Accion As Action) As String
         Dim Texto As String = Nothing
-        Dim T As New Timer With {.Interval = 100}
-        AddHandler T.Tick, Sub()
-                               For Each Fo As Form In Application.OpenForms.Cast(Of Form).ToList
-                                   If Fo.GetType.Name = "MessageBoxForm" Then
-                                       Texto = CStr(Fo.GetType.GetField("msgbox_text", Inst).GetValue(Fo))
-                                       Fo.DialogResult = DialogResult.Yes
-                                   End If
-                               Next
-                           End Sub
-        T.Start()
-        Accion()
-        T.Stop()
-        T.Dispose()
+        Dialogo(Of Form)(Accion, Sub(Fo)
+                                     Texto = CStr(Fo.GetType.GetField("msgbox_text", Inst).GetValue(Fo))
+                                     Fo.DialogResult = DialogResult.Yes
+                                 End Sub, "MessageBoxForm")
         Return Texto
     End Function
+
+    ' A formula typed in frmCalCam: the field's name, then its buttons' texts (a table's field is
+    ' "Enter" with the table and field chosen, after ticking a statistic if given).
+    Private Shared Sub Formula(ByVal D As frmCalCam, ByVal Campo As String, ByVal Tabla As Integer, ByVal Columna As String, ByVal Estadistico As String, ByVal ParamArray Botones() As String)
+        W(D, "tbNomCampo").Text = Campo
+        W(D, "btOK").PerformClick()
+        W(D, "cbTabla").SelectedIndex = Tabla
+        W(D, "cbCampo").SelectedItem = Columna
+        If Estadistico <> "" Then W(D, Estadistico).Checked = True
+        W(D, "btAplicar").PerformClick()
+        For Each B As String In Botones
+            CType(D.Controls.Find(B, True)(0), Button).PerformClick()
+        Next
+        W(D, "btAceptar").PerformClick()
+    End Sub
 
     ' Lets the window's timers run until Listo holds (at most a minute).
     Private Shared Sub Espera(ByVal Listo As Func(Of Boolean))
@@ -141,6 +163,51 @@ Public Class WizardTests
         Assert.All(Salidas, Sub(X) Assert.False(IO.File.Exists(X), X))
         Assert.True(IO.File.Exists(IO.Path.Combine(Dir, "edificios.dbf")) AndAlso IO.File.Exists(IO.Path.Combine(Dir, "proy.cpr")))
     End Sub
+
+    ' Page 3: a column computed by frmCalCam's formula (DOBLE = VALFIS * 2) is written to the
+    ' exposure table; the exposure points are aggregated into two zones (the first holding the
+    ' points at (0,0) and (1,1), the second the one at (2,0)): TOTAL = Suma(VALFIS) per zone.
+    <Fact>
+    Public Sub ColumnaCalculadaYAgrupacion()
+        Dim A As frmConfCAL = Asistente()
+        A.ContHOJA = 3
+        GetType(frmConfCAL).GetMethod("Actualizar_Hoja", Inst).Invoke(A, Nothing)
+        Assert.Equal(0, W(A, "cbShapeDest").SelectedIndex)
+        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) Formula(D, "DOBLE", 0, "VALFIS", "", "btOpeMat3", "btNum2"))
+        W(A, "btAplicarFun1").PerformClick()
+        Assert.Equal({2000.0, 4000, 8000}, SAIGView.Capas(0).TablaObjetos.Rows.Cast(Of Data.DataRow).Select(Function(R) CDbl(R("DOBLE"))))
+
+        Dim Zonas As String = IO.Path.Combine(Dir, "zonas2")
+        Dim s As New Shape
+        s.OpenCreate(Zonas, ShapeRecord.ShapeTypes.Polygon, {Nothing, New DBFFieldDescriptor("ZONA", "N"c, 4, 0)})
+        For Each Z In {({-1.0, 1.5}), ({1.5, 3.0})}
+            Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Polygon)
+            For Each P In {({Z(0), -1}), ({Z(0), 3}), ({Z(1), 3}), ({Z(1), -1}), ({Z(0), -1})}
+                r.AddPoint(New PointType(P(0), P(1), 0), 0)
+            Next
+            Dim d As New DBFRecord(True, 1)
+            d.Valor(1) = Z(0)
+            s.AddRecord(d, r)
+        Next
+        s.Close()
+        GetType(frmConfCAL).GetField("NomShaReunion2", Inst).SetValue(A, Zonas & ".shp")
+        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) Formula(D, "TOTAL", 1, "VALFIS", "cbEstad5"))
+        W(A, "btAplicarFun2").PerformClick()
+        Assert.Equal({3000.0, 4000}, Columna(Zonas & ".shp", "TOTAL"))
+        A.Close()
+    End Sub
+
+    Private Shared Function Columna(ByVal Archivo As String, ByVal Campo As String) As Double()
+        Dim T As New Shape
+        Assert.True(T.OpenRead(IO.Path.ChangeExtension(Archivo, Nothing)))
+        Dim V(T.NumRecords - 1) As Double
+        For i As Integer = 1 To T.NumRecords
+            T.LeeRecord(i, Nothing)
+            V(i - 1) = CDbl(T.RecordDBF.Valor(T.GetFieldIndex(Campo)))
+        Next
+        T.Close()
+        Return V
+    End Function
 
     ' Page 0: Next writes the .cpr from the project's hazard, its library and the exposure layer's
     ' table, and moves to page 1 (the log).

@@ -1056,7 +1056,7 @@ End Function
 
 ''' <summary>
 ''' Export path: DataTable, then a temporary Access table, then a dBase IV table, then a copy at
-''' Archivo's root with ".DBF". Any existing file there is replaced. With ExclCols, columns matching
+''' Archivo's root with ".dbf" (the name the shapefile readers open). Any existing file there is replaced. With ExclCols, columns matching
 ''' "VISHA314*" or "IDSHA314*" are dropped. So are names ending in "(TOT)" and names containing
 ''' "(ESC " after the first character.
 ''' </summary>
@@ -1102,7 +1102,7 @@ Public Function Table2DBF(ByRef Tabla As DataTable, ByVal Archivo As String, Opt
     If Table2MDB(Tabla, NameTab, Temp, CamExcl, True, 10) Then
         TempName = My.Computer.FileSystem.GetTempFileName
         If MDB2DBF(Temp, NameTab, TempName) Then
-            NameTab = modManFiles.NombreRAIZ(Archivo) & ".DBF"
+            NameTab = modManFiles.NombreRAIZ(Archivo) & ".dbf"
             If My.Computer.FileSystem.FileExists(NameTab) Then
                 My.Computer.FileSystem.DeleteFile(NameTab)
             End If

@@ -409,15 +409,15 @@ Salto1:
         btAplicar.Focus()
     End Sub
     Private Sub btCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCancelar.Click
-        ' An empty Funcion tells the caller the dialog was cancelled. Hiding leaves the instance
-        ' and Funcion readable.
+        ' An empty Funcion tells the caller the dialog was cancelled. Closing the modal dialog leaves
+        ' the instance and Funcion readable (hiding it left the owner disabled under Mono).
         Funcion = ""
-        Me.Hide()
+        Me.Close()
     End Sub
     Private Sub btAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAceptar.Click
         If ValidarFun(rtbSalCal.Text) = False Then Beep() : btAplicar.Focus() : Exit Sub
         Funcion = rtbSalCal.Text
-        Me.Hide()
+        Me.Close()
     End Sub
     Private Sub btClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btClear.Click
         rtbSalCal.Text = ""

@@ -52,7 +52,7 @@ Partial Public Class frmConfCAL
 
         ' Slot 0 is always the destination layer. IDTabla 0 therefore means the destination table
         ' itself, and loops below that start at 1 skip it.
-        TabZonas(0) = UCase(NomShaReunion2)
+        TabZonas(0) = NomShaReunion2
         ReDim DescFuns(NumComs)
         For j = 0 To NumComs
             m = 1
@@ -69,10 +69,10 @@ Partial Public Class frmConfCAL
                     ' Checks whether the text directly before "[" is one of the aggregate
                     ' prefixes. Example: in "Max([3|a!Pop])" the "[" is at position 5, so Mid from
                     ' 1 for 4 characters gives "Max(". NomComp becomes "Max([3|a!Pop])", the exact
-                    ' text later replaced in the expression, so a ")" is assumed right after the
-                    ' "]".
+                    ' text (prefix as written, frmCalCam writes "MAX(") later replaced in the
+                    ' expression, so a ")" is assumed right after the "]".
                     If UCase(Mid(lbComAgrup.Items(j), u - Len(FunsAgrup(a)), Len(FunsAgrup(a)))) = UCase(FunsAgrup(a)) Then
-                        DescFuns(j).Campos(DescFuns(j).Campos.Length - 1).NomComp = FunsAgrup(a) & DescFuns(j).Campos(DescFuns(j).Campos.Length - 1).NomComp & ")"
+                        DescFuns(j).Campos(DescFuns(j).Campos.Length - 1).NomComp = Mid(lbComAgrup.Items(j), u - Len(FunsAgrup(a)), Len(FunsAgrup(a))) & DescFuns(j).Campos(DescFuns(j).Campos.Length - 1).NomComp & ")"
                         Exit For
                     End If
                 Next
@@ -91,18 +91,18 @@ Partial Public Class frmConfCAL
                 ' TabVinAdi after subtracting ArcPosPro.Length, the same numbering cbShapeDest
                 ' uses.
                 If a <= ArcPosPro.Length - 1 Then
-                    strTemp = UCase(ArcPosPro(a))
+                    strTemp = ArcPosPro(a)
                     For m = 0 To TabZonas.Length - 1
-                        If UCase(TabZonas(m)) = strTemp Then
+                        If UCase(TabZonas(m)) = UCase(strTemp) Then
                             DescFuns(j).Campos(DescFuns(j).Campos.Length - 1).IDTabla = m
                             Exit For
                         End If
                     Next
                 Else
                     a = a - ArcPosPro.Length
-                    strTemp = UCase(TabVinAdi(a))
+                    strTemp = TabVinAdi(a)
                     For m = 0 To TabZonas.Length - 1
-                        If UCase(TabZonas(m)) = strTemp Then
+                        If UCase(TabZonas(m)) = UCase(strTemp) Then
                             DescFuns(j).Campos(DescFuns(j).Campos.Length - 1).IDTabla = m
                             Exit For
                         End If

@@ -191,7 +191,7 @@ Partial Public Class frmConfCAL
         bxIn.Prohibidos(bxIn.Prohibidos.Length - 1) = "ID"
         ReDim bxIn.Tablas(0)
         bxIn.Tablas(0).ID = 0
-        bxIn.Tablas(0).Nombre = UCase(AA)
+        bxIn.Tablas(0).Nombre = AA
         bxIn.Tablas(0).Columnas = bxIn.Prohibidos
         Dim bM As Integer
         For i = 0 To UBound(ConfVinc, 2)
@@ -242,7 +242,7 @@ Partial Public Class frmConfCAL
                 If UCase(NombreRAIZ(ArcPosPro(i))) <> UCase(NombreRAIZ((bxIn.Tablas(0).Nombre))) Then
                     ReDim Preserve bxIn.Tablas(bxIn.Tablas.Length)
                     bxIn.Tablas(bxIn.Tablas.Length - 1).ID = i
-                    bxIn.Tablas(bxIn.Tablas.Length - 1).Nombre = UCase(ArcPosPro(i))
+                    bxIn.Tablas(bxIn.Tablas.Length - 1).Nombre = ArcPosPro(i)
                     bxIn.Tablas(bxIn.Tablas.Length - 1).Columnas = ModPrincipal.NomCamposDBF(bxIn.Tablas(bxIn.Tablas.Length - 1).Nombre, True)
                 End If
             Next

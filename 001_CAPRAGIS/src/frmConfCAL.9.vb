@@ -48,7 +48,7 @@ Partial Public Class frmConfCAL
         j = 1
         i = InStr(j, tbComando.Text, "[")
         ' Index 0 is always the joined layer's own table, and the new column is written there.
-        ArchColaborador(0) = UCase(NomShaReunion)
+        ArchColaborador(0) = NomShaReunion
         Do While i > 0
             ReDim Preserve NomColaborador(5, UBound(NomColaborador, 2) + 1)
             j = InStr(i, tbComando.Text, "]") + 1
@@ -86,11 +86,11 @@ Partial Public Class frmConfCAL
                 ' Numbers past the last ArcPosPro index continue into TabVinAdi, e.g. with 4
                 ' entries in ArcPosPro, 6 selects TabVinAdi(2).
                 If k <= ArcPosPro.Length - 1 Then
-                    resto = UCase(ArcPosPro(k))
+                    resto = ArcPosPro(k)
                     ' When no registered file matches, the loop ends with j one past the last
                     ' index, and that value is what triggers the append below.
                     For j = 0 To ArchColaborador.Length - 1
-                        If UCase(ArchColaborador(j)) = resto Then
+                        If UCase(ArchColaborador(j)) = UCase(resto) Then
                             NomColaborador(1, UBound(NomColaborador, 2)) = j
                             Exit For
                         End If
@@ -98,9 +98,9 @@ Partial Public Class frmConfCAL
                 Else
                     k = k - ArcPosPro.Length
 
-                    resto = UCase(TabVinAdi(k))
+                    resto = TabVinAdi(k)
                     For j = 0 To ArchColaborador.Length - 1
-                        If UCase(ArchColaborador(j)) = resto Then
+                        If UCase(ArchColaborador(j)) = UCase(resto) Then
                             NomColaborador(1, UBound(NomColaborador, 2)) = j
                             Exit For
                         End If
