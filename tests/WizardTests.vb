@@ -23,8 +23,8 @@ Public Class WizardTests
     End Function
 
     ' The project: hazard and exposure loaded, the exposure layer selected, multi-hazard with the
-    ' hazard in event 1, saved as proy.cpv; the wizard shown (not modal).
-    Private Function Asistente(Optional ByVal ConVulnerabilidad As Boolean = True) As frmConfCAL
+    ' hazard in event 1, saved as proy.cpv (with Otra, another layer); the wizard shown (not modal).
+    Private Function Asistente(Optional ByVal ConVulnerabilidad As Boolean = True, Optional ByVal Otra As String = Nothing) As frmConfCAL
         Ame = IO.Path.Combine(Dir, "sismo.ame")
         Dim am As New AMENormal(TipoAmenaza.Sismo, 1, 1, TipoDistribucion.LogNormal, Enumeraciones.TipoVariable.IntensidadesSismo, New MetaDatosCAPRA)
         am.OpenWrite(Ame)
@@ -59,7 +59,7 @@ Public Class WizardTests
         Next
         sh.Close()
 
-        F.LoadFiles({Ame, Shp})
+        F.LoadFiles(If(Otra Is Nothing, {Ame, Shp}, {Ame, Shp, Otra}))
         SAIGView.Grillas(0).SelRiesgo = SAIGView.YesNo.Yes
         If ConVulnerabilidad Then SAIGView.Grillas(0).Vulnerabilidad = Dat
         SAIGView.Capas(0).Infraestructura = True
@@ -208,6 +208,83 @@ Public Class WizardTests
         T.Close()
         Return V
     End Function
+
+    ' Runs Accion, choosing the folder Ruta in the wizard's folder dialog.
+    Private Shared Sub Carpeta(ByVal A As frmConfCAL, ByVal Ruta As String, ByVal Accion As Action)
+        W(A, "fbdBuscaDestino").SelectedPath = Ruta
+        Dialogo(Of Form)(Accion, Sub(D) D.Controls.OfType(Of Button).First(Function(B) B.Text = "OK").PerformClick(), "DialogForm")
+    End Sub
+
+    ' A Surfer grid's values, row by row from the south.
+    Private Shared Function Grd(ByVal Archivo As String) As Single(,)
+        Using R As New IO.BinaryReader(IO.File.OpenRead(Archivo))
+            R.ReadBytes(4)
+            Dim Nx As Integer = R.ReadInt16(), Ny As Integer = R.ReadInt16()
+            R.ReadBytes(48)
+            Dim V(Ny - 1, Nx - 1) As Single
+            For j As Integer = 0 To Ny - 1
+                For i As Integer = 0 To Nx - 1
+                    V(j, i) = R.ReadSingle()
+                Next
+            Next
+            Return V
+        End Using
+    End Function
+
+    ' Page 4: a layer's field (zones 1 and 2, VALOR) to .grd on a 5-unit mesh; the AME's second
+    ' scenario to .grd on a 1-unit mesh (0.25, 0.5, 0.75 by column); hazard maps for two return
+    ' periods to .grd and to ArcInfo ASCII (a GDAL format in ForDisp.txt, through gdal_translate),
+    ' holding the same values. The folder dialog is answered with its OK button.
+    <Fact>
+    Public Sub ExportacionDeMallas()
+        Dim A As frmConfCAL = Asistente(Otra:=Zonas())
+        A.ContHOJA = 4
+        GetType(frmConfCAL).GetMethod("Actualizar_Hoja", Inst).Invoke(A, Nothing)
+        Dim Salida As String = IO.Path.Combine(Dir, "salida")
+        IO.Directory.CreateDirectory(Salida)
+
+        W(A, "rbPanCon2").Checked = True
+        W(A, "cbSHP2GRD").SelectedIndex = 1
+        Dim Campos As CheckedListBox = W(A, "clbCamposGRD")
+        Campos.SetItemChecked(Campos.Items.IndexOf("VALOR"), True)
+        W(A, "tbDelX1").Text = "5" : W(A, "tbDelY1").Text = "5" : W(A, "cbUseGra1").Checked = True
+        Carpeta(A, Salida, Sub() W(A, "btIniSHP2GRD").PerformClick())
+        Dim G = Grd(IO.Path.Combine(Salida, "zonas[VALOR].grd"))
+        Assert.Equal({1.0F, 0, 2}, {G(1, 1), G(1, 3), G(1, 5)})
+
+        W(A, "rbPanCon1").Checked = True
+        W(A, "cbAmeDisp").SelectedIndex = 0
+        W(A, "lbEscAMEs").SelectedIndex = 1
+        W(A, "tbDelX3").Text = "1" : W(A, "tbDelY3").Text = "1" : W(A, "cbUseGra2").Checked = True
+        Carpeta(A, Salida, Sub() W(A, "btIniExpESC").PerformClick())
+        G = Grd(IO.Path.Combine(Salida, "sismo[ESC_2_INT_1_MOM_1].grd"))
+        Assert.Equal({0.25F, 0.5F, 0.75F}, {G(0, 0), G(0, 1), G(0, 2)})
+
+        Dim Per As CheckedListBox = W(A, "clbPer")
+        For i As Integer = 0 To Per.Items.Count - 1
+            Per.SetItemChecked(i, i < 2)
+        Next
+        W(A, "tbDelX2").Text = "110.57" : W(A, "tbDelY2").Text = "110.57"
+        For Each Formato As String In {"GRD", "AAIGrid"}
+            W(A, "cbForExpor").SelectedIndex = Enumerable.Range(0, 9).First(Function(i) CStr(W(A, "cbForExpor").Items(i)).Contains(If(Formato = "GRD", "Surfer", "ASCII")))
+            Carpeta(A, Salida, Sub() W(A, "btIniExpor").PerformClick())
+        Next
+        Dim Mapas As New List(Of Single(,))
+        For Each T As String In {"50", "100"}
+            G = Grd(IO.Path.Combine(Salida, "sismo_TR" & T & "_INT1.grd"))
+            Dim Asc = IO.File.ReadAllLines(IO.Path.Combine(Salida, "sismo_TR" & T & "_INT1.asc")).Where(Function(L) Not Char.IsLetter(L.TrimStart()(0))).Reverse.Select(Function(L) L.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(X) Single.Parse(X, Globalization.CultureInfo.InvariantCulture)).ToArray).ToArray
+            Assert.Equal(G.Length, Asc.Sum(Function(R) R.Length))
+            For j As Integer = 0 To G.GetLength(0) - 1
+                For i As Integer = 0 To G.GetLength(1) - 1
+                    Assert.Equal(G(j, i), Asc(j)(i), 5)
+                Next
+            Next
+            Mapas.Add(G)
+        Next
+        ' Intensity grows with the return period and eastwards, as the scenarios do.
+        Assert.True(Mapas(1)(0, 0) > Mapas(0)(0, 0) AndAlso Mapas(1)(0, 1) > Mapas(1)(0, 0))
+        A.Close()
+    End Sub
 
     ' Page 0: Next writes the .cpr from the project's hazard, its library and the exposure layer's
     ' table, and moves to page 1 (the log).

@@ -51,7 +51,7 @@ Partial Public Class frmConfCAL
                 MensajeFinal = My.Resources.ModVentanas.ConPlayTxt82 '"Proceso Cancelado."
             Else
                 'Carpeta de destino
-                DirSalida = UCase(fbdBuscaDestino.SelectedPath)
+                DirSalida = fbdBuscaDestino.SelectedPath
 
                 btIniSHP2GRD.Text = My.Resources.ModVentanas.ConPlayTxt101  '"CANCELAR"
                 Cancelar = False
@@ -247,7 +247,7 @@ Partial Public Class frmConfCAL
             If fbdBuscaDestino.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
                 MensajeFinal = My.Resources.ModVentanas.ConPlayTxt82 '"Proceso Cancelado."
             Else
-                DirSalida = UCase(fbdBuscaDestino.SelectedPath)
+                DirSalida = fbdBuscaDestino.SelectedPath
                 btIniExpESC.Text = My.Resources.ModVentanas.ConPlayTxt101  '"CANCELAR"
                 Cancelar = False
                 ' These four indexes and the cell sizes are read by the worker thread. They must
@@ -411,7 +411,7 @@ Partial Public Class frmConfCAL
                 MensajeFinal = My.Resources.ModVentanas.ConPlayTxt82 '"Proceso Cancelado."
             Else
                 'Carpeta de destino
-                DirSalida = UCase(fbdBuscaDestino.SelectedPath)
+                DirSalida = fbdBuscaDestino.SelectedPath
 
                 btIniExpor.Text = My.Resources.ModVentanas.ConPlayTxt101  '"CANCELAR"
                 Cancelar = False

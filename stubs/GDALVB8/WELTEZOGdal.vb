@@ -30,7 +30,8 @@ Public Class WELTEZOGdal
                     End If
                 Next
             End If
-            Args &= " " & Comillas(Tmp) & " " & Comillas(Archivo)
+            ' The program joins paths with "\", which MONO_IOMAP maps for Mono's own files only, not for gdal_translate.
+            Args &= " " & Comillas(Tmp) & " " & Comillas(Archivo.Replace("\"c, IO.Path.DirectorySeparatorChar))
             Dim PI As New ProcessStartInfo(Herramienta, Args) With {.UseShellExecute = False, .RedirectStandardError = True, .CreateNoWindow = True}
             Using Pr As Process = Process.Start(PI)
                 Dim Err As String = Pr.StandardError.ReadToEnd()
