@@ -101,29 +101,23 @@ Public Class WizardTests
         Return Texto
     End Function
 
-    ' A formula typed in frmCalCam: the field's name, then its buttons' texts (a table's field is
-    ' "Enter" with the table and field chosen, after ticking a statistic if given).
-    Private Shared Sub Formula(ByVal D As frmCalCam, ByVal Campo As String, ByVal Tabla As Integer, ByVal Columna As String, ByVal Estadistico As String, ByVal ParamArray Botones() As String)
+    ' A formula typed in frmCalCam: the field's name, then its buttons (a step "n!FIELD" chooses
+    ' table n's field and presses Enter; a step "cbEstadN" ticks that statistic first).
+    Private Shared Sub Formula(ByVal D As frmCalCam, ByVal Campo As String, ByVal ParamArray Pasos() As String)
         W(D, "tbNomCampo").Text = Campo
         W(D, "btOK").PerformClick()
-        W(D, "cbTabla").SelectedIndex = Tabla
-        W(D, "cbCampo").SelectedItem = Columna
-        If Estadistico <> "" Then W(D, Estadistico).Checked = True
-        W(D, "btAplicar").PerformClick()
-        For Each B As String In Botones
-            CType(D.Controls.Find(B, True)(0), Button).PerformClick()
+        For Each P As String In Pasos
+            If P.Contains("!") Then
+                W(D, "cbTabla").SelectedIndex = CInt(P.Split("!"c)(0))
+                W(D, "cbCampo").SelectedItem = P.Split("!"c)(1)
+                W(D, "btAplicar").PerformClick()
+            ElseIf P.StartsWith("cbEstad") Then
+                W(D, P).Checked = True
+            Else
+                CType(D.Controls.Find(P, True)(0), Button).PerformClick()
+            End If
         Next
         W(D, "btAceptar").PerformClick()
-    End Sub
-
-    ' Lets the window's timers run until Listo holds (at most a minute).
-    Private Shared Sub Espera(ByVal Listo As Func(Of Boolean))
-        Dim Fin As Date = Now.AddMinutes(1)
-        While Not Listo() AndAlso Now < Fin
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Assert.True(Listo())
     End Sub
 
     ' Page 1's run after its licence checks (btCAPPLAY's VerSystemTest and tmFinCal's SystemTest end
@@ -153,6 +147,20 @@ Public Class WizardTests
         Assert.Equal({2 / 3.0F, 0, 1 / 3.0F}, Enumerable.Range(0, 3).Select(Function(i) Frecs(2, i)))
         W(A, "btRegen").PerformClick()
         Assert.Equal("PAE_FIS(TOT)", SAIGView.Capas(0).FondoAsoc)
+
+        ' Page 3: the exposure table linked by position to the result table (frmSelCol), a column
+        ' computed from both: MIL = PAE_FIS * 1000 / VALFIS gives the per-mil loss 1.75, 1.75, 5.25.
+        A.ContHOJA = 3
+        T.GetMethod("Actualizar_Hoja", Inst).Invoke(A, Nothing)
+        Dialogo(Of frmSelCol)(Sub() W(A, "btAgrVinc").PerformClick(), Sub(D)
+                                                                          W(D, "rbPosicion").Checked = True
+                                                                          W(D, "cbTabla2").SelectedItem = "edificios_Riesgo.dbf"
+                                                                          W(D, "btAceptar").PerformClick()
+                                                                      End Sub)
+        W(A, "cbShapeDest").SelectedIndex = 0
+        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) Formula(D, "MIL", "1!PAE_FIS", "btOpeMat3", "btNum1", "btNum0", "btNum0", "btNum0", "btOpeMat4", "0!VALFIS"))
+        W(A, "btAplicarFun1").PerformClick()
+        Assert.Equal({1.75, 1.75, 5.25}, SAIGView.Capas(0).TablaObjetos.Rows.Cast(Of Data.DataRow).Select(Function(R) Math.Round(CDbl(R("MIL")), 5)))
         A.Close()
 
         ' Discarding the results (confirmed) deletes the outputs and keeps the inputs.
@@ -173,7 +181,7 @@ Public Class WizardTests
         A.ContHOJA = 3
         GetType(frmConfCAL).GetMethod("Actualizar_Hoja", Inst).Invoke(A, Nothing)
         Assert.Equal(0, W(A, "cbShapeDest").SelectedIndex)
-        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) Formula(D, "DOBLE", 0, "VALFIS", "", "btOpeMat3", "btNum2"))
+        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) Formula(D, "DOBLE", "0!VALFIS", "btOpeMat3", "btNum2"))
         W(A, "btAplicarFun1").PerformClick()
         Assert.Equal({2000.0, 4000, 8000}, SAIGView.Capas(0).TablaObjetos.Rows.Cast(Of Data.DataRow).Select(Function(R) CDbl(R("DOBLE"))))
 
@@ -191,7 +199,7 @@ Public Class WizardTests
         Next
         s.Close()
         GetType(frmConfCAL).GetField("NomShaReunion2", Inst).SetValue(A, Zonas & ".shp")
-        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) Formula(D, "TOTAL", 1, "VALFIS", "cbEstad5"))
+        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) Formula(D, "TOTAL", "cbEstad5", "1!VALFIS"))
         W(A, "btAplicarFun2").PerformClick()
         Assert.Equal({3000.0, 4000}, Columna(Zonas & ".shp", "TOTAL"))
         A.Close()

@@ -71,7 +71,7 @@ Partial Public Class frmConfCAL
                     ' 1 for 4 characters gives "Max(". NomComp becomes "Max([3|a!Pop])", the exact
                     ' text (prefix as written, frmCalCam writes "MAX(") later replaced in the
                     ' expression, so a ")" is assumed right after the "]".
-                    If UCase(Mid(lbComAgrup.Items(j), u - Len(FunsAgrup(a)), Len(FunsAgrup(a)))) = UCase(FunsAgrup(a)) Then
+                    If UCase(Mid(lbComAgrup.Items(j), Math.Max(1, u - Len(FunsAgrup(a))), Len(FunsAgrup(a)))) = UCase(FunsAgrup(a)) Then
                         DescFuns(j).Campos(DescFuns(j).Campos.Length - 1).NomComp = Mid(lbComAgrup.Items(j), u - Len(FunsAgrup(a)), Len(FunsAgrup(a))) & DescFuns(j).Campos(DescFuns(j).Campos.Length - 1).NomComp & ")"
                         Exit For
                     End If

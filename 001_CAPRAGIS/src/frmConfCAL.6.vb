@@ -401,7 +401,7 @@ LuegoPreg:
 170:        For l = 0 To SAIGView.Capas.Count
 180:            If (SAIGView.Capas(l).Infraestructura And SAIGView.Capas(l).SelRiesgo) <> 0 Then
 190:                ReDim Preserve ArcSal(ArcSal.Length)
-200:                ArcSal(ArcSal.Length - 1) = LCase$(SAIGView.Capas(l).ShapeAsoc.Archivo)
+200:                ArcSal(ArcSal.Length - 1) = SAIGView.Capas(l).ShapeAsoc.Archivo
 210:                cbArcResul.Items.Add(NomDirCorto(NombreFILE(ArcSal(ArcSal.Length - 1)), 50))
 220:            End If
 230:        Next

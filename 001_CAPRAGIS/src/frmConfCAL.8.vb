@@ -279,7 +279,7 @@ Partial Public Class frmConfCAL
         Dim ListaTablas As String() = ArcPosPro.Clone
         For i = 0 To TabVinAdi.Length - 1
             ReDim Preserve ListaTablas(ListaTablas.Length)
-            ListaTablas(ListaTablas.Length - 1) = UCase(TabVinAdi(i))
+            ListaTablas(ListaTablas.Length - 1) = TabVinAdi(i)
         Next
         bN.Tablas = ListaTablas
         AnchoCombo(bN.cbTabla1)

@@ -60,9 +60,9 @@ Partial Public Class frmConfCAL
 
             ' Looks at the characters just before "[" for a function name, ignoring case, and
             ' widens the key to e.g. "Prom([...])" so the whole call is replaced by its value. The
-            ' ")" must follow "]" directly.
+            ' ")" must follow "]" directly. Start stays at 1 or more for a short field name.
             For k = 0 To FunVal.Length - 1
-                If UCase(Mid(tbComando.Text, i - Len(FunVal(k)), Len(FunVal(k)))) = UCase(FunVal(k)) Then
+                If UCase(Mid(tbComando.Text, Math.Max(1, i - Len(FunVal(k))), Len(FunVal(k)))) = UCase(FunVal(k)) Then
                     NomColaborador(0, UBound(NomColaborador, 2)) = FunVal(k) & NomColaborador(0, UBound(NomColaborador, 2)) & ")"
                     Exit For
                 End If
