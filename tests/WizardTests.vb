@@ -121,10 +121,10 @@ Public Class WizardTests
     End Sub
 
     ' Page 1's run after its licence checks (btCAPPLAY's VerSystemTest and tmFinCal's SystemTest end
-    ' the program here): the calculation's body, then the end timer's joining of results; page 2 reads the result table's statistics
-    ' of PAE_FIS (1.75, 3.5, 21: see RiskEngineTests) and its histogram (3 classes by Sturges' rule:
-    ' 2/3, 0, 1/3), and colours the layer by that result field.
-    ' Discard results then removes the outputs.
+    ' the program here): the calculation's body, then the end timer's joining of results. Page 2
+    ' reads the result table's statistics of PAE_FIS (1.75, 3.5, 21: see RiskEngineTests) and its
+    ' histogram (3 classes by Sturges' rule: 2/3, 0, 1/3), and colours the layer by that field.
+    ' Page 3 computes a column over linked tables; discarding the results then removes the outputs.
     <Fact>
     Public Sub CalculoYEstadisticas()
         Dim A As frmConfCAL = Asistente()
@@ -217,10 +217,10 @@ Public Class WizardTests
         Return V
     End Function
 
-    ' Runs Accion, choosing the folder Ruta in the wizard's folder dialog.
+    ' Runs Accion, choosing the folder Ruta in the wizard's folder dialog (its accept button).
     Private Shared Sub Carpeta(ByVal A As frmConfCAL, ByVal Ruta As String, ByVal Accion As Action)
         W(A, "fbdBuscaDestino").SelectedPath = Ruta
-        Dialogo(Of Form)(Accion, Sub(D) D.Controls.OfType(Of Button).First(Function(B) B.Text = "OK").PerformClick(), "DialogForm")
+        Dialogo(Of Form)(Accion, Sub(D) CType(D.AcceptButton, Button).PerformClick(), "DialogForm")
     End Sub
 
     ' A Surfer grid's values, row by row from the south.
@@ -273,6 +273,8 @@ Public Class WizardTests
             Per.SetItemChecked(i, i < 2)
         Next
         W(A, "tbDelX2").Text = "110.57" : W(A, "tbDelY2").Text = "110.57"
+        ' Without GDAL's tool the export's error box would wait on the worker thread.
+        Assert.True(Environment.GetEnvironmentVariable("PATH").Split(":"c).Any(Function(X) IO.File.Exists(IO.Path.Combine(X, "gdal_translate"))), "gdal_translate (gdal-bin) is needed")
         For Each Formato As String In {"GRD", "AAIGrid"}
             W(A, "cbForExpor").SelectedIndex = Enumerable.Range(0, 9).First(Function(i) CStr(W(A, "cbForExpor").Items(i)).Contains(If(Formato = "GRD", "Surfer", "ASCII")))
             Carpeta(A, Salida, Sub() W(A, "btIniExpor").PerformClick())
