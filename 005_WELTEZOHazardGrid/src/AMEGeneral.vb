@@ -159,11 +159,9 @@ Public MustInherit Class AMEGeneral
 		If numScenario <> mvarCurrentScenarioNumber Then ReadScenario(numScenario)
 		Dim gh As GridHeader = CurrentScenarioGridHeader(numIntensity, numMoment)
 		ReDim Grid(gh.Nx, gh.Ny)
-		Dim dx As Double = (gh.Xhi - gh.Xlo) / Math.Max(gh.Nx - 1, 1)
-		Dim dy As Double = (gh.Yhi - gh.Ylo) / Math.Max(gh.Ny - 1, 1)
 		For i As Integer = 1 To gh.Nx
 			For j As Integer = 1 To gh.Ny
-				Grid(i, j) = GetIntensidad(numScenario, numIntensity, numMoment, New PointType(gh.Xlo + (i - 1) * dx, gh.Ylo + (j - 1) * dy, 0), Nothing)
+				Grid(i, j) = GetIntensidad(numScenario, numIntensity, numMoment, New PointType(gh.Xlo + (i - 1) * gh.Dx, gh.Ylo + (j - 1) * gh.Dy, 0), Nothing)
 			Next
 		Next
 	End Sub

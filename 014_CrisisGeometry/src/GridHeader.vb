@@ -56,13 +56,13 @@ Namespace WELTEZO.FileTypes
 		End Sub
 
 		' Node spacing; 0 for a single node
-		Friend ReadOnly Property Dx() As Double
+		Public ReadOnly Property Dx() As Double
 			Get
 				If Nx > 1 Then Return (Xhi - Xlo) / (Nx - 1) Else Return 0
 			End Get
 		End Property
 
-		Friend ReadOnly Property Dy() As Double
+		Public ReadOnly Property Dy() As Double
 			Get
 				If Ny > 1 Then Return (Yhi - Ylo) / (Ny - 1) Else Return 0
 			End Get
