@@ -6,20 +6,13 @@
 Public Class COMTools
     Implements IDisposable
 
-    Private Shared Activos As New List(Of COMTools)
     Private mvarOwner As Object
 
     Public Sub New(ByVal Owner As Object)
         mvarOwner = Owner
-        SyncLock Activos
-            Activos.Add(Me)
-        End SyncLock
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        SyncLock Activos
-            Activos.Remove(Me)
-        End SyncLock
         mvarOwner = Nothing
     End Sub
 
