@@ -71,62 +71,12 @@ Partial Public Class frmPrincipal
     End Function
 
     ''' <summary>
-    ''' Adds files to the map, as the data explorer does (btCargarDat_Click): a project is opened,
-    ''' grids (.grd, .ame) and shapefiles are added once each.
+    ''' Adds files to the map, one by one as the data explorer does (CargarArchivo).
     ''' </summary>
     Public Sub LoadFiles(ByVal Archivos As String())
-        Dim Cambio As Boolean = False
-        WinOcupada()
         For Each Arch As String In Archivos
-            Select Case UCase(NombreEXT(Arch))
-                Case "CPV"
-                    ActProyectosArbol(Arch)
-                Case "GRD", "AME"
-                    Dim x As Integer
-                    For x = 0 To SAIG.SAIGView.Grillas.Count
-                        If UCase(SAIG.SAIGView.Grillas(x).Archivo) = UCase(Arch) Then Exit For
-                    Next
-                    If x <= SAIG.SAIGView.Grillas.Count Then EstadoMensaje.Text = My.Resources.ModPrin.PrinAdiFilErr3 : Continue For
-                    Dim g As New Grilla(Arch)
-                    If g.Archivo = "" Then
-                        MsgBox(FormatStr(My.Resources.ModPrin.PrinAdiFilErr1 & Arch & My.Resources.ModPrin.PrinAdiFilErr2, 50), MsgBoxStyle.Critical)
-                        Continue For
-                    End If
-                    For x = 0 To SAIG.SAIGView.Grillas.Count
-                        SAIG.SAIGView.Grillas(x).Visible = SAIG.SAIGView.YesNo.No
-                    Next
-                    SAIG.SAIGView.Grillas.Add(g)
-                    g.Paleta.Expandir_Rango = SAIG.SAIGView.TipoPaleta.SinOrden
-                    g.Recalcular()
-                    Cambio = True
-                Case "SHP"
-                    Dim x As Integer
-                    For x = 0 To SAIG.SAIGView.Capas.Count
-                        If SAIG.SAIGView.Capas(x).ShapeAsoc IsNot Nothing AndAlso UCase(SAIG.SAIGView.Capas(x).ShapeAsoc.Archivo) = UCase(Arch) Then Exit For
-                    Next
-                    If x <= SAIG.SAIGView.Capas.Count Then EstadoMensaje.Text = My.Resources.ModPrin.PrinAdiFilCan : Continue For
-                    EstadoMensaje.Text = My.Resources.ModPrin.PrinAdiShape
-                    SAIG.SAIGView.Capas.Add(New Capa(Arch))
-                    Cambio = True
-                Case Else
-                    EstadoMensaje.Text = My.Resources.ModPrin.PrinAdiFilCan2
-            End Select
+            CargarArchivo(Arch)
         Next
-        If Cambio Then
-            Proyecto_Abierto()
-            saigConPLANO.HabilitarRedibujado = True
-            CrearArbolProyACT()
-            Actual_PLANO()
-            CrearArbolCapas()
-            For x As Integer = 0 To UBound(PansCons)
-                PansCons(x).Enabled = True
-            Next
-            saigConPLANO.Enabled = True
-            SAIG.SAIGView.VistaAerea.RedibujarAerea()
-            saigConPLANO.Herramienta = SAIG.SAIGView.Comandos.ObtenerDatos
-        End If
-        pbProgreso.Visible = False
-        WinLibre()
     End Sub
 
     Private Sub mnuAbrProy_Click(sender As Object, e As EventArgs) Handles mnuAbrProy.Click, tsbAbrirProy.Click, btAbrirProy.Click

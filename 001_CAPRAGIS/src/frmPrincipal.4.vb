@@ -10,11 +10,7 @@ Partial Public Class frmPrincipal
 #Region "FRAME ADMINIST. DE PROYECTOS"
 
     Private Sub btCargarDat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btCargarDat.Click
-        Dim x As Integer
-        Dim s As SAIG.SAIGView.Capa
-        Dim g As SAIG.SAIGView.Grilla
         Dim Dat As TreeNode
-        Dim Arch As String
 
         Dat = twExpDatos.SelectedNode
         If IsNothing(Dat) Then
@@ -27,7 +23,17 @@ Partial Public Class frmPrincipal
             EstadoMensaje.Text = My.Resources.ModPrin.PrinAdFilErr
             Exit Sub
         End If
-        Arch = CStr(Dat.Tag)
+        CargarArchivo(CStr(Dat.Tag))
+    End Sub
+
+    ''' <summary>
+    ''' Adds a file to the map: a project is opened, a grid (.grd, .ame) or shapefile is added once.
+    ''' </summary>
+    Private Sub CargarArchivo(ByVal Arch As String)
+        Dim x As Integer
+        Dim s As SAIG.SAIGView.Capa
+        Dim g As SAIG.SAIGView.Grilla
+
         Call WinOcupada()
 
         Select Case UCase(modManFiles.NombreEXT(Arch))
