@@ -53,10 +53,14 @@ Public Class frmNewPROY
     End Sub
 
     Private Sub frmNewPROY_Load(sender As Object, e As EventArgs) Handles Me.Load
-        ' The countries already used group the recent projects (first level of tvExpProy).
+        PaisesUsados(cbPais)
+    End Sub
+
+    ' The countries already used group the recent projects (first level of tvExpProy).
+    Friend Shared Sub PaisesUsados(ByVal Lista As ComboBox)
         If FrmPrin IsNot Nothing Then
             For Each N As TreeNode In FrmPrin.tvExpProy.Nodes
-                If N.Text <> My.Resources.ModPrin.PrinProyPais AndAlso Not cbPais.Items.Contains(N.Text) Then cbPais.Items.Add(N.Text)
+                If N.Text <> My.Resources.ModPrin.PrinProyPais AndAlso Not Lista.Items.Contains(N.Text) Then Lista.Items.Add(N.Text)
             Next
         End If
     End Sub

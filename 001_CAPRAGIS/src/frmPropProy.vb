@@ -48,11 +48,7 @@ Public Class frmPropProy
     End Sub
 
     Private Sub frmPropProy_Load(sender As Object, e As EventArgs) Handles Me.Load
-        If FrmPrin IsNot Nothing Then
-            For Each N As TreeNode In FrmPrin.tvExpProy.Nodes
-                If N.Text <> My.Resources.ModPrin.PrinProyPais AndAlso Not cbPais.Items.Contains(N.Text) Then cbPais.Items.Add(N.Text)
-            Next
-        End If
+        frmNewPROY.PaisesUsados(cbPais)
         tbArchivo.Text = Proyecto.Archivo
         tbNomUsur.Text = Proyecto.Usuar
         cbPais.Text = Proyecto.Pais
