@@ -225,28 +225,32 @@ Partial Public Class SAIGView
             Me.New()
             CapNam = NombreRAIZ(NombreFILE(ArchivoShape))
             PalCOL.Nombre = CapNam
-            ' Shape is set before Open because each figure created by Open reads ShapeAsoc.
-            Shape = New clsShapeFile
-            If Shape.Open(ArchivoShape, Me) Then
-                OrigenDatos = ArchivoShape
-                If Shape.TablaNom <> "" Then
-                    BaseCon = Shape.ConectorBase
-                    SQLComan = Shape.RecordSQL
-                    NomTab = Shape.TablaNom
-                    SETDatos = Shape.DBFDataSET
-                    ActualizarCampos()
-                End If
-                LimMinX = Shape.ShapeMIN.X
-                LimMinY = Shape.ShapeMIN.Y
-                LimMaxX = Shape.ShapeMAX.X
-                LimMaxY = Shape.ShapeMAX.Y
-            Else
-                Shape.Close()
-                Shape = Nothing
-                CapCar = False
-            End If
+            If AbrirShape(ArchivoShape) Then OrigenDatos = ArchivoShape Else CapCar = False
             ConfOBJETOS()
         End Sub
+
+        'Abre el SHP de la capa y toma su tabla y sus límites; si no abre, Shape queda en Nothing
+        Private Function AbrirShape(ByVal ArchivoShape As String) As Boolean
+            ' Shape is set before Open because each figure created by Open reads ShapeAsoc.
+            Shape = New clsShapeFile
+            If Not Shape.Open(ArchivoShape, Me) Then
+                Shape.Close()
+                Shape = Nothing
+                Return False
+            End If
+            If Shape.TablaNom <> "" Then
+                BaseCon = Shape.ConectorBase
+                SQLComan = Shape.RecordSQL
+                NomTab = Shape.TablaNom
+                SETDatos = Shape.DBFDataSET
+                ActualizarCampos()
+            End If
+            LimMinX = Shape.ShapeMIN.X
+            LimMinY = Shape.ShapeMIN.Y
+            LimMaxX = Shape.ShapeMAX.X
+            LimMaxY = Shape.ShapeMAX.Y
+            Return True
+        End Function
 
 #End Region
 

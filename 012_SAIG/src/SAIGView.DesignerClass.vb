@@ -145,26 +145,10 @@ Partial Public Class SAIGView
             OrigenDatos = BuscarFile(OrigenDatos)
             Dim I As Integer
             If OrigenDatos <> "" Then
-                Shape = New clsShapeFile
                 EnviarMensaje(My.Resources.ContRes.ContSAIGTxt34 & NomDirCorto(OrigenDatos, 25))
                 ' If the shapefile fails to open it is dropped; the layer bounds are then not
                 ' taken from it.
-                If Shape.Open(OrigenDatos, Me) Then
-                    If Shape.TablaNom <> "" Then
-                        BaseCon = Shape.ConectorBase
-                        SQLComan = Shape.RecordSQL
-                        NomTab = Shape.TablaNom
-                        SETDatos = Shape.DBFDataSET
-                        ActualizarCampos()
-                    End If
-                    LimMinX = Shape.ShapeMIN.X
-                    LimMinY = Shape.ShapeMIN.Y
-                    LimMaxX = Shape.ShapeMAX.X
-                    LimMaxY = Shape.ShapeMAX.Y
-                Else
-                    Shape.Close()
-                    Shape = Nothing
-                End If
+                AbrirShape(OrigenDatos)
             End If
             CapNam = LeerSTR(Archivo)
             PalCOL.Nombre = CapNam
