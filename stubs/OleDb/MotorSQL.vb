@@ -177,20 +177,13 @@ Friend Class MotorSQL
 
 #Region "Expresiones"
 
-    Private Function Expresion() As Nodo
-        Dim N As Nodo = Conjuncion()
-        Do While Ver() = "OR" AndAlso Clases(Pos) = "w"c
+    ''' <summary>Conditions joined by OR; each a series joined by AND (Operador "AND").</summary>
+    Private Function Expresion(Optional Operador As String = "OR") As Nodo
+        Dim Termino As Func(Of Nodo) = If(Operador = "OR", Function() Expresion("AND"), AddressOf Negacion)
+        Dim N As Nodo = Termino()
+        Do While Ver() = Operador AndAlso Clases(Pos) = "w"c
             Pos += 1
-            N = New Nodo With {.Clase = "b"c, .Valor = "OR", .A = N, .B = Conjuncion()}
-        Loop
-        Return N
-    End Function
-
-    Private Function Conjuncion() As Nodo
-        Dim N As Nodo = Negacion()
-        Do While Ver() = "AND" AndAlso Clases(Pos) = "w"c
-            Pos += 1
-            N = New Nodo With {.Clase = "b"c, .Valor = "AND", .A = N, .B = Negacion()}
+            N = New Nodo With {.Clase = "b"c, .Valor = Operador, .A = N, .B = Termino()}
         Loop
         Return N
     End Function
