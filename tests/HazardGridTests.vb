@@ -20,21 +20,7 @@ Public Class HazardGridTests
     Public Sub AMENormalEscritoYLeidoPorLaFabrica()
         Dim archivo As String = Temporal()
         Try
-            Dim ame As New AMENormal(TipoAmenaza.Sismo, 1, 1, TipoDistribucion.LogNormal, Enumeraciones.TipoVariable.IntensidadesSismo, New MetaDatosCAPRA)
-            ame.OpenWrite(archivo)
-            For s As Integer = 1 To 2
-                Dim g As New ModGRN(Enumeraciones.TipoVariable.IntensidadesSismo, 3, 3, 0, 2, 0, 2, 1.0E+20, -1.0E+20)
-                For i As Integer = 1 To 3
-                    For j As Integer = 1 To 3
-                        g.SetZValue(i, j, 10 * s + i)
-                    Next
-                Next
-                Dim esc As New EscenarioNormal With {.Nombre = "Escenario " & s, .Frecuencia = 0.001 * s}
-                ReDim esc.mvarGrids(1, 1)
-                esc.mvarGrids(1, 1) = g
-                ame.AddScenario(esc)
-            Next
-            ame.Close()
+            Amenaza(archivo, {0.001, 0.002}, 3, 3, 2, 2, Function(s, i) 10 * s + i, "Escenario ")
 
             Dim leido As IAME = AMEFactory.getAME(archivo)
             Assert.IsType(Of AMENormal)(leido)

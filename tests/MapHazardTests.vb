@@ -16,23 +16,7 @@ Public Class MapHazardTests
     Inherits VentanaPrincipal
 
     Private Function Amenaza() As String
-        Dim Archivo As String = IO.Path.Combine(Dir, "amenazas", "sismo.ame")
-        Dim A As New AMENormal(TipoAmenaza.Sismo, 1, 1, TipoDistribucion.LogNormal, Enumeraciones.TipoVariable.IntensidadesSismo, New MetaDatosCAPRA)
-        A.OpenWrite(Archivo)
-        For S As Integer = 1 To 3
-            Dim G As New ModGRN(Enumeraciones.TipoVariable.IntensidadesSismo, 4, 2, 0, 30, 0, 10, 1.0E+20, -1.0E+20)
-            For I As Integer = 1 To 4
-                For J As Integer = 1 To 2
-                    G.SetZValue(I, J, 10 * S + I)
-                Next
-            Next
-            Dim Esc As New EscenarioNormal With {.Nombre = "E" & S, .Frecuencia = 0.01}
-            ReDim Esc.mvarGrids(1, 1)
-            Esc.mvarGrids(1, 1) = G
-            A.AddScenario(Esc)
-        Next
-        A.Close()
-        Return Archivo
+        Return Datos.Amenaza(IO.Path.Combine(Dir, "amenazas", "sismo.ame"), {0.01, 0.01, 0.01}, 4, 2, 30, 10, Function(S, I) 10 * S + I)
     End Function
 
     Private ReadOnly Property Plano As SAIGView

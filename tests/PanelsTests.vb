@@ -51,19 +51,6 @@ Public Class PanelsTests
         Return GetType(frmPrincipal).GetMethod(Nombre, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).Invoke(F, Args)
     End Function
 
-    Private Function Nodos(ByVal Arbol As TreeView) As List(Of TreeNode)
-        Dim L As New List(Of TreeNode)
-        Dim Pila As New Stack(Of TreeNode)(Arbol.Nodes.Cast(Of TreeNode))
-        While Pila.Count > 0
-            Dim N As TreeNode = Pila.Pop()
-            L.Add(N)
-            For Each H As TreeNode In N.Nodes
-                Pila.Push(H)
-            Next
-        End While
-        Return L
-    End Function
-
     ' A new project made in its dialog is in the recent-projects tree under its country; another
     ' project is listed beside it; hovering one shows its mini view; a date opens in the calendar;
     ' the properties dialog changes the description; the other project is removed from the list.
@@ -197,47 +184,42 @@ Public Class PanelsTests
         Assert.False(Capa.TablaObjetos.Columns.Contains("VALOR"))
     End Sub
 
-    ' Hazard at a point (RiskEngineTests' AME: intensity 0.125 x scenario x node column): the curve
+    ' Hazard at a point (Datos.Riesgo's AME: intensity 0.125 x scenario x node column): the curve
     ' over the two scenarios at (2, 1), and its data copied from GrafTmp.tmp.
     <Fact>
     Public Sub AmenazaEnUnPunto()
-        Dim Calc As New RiskEngineTests
-        Try
-            Calc.Proyecto()
-            Dim Ame As String = IO.Path.Combine(Calc.Dir, "sismo.ame")
-            F.LoadFiles({Ame})
-            F.SISINI = True
-            C("cbArcAME").SelectedIndex = 0
-            Assert.Equal(2, C("cbEscAME").Items.Count)
-            Llama("btUbicar_Click", Nothing, Nothing)
-            Assert.True(C("saigConPLANO").ActivarPunto)
-            C("tbLonPunCal").Text = "2"
-            C("tbLatPunCal").Text = "1"
-            C("cbEscAMEGra").Checked = True
-            C("cbIntAME").Text = "PRIMERA"
-            C("cbMomAME").Text = "PRIMERA"
-            Llama("btApliPunCal_Click", C("btApliPunCal"), Nothing)
-            Assert.NotNull(C("pbGrafEspectro").Image)
-            Llama("btCopDatAme_Click", C("btCopDatAme"), Nothing)
-            Dim Filas = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None).Reverse.Take(2).Reverse.Select(Function(L) L.Split(vbTab(0)))
-            Assert.Equal({"1", "2"}, Filas.Select(Function(X) X(0)))
-            Assert.Equal({0.375, 0.75}, Filas.Select(Function(X) CDbl(X(3))))
-        Finally
-            IO.Directory.Delete(Calc.Dir, True)
-        End Try
+        Riesgo(Dir)
+        Dim Ame As String = IO.Path.Combine(Dir, "sismo.ame")
+        F.LoadFiles({Ame})
+        F.SISINI = True
+        C("cbArcAME").SelectedIndex = 0
+        Assert.Equal(2, C("cbEscAME").Items.Count)
+        Llama("btUbicar_Click", Nothing, Nothing)
+        Assert.True(C("saigConPLANO").ActivarPunto)
+        C("tbLonPunCal").Text = "2"
+        C("tbLatPunCal").Text = "1"
+        C("cbEscAMEGra").Checked = True
+        C("cbIntAME").Text = "PRIMERA"
+        C("cbMomAME").Text = "PRIMERA"
+        Llama("btApliPunCal_Click", C("btApliPunCal"), Nothing)
+        Assert.NotNull(C("pbGrafEspectro").Image)
+        Llama("btCopDatAme_Click", C("btCopDatAme"), Nothing)
+        Dim Filas = Clipboard.GetText().Split({vbCrLf}, StringSplitOptions.None).Reverse.Take(2).Reverse.Select(Function(L) L.Split(vbTab(0)))
+        Assert.Equal({"1", "2"}, Filas.Select(Function(X) X(0)))
+        Assert.Equal({0.375, 0.75}, Filas.Select(Function(X) CDbl(X(3))))
     End Sub
 
-    ' The vulnerability viewer on RiskEngineTests' library (classes A and B) and on one function:
+    ' The vulnerability viewer on Datos.Riesgo's library (classes A and B) and on one function:
     ' the listed functions and the points of the physical curve.
     <Fact>
     Public Sub VisorDeVulnerabilidad()
-        Dim Calc As New RiskEngineTests, Actual As String = Environment.CurrentDirectory
+        Dim Actual As String = Environment.CurrentDirectory
         Try
-            Calc.Proyecto()
+            Riesgo(Dir)
             Dim Curvas As New Dictionary(Of String, Object)
             Responde("frmExpVul", Sub(V)
                                       For Each Archivo As String In {"vul.dat", "b.fvu"}
-                                          Assert.True(CType(V, frmExpVul).Open(IO.Path.Combine(Calc.Dir, Archivo)))
+                                          Assert.True(CType(V, frmExpVul).Open(IO.Path.Combine(Dir, Archivo)))
                                           Dim Lista As ListView = D(V, "lvFunIndi")
                                           Dim Biblio As Object = V.GetType.GetField("LibFunVul", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(V)
                                           For Each Fila As ListViewItem In Lista.Items
@@ -252,7 +234,6 @@ Public Class PanelsTests
             Assert.Equal(Curvas("B"), Curvas("0"))
         Finally
             Environment.CurrentDirectory = Actual
-            IO.Directory.Delete(Calc.Dir, True)
         End Try
     End Sub
 
@@ -261,13 +242,13 @@ Public Class PanelsTests
     ' The culture is one Main applies (the premiums are read after their "$").
     <Fact>
     Public Sub ResultadosDelCalculo()
-        Dim Calc As New RiskEngineTests, Cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Dim Cultura = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Try
             Dim Cpr As New WELTEZO.Capra.ClaseProyectoCapra
-            Assert.Single(Cpr.Lee(Calc.Proyecto()))
+            Assert.Single(Cpr.Lee(Riesgo(Dir)))
             Assert.Single(Cpr.ComputeRisk(0.5, 0, ""))
-            Dim Raiz As String = IO.Path.Combine(Calc.Dir, "proyecto")
+            Dim Raiz As String = IO.Path.Combine(Dir, "proyecto")
             Cpr.ResultadosRiesgo.EscribeResultados(Raiz, WELTEZO.LossFunctions.ClaseDePerdida.Total, True)
             Cpr.ResultadosRiesgo.EscribeResultados(Raiz, WELTEZO.LossFunctions.ClaseDePerdida.Humana, True)
             Cpr.Close()
@@ -283,7 +264,6 @@ Public Class PanelsTests
             Assert.Equal(2, Entradas)
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = Cultura
-            IO.Directory.Delete(Calc.Dir, True)
         End Try
     End Sub
 

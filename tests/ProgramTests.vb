@@ -15,69 +15,14 @@ Imports Xunit
 ' the project file (.cpv) with the map it holds, and the batch calculation with its results
 ' window. The tests write their data: shapefiles, a Surfer grid, an AME, a library, a .cpr.
 Public Class ProgramTests
-    Implements IDisposable
-
-    Private ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "h10_" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly Frm As New Form
-    Private ReadOnly Vista As New SAIGView
-
-    Public Sub New()
-        IO.Directory.CreateDirectory(Dir)
-        SAIGView.Capas.Clear()
-        SAIGView.Grillas.Clear()
-        Frm.ClientSize = New Size(320, 240)
-        Vista.Dock = DockStyle.Fill
-        Frm.Controls.Add(Vista)
-        Frm.Show()
-        Application.DoEvents()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        SAIGView.Capas.Clear()
-        SAIGView.Grillas.Clear()
-        Frm.Dispose()
-        Try
-            IO.Directory.Delete(Dir, True)
-        Catch
-        End Try
-    End Sub
-
-    Private Function Zonas() As String
-        Dim b As String = IO.Path.Combine(Dir, "zonas")
-        Dim s As New Shape
-        s.OpenCreate(b, ShapeRecord.ShapeTypes.Polygon, {Nothing, New DBFFieldDescriptor("VALOR", "N"c, 10, 2)})
-        For i As Integer = 0 To 1
-            Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Polygon)
-            Dim x As Double = 20 * i
-            For Each p As PointType In {New PointType(x, 0, 0), New PointType(x, 10, 0), New PointType(x + 10, 10, 0), New PointType(x + 10, 0, 0), New PointType(x, 0, 0)}
-                r.AddPoint(p, 0)
-            Next
-            Dim d As New DBFRecord(True, 1)
-            d.Valor(1) = i + 1
-            s.AddRecord(d, r)
-        Next
-        s.Close()
-        Return b & ".shp"
-    End Function
-
-    Private Function Malla() As String
-        Dim g As New ModGRN(Enumeraciones.TipoVariable.IntensidadesSismo, 3, 3, 0, 40, 0, 20, 0, 8)
-        For i As Integer = 1 To 3
-            For j As Integer = 1 To 3
-                g.SetZValue(i, j, 3 * (j - 1) + i - 1)
-            Next
-        Next
-        Dim a As String = IO.Path.Combine(Dir, "malla.grd")
-        g.WriteToFile(a, VersionesGRNSoportadas.v11)
-        Return a
-    End Function
+    Inherits VistaEnForma
 
     ' A project with a layer and a grid is saved and opened back: the header alone (recent-projects
     ' tree), then with its map; the result tables follow the calculation mode. A file that is not a
     ' project is refused.
     <Fact>
     Public Sub ProyectoGuardadoYAbiertoConSuMapa()
-        Dim shp As String = Zonas(), grd As String = Malla()
+        Dim shp As String = Zonas(Dir), grd As String = Malla(IO.Path.Combine(Dir, "malla.grd"), 0)
         SAIGView.Capas.Add(New SAIGView.Capa(shp))
         SAIGView.Grillas.Add(New SAIGView.Grilla(grd))
         Dim p As New ClsProyCAPRA(Vista)
@@ -126,36 +71,8 @@ Public Class ProgramTests
     ' class A loses I (human I/2) and one element of value 1000 with 10 occupants: expected loss 500
     ' at rate 0.01.
     Private Function Calculo() As String
-        Dim ame As String = IO.Path.Combine(Dir, "sismo.ame")
-        Dim a As New AMENormal(TipoAmenaza.Sismo, 1, 1, TipoDistribucion.LogNormal, Enumeraciones.TipoVariable.IntensidadesSismo, New MetaDatosCAPRA)
-        a.OpenWrite(ame)
-        Dim g As New ModGRN(Enumeraciones.TipoVariable.IntensidadesSismo, 2, 2, 0, 2, 0, 2, 1.0E+20, -1.0E+20)
-        For c As Integer = 0 To 3
-            g.SetZValue(c Mod 2 + 1, c \ 2 + 1, 0.5)
-        Next
-        Dim esc As New EscenarioNormal With {.Nombre = "E1", .Frecuencia = 0.01}
-        ReDim esc.mvarGrids(1, 1)
-        esc.mvarGrids(1, 1) = g
-        a.AddScenario(esc)
-        a.Close()
-        Dim fvu As String = IO.Path.Combine(Dir, "a.fvu"), dat As String = IO.Path.Combine(Dir, "vul.dat")
-        IO.File.WriteAllLines(fvu, {"A", "Fisica", "2", "0 0 0", "1 1 0", "Humana", "2", "0 0 0", "1 0.5 0"})
-        IO.File.WriteAllLines(dat, {"Biblioteca", "1", "A, 1, " & fvu})
-        Dim expo As String = IO.Path.Combine(Dir, "edificios")
-        Dim sh As New Shape
-        sh.OpenCreate(expo, 1, {New DBFFieldDescriptor("VALFIS", "N"c, 12, 2), New DBFFieldDescriptor("VALHUM", "N"c, 8, 0), New DBFFieldDescriptor("SISTEMA", "C"c, 10, 0)})
-        Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Point)
-        r.AddPoint(New PointType(1, 1, 0), 0)
-        Dim d As New DBFRecord(True, 3)
-        d.Valor(1) = 1000.0 : d.Valor(2) = 10.0 : d.Valor(3) = "A"
-        sh.AddRecord(d, r)
-        sh.Close()
-        Dim cpr As String = IO.Path.Combine(Dir, "lote.cpr")
-        IO.File.WriteAllLines(cpr, {Mid("AMENAZAS" & Space(24), 1, 24) & "1", ame, dat, "1",
-                                    Mid("EXPOSICIÓN" & Space(24), 1, 24) & "1", expo & ".dbf",
-                                    Mid("MAPAS_VECTORIALES" & Space(24), 1, 24) & "0",
-                                    Mid("MAPAS_RASTER" & Space(24), 1, 24) & "0"}, System.Text.Encoding.Default)
-        Return cpr
+        Return Cpr(IO.Path.Combine(Dir, "lote.cpr"), Amenaza(IO.Path.Combine(Dir, "sismo.ame"), {0.01}, 2, 2, 2, 2, Function(s, i) 0.5),
+                   Biblioteca(Dir), Exposicion(Dir, {{1.0, 1.0, 1000.0, 10.0, "A"}}))
     End Function
 
     ' The batch run (/R) after its licence check, as frmRunCAPRA.IniCAL_Tick does it: Lee,

@@ -9,57 +9,7 @@ Imports Xunit
 ' (0..10 and 20..30 by 0..10, field VALOR 1 and 2), three points, and a 3 x 3 Surfer grid over
 ' 0..40 x 0..20 with values 0..8.
 Public Class SAIGTests
-    Implements IDisposable
-
-    Private ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "saig" & Guid.NewGuid.ToString("N"))
-    Private ReadOnly Frm As New Form
-    Private ReadOnly Vista As New SAIGView
-
-    Public Sub New()
-        IO.Directory.CreateDirectory(Dir)
-        SAIGView.Capas.Clear()
-        SAIGView.Grillas.Clear()
-        Frm.ClientSize = New Size(420, 320)
-        Vista.Dock = DockStyle.Fill
-        Frm.Controls.Add(Vista)
-        Frm.Show()
-        Application.DoEvents()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        SAIGView.Capas.Clear()
-        SAIGView.Grillas.Clear()
-        Frm.Dispose()
-        Try
-            IO.Directory.Delete(Dir, True)
-        Catch
-        End Try
-    End Sub
-
-    Private Function EscribirShape(Nombre As String, Tipo As ShapeRecord.ShapeTypes, Figuras()() As PointType) As String
-        Dim b As String = IO.Path.Combine(Dir, Nombre)
-        Dim s As New Shape
-        s.OpenCreate(b, Tipo, {Nothing, New DBFFieldDescriptor("VALOR", "N"c, 10, 2)})
-        For i As Integer = 0 To Figuras.Length - 1
-            Dim r As New ShapeRecord(Tipo)
-            For Each p As PointType In Figuras(i)
-                r.AddPoint(p, 0)
-            Next
-            Dim d As New DBFRecord(True, 1)
-            d.Valor(1) = i + 1
-            s.AddRecord(d, r)
-        Next
-        s.Close()
-        Return b & ".shp"
-    End Function
-
-    Private Function Zonas() As String
-        Return EscribirShape("zonas", ShapeRecord.ShapeTypes.Polygon, {Cuadro(0), Cuadro(20)})
-    End Function
-
-    Private Shared Function Cuadro(X As Double) As PointType()
-        Return {New PointType(X, 0, 0), New PointType(X, 10, 0), New PointType(X + 10, 10, 0), New PointType(X + 10, 0, 0), New PointType(X, 0, 0)}
-    End Function
+    Inherits VistaEnForma
 
     Private Function Pixel(X As Double, Y As Double) As Color
         Dim pb As PictureBox = Vista.Controls.OfType(Of PictureBox)().First(Function(c) c.Name = "pbAreaGraf")
@@ -68,12 +18,12 @@ Public Class SAIGTests
 
     <Fact>
     Public Sub CapaDeShapefileConSusObjetosLimitesYTabla()
-        Dim Cap As New SAIGView.Capa(Zonas())
+        Dim Cap As New SAIGView.Capa(Zonas(Dir))
         Assert.Equal(New Single() {0, 0, 30, 10}, New Single() {Cap.LMinX, Cap.LMinY, Cap.LMaxX, Cap.LMaxY})
         Assert.Equal(1, Cap.CapPoliLineas.Count)
         Assert.Equal(2, Cap.TablaObjetos.Rows.Count)
         Assert.Equal({"VALOR"}, Cap.NomDatos)
-        Dim Pun As New SAIGView.Capa(EscribirShape("puntos", ShapeRecord.ShapeTypes.Point,
+        Dim Pun As New SAIGView.Capa(Shapefile(IO.Path.Combine(Dir, "puntos"), ShapeRecord.ShapeTypes.Point,
                                                    {({New PointType(1, 1, 0)}), ({New PointType(5, 2, 0)}), ({New PointType(3, 9, 0)})}))
         Assert.Equal(2, Pun.CapCirculos.Count)
         Assert.Equal(-1, Pun.CapPoliLineas.Count)
@@ -84,7 +34,7 @@ Public Class SAIGTests
     ' it under the centre of the view, which was blank between the squares.
     <Fact>
     Public Sub RedibujarRellenaLosPoligonosYElZoomCambiaLaVista()
-        Dim Cap As New SAIGView.Capa(Zonas())
+        Dim Cap As New SAIGView.Capa(Zonas(Dir))
         Cap.Relleno = Color.Red
         SAIGView.Capas.Add(Cap)
         SAIGView.CentrarVentana(-5, -5, 40, 20)
@@ -157,7 +107,7 @@ Public Class SAIGTests
     ' name, fill and line colours, and its colour palette with its ranges and colours.
     <Fact>
     Public Sub ProyectoGuardadoYAbiertoConservaCapaYPaleta()
-        Dim Cap As New SAIGView.Capa(Zonas())
+        Dim Cap As New SAIGView.Capa(Zonas(Dir))
         Cap.Relleno = Color.Red
         Cap.Color = Color.FromArgb(10, 20, 30)
         Cap.Nombre = "Zonas"

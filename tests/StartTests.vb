@@ -10,15 +10,8 @@ Imports Xunit
 ' controls are Friend, so they are reached by name.
 Public Class StartTests
 
-    Private Shared ReadOnly Modulo As Type = GetType(frmPrincipal).Assembly.GetType("CAPRAGIS.ModPrincipal")
-
-    Private Shared Sub Fija(ByVal Nombre As String, ByVal Valor As Object)
-        Dim C = Modulo.GetField(Nombre)
-        If C IsNot Nothing Then C.SetValue(Nothing, Valor) Else Modulo.GetProperty(Nombre).SetValue(Nothing, Valor)
-    End Sub
-
     Private Shared Sub Llama(ByVal Nombre As String)
-        Modulo.GetMethod(Nombre).Invoke(Nothing, Nothing)
+        VentanaPrincipal.Modulo.GetMethod(Nombre).Invoke(Nothing, Nothing)
     End Sub
 
     Private Shared Function C(ByVal O As Object, ByVal Nombre As String) As Object
@@ -29,17 +22,17 @@ Public Class StartTests
     Private Shared Function Principal() As frmPrincipal
         SAIGView.Capas.Clear()
         SAIGView.Grillas.Clear()
-        Fija("DIR_APP", IO.Path.GetDirectoryName(GetType(frmPrincipal).Assembly.Location))
+        VentanaPrincipal.Fija("DIR_APP", IO.Path.GetDirectoryName(GetType(frmPrincipal).Assembly.Location))
         Dim Ini As New frmInicio
         Dim F As New frmPrincipal
-        Fija("FrmPrin", F)
-        Fija("BaseMotor", C(F, "saigConPLANO").MotorConexionDatos)
+        VentanaPrincipal.Fija("FrmPrin", F)
+        VentanaPrincipal.Fija("BaseMotor", C(F, "saigConPLANO").MotorConexionDatos)
         F.Text = "CAPRA-GIS x64"
         C(F, "mnuTutor").Visible = False : C(F, "mnuRegistrarCOMs").Visible = False : C(F, "tsbAsisCALC").Visible = False
         C(F, "MenuItem12").Visible = False : C(F, "btFindPath").Visible = False : C(F, "mnuVerAsisCalc").Visible = False
         C(F, "PicTmp").BackgroundImage = New Bitmap(120, 120, Imaging.PixelFormat.Format24bppRgb)
-        Fija("GrfTmp", Graphics.FromImage(C(F, "PicTmp").BackgroundImage))
-        Fija("TutorOBJ", New Tutoring)
+        VentanaPrincipal.Fija("GrfTmp", Graphics.FromImage(C(F, "PicTmp").BackgroundImage))
+        VentanaPrincipal.Fija("TutorOBJ", New Tutoring)
         F.CrearArbolDatos()
         F.CrearArbolProyectos()
         Ini.Show(F)
@@ -49,7 +42,7 @@ Public Class StartTests
         Assert.True(C(Ini, "tbVer").Visible AndAlso C(Ini, "pbFondo").Image IsNot Nothing)
         C(F, "pgPropVisual").Height = C(F, "PanCon4").Height - C(F, "pgPropVisual").Top + 10
         SAIGView.VistaAerea = New SAIGView.VisAer(C(F, "pbVisAerea"))
-        Fija("Proyecto", New ClsProyCAPRA(C(F, "saigConPLANO")))
+        VentanaPrincipal.Fija("Proyecto", New ClsProyCAPRA(C(F, "saigConPLANO")))
         Llama("CrearConexExes")
         Ini.Close()
         Ini.Dispose()
@@ -103,7 +96,7 @@ Public Class StartTests
                 Dim Operadores = CType(C(F, Combo), ComboBox).Items.Cast(Of String).ToList
                 Assert.Equal(5, Operadores.Count)
                 For Each Op As String In Operadores
-                    Assert.Equal(Filas(Op), CType(Modulo.GetMethod("IdFiltroTABLE").Invoke(Nothing, {T, 0, Op, "2"}), Integer()).Length)
+                    Assert.Equal(Filas(Op), CType(VentanaPrincipal.Modulo.GetMethod("IdFiltroTABLE").Invoke(Nothing, {T, 0, Op, "2"}), Integer()).Length)
                 Next
             Next
             Assert.Equal({"PRIMERA", "ÚLTIMA"}, CType(C(F, "cbIntAME"), ComboBox).Items.Cast(Of String))
@@ -130,15 +123,7 @@ Public Class StartTests
             Next
         Finally
             C(F, "saigConPLANO").Cambios = False
-            F.Dispose()
-            ' The map control's events are Shared: the window lets go of them.
-            GetType(frmPrincipal).GetProperty("saigConPLANO").SetValue(F, Nothing)
-            Fija("Proyecto", Nothing)
-            Fija("FrmPrin", Nothing)
-            Fija("PansCons", Nothing)
-            SAIGView.VistaAerea = Nothing
-            SAIGView.Capas.Clear()
-            SAIGView.Grillas.Clear()
+            VentanaPrincipal.Cerrar(F)
         End Try
     End Sub
 

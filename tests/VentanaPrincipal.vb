@@ -13,7 +13,7 @@ Imports Xunit
 Public MustInherit Class VentanaPrincipal
     Implements IDisposable
 
-    Protected Shared ReadOnly Modulo As Type = GetType(frmPrincipal).Assembly.GetType("CAPRAGIS.ModPrincipal")
+    Friend Shared ReadOnly Modulo As Type = GetType(frmPrincipal).Assembly.GetType("CAPRAGIS.ModPrincipal")
     Protected ReadOnly Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "h12_" & Guid.NewGuid.ToString("N"))
     Private ReadOnly Proyectos(,) As String = GetAllSettings("CAPRASIG", "PROYECTOS")
     Private ReadOnly Lenguaje As String = GetSetting("CAPRASIG", "CONFIGURACION", "LENGUAJE", "")
@@ -28,7 +28,7 @@ Public MustInherit Class VentanaPrincipal
         Return If(C IsNot Nothing, C.GetValue(Nothing), Modulo.GetProperty(Nombre).GetValue(Nothing))
     End Function
 
-    Protected Shared Sub Fija(ByVal Nombre As String, ByVal Valor As Object)
+    Friend Shared Sub Fija(ByVal Nombre As String, ByVal Valor As Object)
         Dim C = Modulo.GetField(Nombre)
         If C IsNot Nothing Then C.SetValue(Nothing, Valor) Else Modulo.GetProperty(Nombre).SetValue(Nothing, Valor)
     End Sub
@@ -64,16 +64,8 @@ Public MustInherit Class VentanaPrincipal
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        F.Dispose()
+        Cerrar(F)
         RemoveHandler Application.ThreadException, Anota
-        ' The map control's events are Shared: the window lets go of them.
-        GetType(frmPrincipal).GetProperty("saigConPLANO").SetValue(F, Nothing)
-        Fija("Proyecto", Nothing)
-        Fija("FrmPrin", Nothing)
-        Fija("PansCons", Nothing)
-        SAIGView.VistaAerea = Nothing
-        SAIGView.Capas.Clear()
-        SAIGView.Grillas.Clear()
         Try
             DeleteSetting("CAPRASIG", "PROYECTOS")
         Catch
@@ -92,43 +84,40 @@ Public MustInherit Class VentanaPrincipal
         End Try
     End Sub
 
+    ' Closes a main window built with Main's steps and lets go of what they set.
+    Friend Shared Sub Cerrar(ByVal F As frmPrincipal)
+        F.Dispose()
+        ' The map control's events are Shared: the window lets go of them.
+        GetType(frmPrincipal).GetProperty("saigConPLANO").SetValue(F, Nothing)
+        Fija("Proyecto", Nothing)
+        Fija("FrmPrin", Nothing)
+        Fija("PansCons", Nothing)
+        SAIGView.VistaAerea = Nothing
+        SAIGView.Capas.Clear()
+        SAIGView.Grillas.Clear()
+    End Sub
+
     Protected Function Zonas() As String
-        Dim b As String = IO.Path.Combine(Dir, "zonas")
-        Dim s As New Shape
-        s.OpenCreate(b, ShapeRecord.ShapeTypes.Polygon, {Nothing, New DBFFieldDescriptor("VALOR", "N"c, 10, 2)})
-        For i As Integer = 0 To 1
-            Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Polygon)
-            Dim x As Double = 20 * i
-            For Each p As PointType In {New PointType(x, 0, 0), New PointType(x, 10, 0), New PointType(x + 10, 10, 0), New PointType(x + 10, 0, 0), New PointType(x, 0, 0)}
-                r.AddPoint(p, 0)
-            Next
-            Dim d As New DBFRecord(True, 1)
-            d.Valor(1) = i + 1
-            s.AddRecord(d, r)
-        Next
-        s.Close()
-        IO.File.WriteAllText(b & ".xml", "<metadata/>")
-        Return b & ".shp"
+        Dim shp As String = Datos.Zonas(Dir)
+        IO.File.WriteAllText(IO.Path.ChangeExtension(shp, ".xml"), "<metadata/>")
+        Return shp
     End Function
 
     Protected Function Malla() As String
-        Dim g As New ModGRN(Enumeraciones.TipoVariable.IntensidadesSismo, 3, 3, 100, 140, 0, 20, 0, 8)
-        For i As Integer = 1 To 3
-            For j As Integer = 1 To 3
-                g.SetZValue(i, j, 3 * (j - 1) + i - 1)
-            Next
-        Next
-        Dim a As String = IO.Path.Combine(Dir, "amenazas", "malla.grd")
-        g.WriteToFile(a, VersionesGRNSoportadas.v11)
-        Return a
+        Return Datos.Malla(IO.Path.Combine(Dir, "amenazas", "malla.grd"), 100)
     End Function
 
     Protected Function Etiquetas() As List(Of String)
-        Dim L As New List(Of String)
-        Dim Pila As New Stack(Of TreeNode)(CType(C("ArbolCapas"), TreeView).Nodes.Cast(Of TreeNode))
+        Return Nodos(C("ArbolCapas")).Select(Function(N) CStr(N.Tag)).ToList
+    End Function
+
+    ' All the nodes of a tree.
+    Protected Shared Function Nodos(ByVal Arbol As TreeView) As List(Of TreeNode)
+        Dim L As New List(Of TreeNode)
+        Dim Pila As New Stack(Of TreeNode)(Arbol.Nodes.Cast(Of TreeNode))
         While Pila.Count > 0
             Dim N As TreeNode = Pila.Pop()
-            L.Add(CStr(N.Tag))
+            L.Add(N)
             For Each H As TreeNode In N.Nodes
                 Pila.Push(H)
             Next

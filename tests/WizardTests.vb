@@ -8,8 +8,8 @@ Imports WELTEZO.MetadatosCAPRA
 Imports WELTEZO.RandomFunctions
 Imports Xunit
 
-' The calculation wizard (frmConfCAL) on the main window behind the licence check. Inputs as in
-' RiskEngineTests: an AME with two scenarios (frequencies 0.01, 0.002) on a 3 x 3 grid over 0..2 x
+' The calculation wizard (frmConfCAL) on the main window behind the licence check. Inputs: Datos.Riesgo's,
+' as in RiskEngineTests: an AME with two scenarios (frequencies 0.01, 0.002) on a 3 x 3 grid over 0..2 x
 ' 0..2, intensity 0.125 x scenario x node column; library classes A (MDR = I) and B (MDR = I/2);
 ' three points (0,0) A 1000, (1,1) B 2000, (2,0) A 4000.
 Public Class WizardTests
@@ -25,40 +25,10 @@ Public Class WizardTests
     ' The project: hazard and exposure loaded, the exposure layer selected, multi-hazard with the
     ' hazard in event 1, saved as proy.cpv (with Otra, another layer); the wizard shown (not modal).
     Private Function Asistente(Optional ByVal ConVulnerabilidad As Boolean = True, Optional ByVal Otra As String = Nothing) As frmConfCAL
+        Riesgo(Dir)
         Ame = IO.Path.Combine(Dir, "sismo.ame")
-        Dim am As New AMENormal(TipoAmenaza.Sismo, 1, 1, TipoDistribucion.LogNormal, Enumeraciones.TipoVariable.IntensidadesSismo, New MetaDatosCAPRA)
-        am.OpenWrite(Ame)
-        For s As Integer = 1 To 2
-            Dim g As New ModGRN(Enumeraciones.TipoVariable.IntensidadesSismo, 3, 3, 0, 2, 0, 2, 1.0E+20, -1.0E+20)
-            For i As Integer = 1 To 3
-                For j As Integer = 1 To 3
-                    g.SetZValue(i, j, 0.125 * s * i)
-                Next
-            Next
-            Dim esc As New EscenarioNormal With {.Nombre = "E" & s, .Frecuencia = If(s = 1, 0.01, 0.002)}
-            ReDim esc.mvarGrids(1, 1)
-            esc.mvarGrids(1, 1) = g
-            am.AddScenario(esc)
-        Next
-        am.Close()
-        Dim fvuA As String = IO.Path.Combine(Dir, "a.fvu"), fvuB As String = IO.Path.Combine(Dir, "b.fvu")
-        IO.File.WriteAllLines(fvuA, {"A", "Fisica", "2", "0 0 0", "1 1 0", "Humana", "2", "0 0 0", "1 0.5 0"})
-        IO.File.WriteAllLines(fvuB, {"B", "Fisica", "2", "0 0 0", "1 0.5 0", "Humana", "2", "0 0 0", "1 0 0"})
         Dat = IO.Path.Combine(Dir, "vul.dat")
-        IO.File.WriteAllLines(Dat, {"Biblioteca", "2", "A, 1, " & fvuA, "B, 1, " & fvuB})
         Shp = IO.Path.Combine(Dir, "edificios.shp")
-        Dim sh As New Shape
-        sh.OpenCreate(IO.Path.Combine(Dir, "edificios"), 1, {New DBFFieldDescriptor("VALFIS", "N"c, 12, 2), New DBFFieldDescriptor("VALHUM", "N"c, 8, 0), New DBFFieldDescriptor("SISTEMA", "C"c, 10, 0)})
-        Dim datos(,) As Object = {{0.0, 0.0, 1000.0, 10.0, "A"}, {1.0, 1.0, 2000.0, 20.0, "B"}, {2.0, 0.0, 4000.0, 0.0, "A"}}
-        For e As Integer = 0 To 2
-            Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Point)
-            r.AddPoint(New PointType(CDbl(datos(e, 0)), CDbl(datos(e, 1)), 0), 0)
-            Dim d As New DBFRecord(True, 3)
-            d.Valor(1) = datos(e, 2) : d.Valor(2) = datos(e, 3) : d.Valor(3) = datos(e, 4)
-            sh.AddRecord(d, r)
-        Next
-        sh.Close()
-
         F.LoadFiles(If(Otra Is Nothing, {Ame, Shp}, {Ame, Shp, Otra}))
         SAIGView.Grillas(0).SelRiesgo = SAIGView.YesNo.Yes
         If ConVulnerabilidad Then SAIGView.Grillas(0).Vulnerabilidad = Dat
