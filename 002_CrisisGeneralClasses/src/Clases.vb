@@ -2201,13 +2201,13 @@ Public Module Clases
 			Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
 			' Calcula la matriz de escalamiento y traslado
-			EscX = G_Picture1.EscPixels.Width / G_Picture1.EscLogica.Width
+			EscX = G_Picture1.EscalaPixels.Width / G_Picture1.EscalaLogica.Width
 			TrasN = 0.0
-			TrasX = -G_Picture1.EscLogica.Left * EscX
+			TrasX = -G_Picture1.EscalaLogica.Left * EscX
 
-			EscY = G_Picture1.EscPixels.Height / G_Picture1.EscLogica.Height
+			EscY = G_Picture1.EscalaPixels.Height / G_Picture1.EscalaLogica.Height
 			TrasE = 0.0
-			TrasY = -G_Picture1.EscLogica.Top * EscY
+			TrasY = -G_Picture1.EscalaLogica.Top * EscY
 
 			' Crea una matriz con los escalamientos de la grafica
 			Escala = New Drawing2D.Matrix(EscX, TrasN, TrasE, EscY, TrasX, TrasY)
@@ -2820,7 +2820,7 @@ Public Module Clases
 			Next J
 
 			' Calcula la tolerancia en que tiene que caer el punto
-			Rapidez = System.Math.Abs(0.02 * G_P.EscLogica.Height)
+			Rapidez = System.Math.Abs(0.02 * G_P.EscalaLogica.Height)
 
 			' Busca la mas cercana
 			For K = 1 To NumerodeSitios

@@ -10,18 +10,6 @@ Namespace Global.Crisis.Graph
         Public Class GRAPH_MOS
             Inherits Crisis.Graph2.GraficaWELTEZO
 
-            Public ReadOnly Property EscPixels() As System.Drawing.Rectangle
-                Get
-                    Return EscalaPixels
-                End Get
-            End Property
-
-            Public ReadOnly Property EscLogica() As System.Drawing.RectangleF
-                Get
-                    Return EscalaLogica
-                End Get
-            End Property
-
             Public Sub PolyArreglo(ByVal P As System.Windows.Forms.PictureBox, ByVal x As Double(), ByVal y As Double(), ByVal N As Integer,
                                    ByVal ColorFrontera As System.Drawing.Color, ByVal ColorRelleno As System.Drawing.Color,
                                    ByVal Ancho As Integer, ByVal Hatch As Boolean, ByVal Relleno As Boolean)
