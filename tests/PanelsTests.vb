@@ -142,7 +142,7 @@ Public Class PanelsTests
 
     ' A layer's table in its tab; the record's object is selected and framed; the layer is
     ' coloured by a numeric column; the visible table exported to DBF, CSV and MDB and read back;
-    ' the layer saved as a new shapefile; a column dropped.
+    ' the layer saved as a new shapefile; a column dropped from the table and the grid.
     <Fact>
     Public Sub TablaDeAtributos()
         F.LoadFiles({Zonas()})
@@ -166,6 +166,7 @@ Public Class PanelsTests
         Menu.Items.Cast(Of ToolStripItem).First(Function(X) X.Text = "VALOR").PerformClick()
         Menu.Close()
         Assert.Equal("VALOR", Capa.FondoAsoc)
+        Assert.Equal("Capa coloreada por el campo seleccionado.", C("EstadoMensaje").Text)
 
         For Each Ext As String In {"dbf", "csv", "mdb"}
             Llama("ExportarTabla", Grilla, Capa, IO.Path.Combine(Dir, "tabla." & Ext))
@@ -182,6 +183,7 @@ Public Class PanelsTests
         Menu.Items.Cast(Of ToolStripItem).First(Function(X) X.Text = "VALOR").PerformClick()
         Menu.Close()
         Assert.False(Capa.TablaObjetos.Columns.Contains("VALOR"))
+        Assert.Equal(Capa.TablaObjetos.Columns.Cast(Of DataColumn).Select(Function(X) X.ColumnName).OrderBy(Function(X) X), Grilla.TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle).Select(Function(X) X.MappingName).OrderBy(Function(X) X))
     End Sub
 
     ' Hazard at a point (Datos.Riesgo's AME: intensity 0.125 x scenario x node column): the curve

@@ -352,7 +352,7 @@ Partial Public Class frmPrincipal
                     Beep()
                     EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt50
                 Else
-                    EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt49
+                    EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt49A
                 End If
             End If
 
@@ -480,10 +480,10 @@ Partial Public Class frmPrincipal
 
         dataGrid = dataGridCap.TablaAsociada
 
-        'Elimino columnas auxiliares al momento de guardar los datos.
-        While dataGrid.TableStyles(0).GridColumnStyles.Count > dataGridCap.ShapeAsoc.DBFDataSET.Tables(0).Columns.Count
-            dataGrid.TableStyles(0).GridColumnStyles.Remove(dataGrid.TableStyles(0).GridColumnStyles.Item(dataGrid.TableStyles(0).GridColumnStyles.Count - 1))
-        End While
+        'Elimino los estilos de las columnas que ya no están en la tabla.
+        For Each Estilo As DataGridColumnStyle In dataGrid.TableStyles(0).GridColumnStyles.Cast(Of DataGridColumnStyle).ToArray
+            If Not dataGridCap.ShapeAsoc.DBFDataSET.Tables(0).Columns.Contains(Estilo.MappingName) Then dataGrid.TableStyles(0).GridColumnStyles.Remove(Estilo)
+        Next
 
     End Sub
 
