@@ -619,7 +619,7 @@ Private Sub ExecutarExtras(ByVal sender As Object, ByVal e As System.EventArgs)
     Dim N As String
     Dim PropH As New Process
     Dim GrupoArch As String
-    Dim BuscaGrupo() As String = {"HERR_CALC", "HERR_AMEN", "HYPERLINK"}
+    Dim BuscaGrupo() As String = {"HERR_CALC", "HERR_AMEN", "HERR_VUL", "HERR_RIE", "HYPERLINK"}
 
     Dim DeskDir As String
 
