@@ -1,0 +1,106 @@
+Imports System.Windows.Forms
+Imports CAPRAGIS
+Imports Xunit
+
+' The Tools menu's linked tools and hyperlinks, the table export's dialog and F1, in the main
+' window behind the licence check. A window that a handler opens modally is answered by Responde.
+Public Class ToolsMenuTests
+    Inherits VentanaPrincipal
+
+    ' When a modal window other than the main one opens, Accion acts on it; then it is closed with
+    ' the given result.
+    Private Sub Responde(ByVal Accion As Action(Of Form), ByVal Resultado As DialogResult)
+        Dim Reloj As New Timer With {.Interval = 50}
+        AddHandler Reloj.Tick, Sub()
+                                   Dim V As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X IsNot F AndAlso X.Visible AndAlso X.Modal)
+                                   If V Is Nothing Then Return
+                                   Reloj.Stop()
+                                   Reloj.Dispose()
+                                   If Accion IsNot Nothing Then Accion(V)
+                                   If V.Visible Then V.DialogResult = Resultado
+                               End Sub
+        Reloj.Start()
+    End Sub
+
+    ' Runs Prueba and puts the linked tools' and hyperlinks' settings back as they were.
+    Private Sub Vinculos(ByVal Prueba As Action)
+        Dim Antes(,) As String = GetAllSettings("CAPRASIG", "CONFIGURACION")
+        Try
+            Prueba()
+        Finally
+            Dim Ahora(,) As String = GetAllSettings("CAPRASIG", "CONFIGURACION")
+            For I As Integer = 0 To If(Ahora Is Nothing, -1, Ahora.GetUpperBound(0))
+                If Ahora(I, 0) Like "*HERR_*" Or Ahora(I, 0) Like "*HYPERLINK*" Then DeleteSetting("CAPRASIG", "CONFIGURACION", Ahora(I, 0))
+            Next
+            For I As Integer = 0 To If(Antes Is Nothing, -1, Antes.GetUpperBound(0))
+                If Antes(I, 0) Like "*HERR_*" Or Antes(I, 0) Like "*HYPERLINK*" Then SaveSetting("CAPRASIG", "CONFIGURACION", Antes(I, 0), Antes(I, 1))
+            Next
+        End Try
+    End Sub
+
+    ' A vulnerability tool whose file is missing: Yes to the question takes it off the menu and out
+    ' of the settings; the group's default entry stays.
+    <Fact>
+    Public Sub HerramientaSinArchivoSeQuita()
+        Vinculos(Sub()
+                     C("miElimTodVul").PerformClick()
+                     F.AdicionarVinculo("HERR_VUL", IO.Path.Combine(Dir, "Falta.exe"))
+                     Dim Menu As ToolStripMenuItem = C("tsmiVul")
+                     Assert.Equal(2, Menu.DropDownItems.Count)
+                     Responde(Nothing, DialogResult.Yes)
+                     Menu.DropDownItems(1).PerformClick()
+                     Assert.Equal(1, Menu.DropDownItems.Count)
+                     Assert.Equal("1", GetSetting("CAPRASIG", "CONFIGURACION", "TOT_HERR_VUL"))
+                     Assert.Equal("", GetSetting("CAPRASIG", "CONFIGURACION", "HERR_VUL2"))
+                 End Sub)
+        Assert.Empty(Errores)
+    End Sub
+
+    ' Add hyperlink: the address typed in its box is checked and becomes an entry of the menu.
+    <Fact>
+    Public Sub HipervinculoSeAgrega()
+        Vinculos(Sub()
+                     Responde(Sub(V) V.Controls.OfType(Of TextBox).Single.Text = "http://www.example.org", DialogResult.OK)
+                     C("miAdiHiper").PerformClick()
+                     Dim Menu As ToolStripMenuItem = C("tsmiHyp")
+                     Assert.Equal("http://www.example.org", Menu.DropDownItems(Menu.DropDownItems.Count - 1).Tag)
+                 End Sub)
+        Assert.Empty(Errores)
+    End Sub
+
+    ' Exporting a layer's table offers the types its handler writes.
+    <Fact>
+    Public Sub ExportarTablaOfreceSusTipos()
+        F.LoadFiles({Zonas()})
+        If Not C("pnGridDat").Visible Then C("tsbVisDat").PerformClick()
+        CType(C("tabDatos"), TabControl).SelectedIndex = 0
+        Responde(Nothing, DialogResult.Cancel)
+        C("tsmSoloTabla").PerformClick()
+        Dim Filtro() As String = CType(C("sfdSaveFile"), SaveFileDialog).Filter.Split("|"c)
+        Assert.Equal({"*.dbf", "*.csv", "*.mdb"}, Filtro.Where(Function(X, I) I Mod 2 = 1))
+        Assert.Empty(Errores)
+    End Sub
+
+    ' F1 makes the Help menu's call: Mono hands the help file to the viewer MONO_HELP_VIEWER names,
+    ' here a script that writes down its argument.
+    <Fact>
+    Public Sub F1AbreLaAyuda()
+        Dim Visor As String = IO.Path.Combine(Dir, "visor.sh"), Nota As String = IO.Path.Combine(Dir, "ayuda.txt")
+        IO.File.WriteAllText(Visor, "#!/bin/sh" & vbLf & "echo ""$1"" > """ & Nota & """" & vbLf)
+        Process.Start("chmod", "+x " & Visor).WaitForExit()
+        Dim Antes As String = Environment.GetEnvironmentVariable("MONO_HELP_VIEWER")
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Visor)
+        Try
+            Dim Tecla As Message = Message.Create(F.Handle, &H100, New IntPtr(Keys.F1), IntPtr.Zero)
+            F.PreProcessMessage(Tecla)
+            Dim Hasta As Date = Now.AddSeconds(10)
+            While Not (IO.File.Exists(Nota) AndAlso New IO.FileInfo(Nota).Length > 0) AndAlso Now < Hasta
+                Threading.Thread.Sleep(100)
+            End While
+            Assert.Equal(CType(C("hpAyuda"), HelpProvider).HelpNamespace.Replace("\", "/"), IO.File.ReadAllText(Nota).Trim)
+        Finally
+            Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", Antes)
+        End Try
+    End Sub
+
+End Class
