@@ -72,10 +72,10 @@ Public Class FuncionDeVulnerabilidad
             ' first three fields are read. A line with fewer than three fields throws, so a
             ' decimal comma cannot be used.
             words = sr.ReadLine.Split(delimiter, StringSplitOptions.RemoveEmptyEntries)
-            ' CDbl parses with the current culture.
-            Intensity(i) = CDbl(words(0))
-            MDR(i) = CDbl(words(1))
-            StdDev(i) = CDbl(words(2))
+            ' The files write "." as the decimal separator, whatever the culture.
+            Intensity(i) = Double.Parse(words(0), Globalization.CultureInfo.InvariantCulture)
+            MDR(i) = Double.Parse(words(1), Globalization.CultureInfo.InvariantCulture)
+            StdDev(i) = Double.Parse(words(2), Globalization.CultureInfo.InvariantCulture)
         Next
 
     End Sub
