@@ -135,9 +135,10 @@ Partial Public Class frmConfCAL
         ReDim ShapesVin(TabZonas.Length - 1)
         For j = 0 To TabZonas.Length - 1
             For i = 0 To SAIGView.Capas.Count
-                ' Reuses the shape already loaded by a view layer. The file is opened only when no
-                ' layer matches, which shows as i running past Capas.Count.
-                If UCase(NombreRAIZ(TabZonas(j))) = UCase(NombreRAIZ(SAIGView.Capas(i).ShapeAsoc.Archivo)) Then
+                ' Reuses the shape already loaded by a view layer, also for the layer's result table
+                ' (Proyecto.ArchivoSalida), which has no shapes of its own. The file is opened only
+                ' when no layer matches, which shows as i running past Capas.Count.
+                If UCase(NombreRAIZ(TabZonas(j))) = UCase(NombreRAIZ(SAIGView.Capas(i).ShapeAsoc.Archivo)) Or Array.IndexOf(Proyecto.ArchivoSalida(SAIGView.Capas(i)), TabZonas(j)) >= 0 Then
                     ShapesVin(j) = SAIGView.Capas(i).ShapeAsoc
                     Exit For
                 End If
@@ -385,7 +386,8 @@ Partial Public Class frmConfCAL
                     ' released.
                     Call ModPrincipal.Table2DBF(TabVinDBF(0), NombreRAIZ(NomShaReunion2) & ".DBF", True)
                 End If
-                ShapesVin(i).Close()
+                ' A layer's shapes, lent to its result table, stay open.
+                If ShapesVin(i).Archivo = TabZonas(i) Then ShapesVin(i).Close()
 
                 DadaptDatos(i).Dispose()
                 TabVinDBF(i).Dispose()
