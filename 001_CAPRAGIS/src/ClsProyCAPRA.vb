@@ -219,6 +219,12 @@ Public Class ClsProyCAPRA
             RaiseEvent Avance(0.2)
             ' SAIGView counts file positions from 1.
             If Plano IsNot Nothing Then Plano.Save(NomArchivo, CInt(Inicio + 1))
+            ' Columns computed on a loaded layer (CambiosDBF) go to its .dbf.
+            For I As Integer = 0 To SAIG.SAIGView.Capas.Count
+                With SAIG.SAIGView.Capas(I)
+                    If .ShapeAsoc IsNot Nothing AndAlso .ShapeAsoc.CambiosDBF AndAlso Table2DBF(.TablaObjetos, NombreRAIZ(.ShapeAsoc.Archivo) & ".dbf", True) Then .ShapeAsoc.CambiosDBF = False
+                End With
+            Next
             mArchivo = NomArchivo
             mSoloLectura = False
             mCambios = False
