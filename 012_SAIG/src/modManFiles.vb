@@ -115,9 +115,8 @@ Public Module modManFiles
                 End If
                 ' El directorio temporal existe o se ha creado uno nuevo
                 ArchTMP =
-                    IO.Path.Combine(DIRTMP, Format(Now, "HHmmssff") & ".dbf")    ' Path del archivo con el nombre temporal
-                ' The temp name comes from the clock to hundredths of a second: 14:03:07.25 gives
-                ' "14030725.dbf".
+                    IO.Path.Combine(DIRTMP, IO.Path.ChangeExtension(IO.Path.GetRandomFileName(), ".dbf"))    ' Path del archivo con el nombre temporal
+                ' Each copy gets a random 8.3 name, e.g. "k3fz0qwm.dbf".
                 My.Computer.FileSystem.CopyFile(Original, ArchTMP)           ' Se copia el archivo con el nuevo nombre
                 TEMPORAL = My.Computer.FileSystem.GetFileInfo(Original)   ' Se obtiene la información del archivo
                 ' Entries are only appended, never removed, for the life of the process.
