@@ -117,7 +117,7 @@ Public Class SAIGTests
         Dim Arch As String = IO.Path.Combine(Dir, "plano.saig")
         Vista.Save(Arch, 1)
         Vista.Close()
-        Assert.True(Vista.Open(Arch, 1, 2))
+        Assert.True(Vista.Open(Arch, 1, 3))
         Dim Leida As SAIGView.Capa = SAIGView.Capas(0)
         Assert.Equal("Zonas", Leida.Nombre)
         Assert.Equal(1, Leida.CapPoliLineas.Count)

@@ -25,7 +25,7 @@ Public Class ClsProyCAPRA
     Public Event Cerrado()
 
     Private Const Firma As String = "CAPRA-CPV"
-    Private Const VersionArchivo As Single = 2
+    Private Const VersionArchivo As Single = 3
     Private Const AnchoMiniVista As Integer = 240
 
     Private Plano As SAIG.SAIGView

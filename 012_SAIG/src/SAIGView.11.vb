@@ -452,6 +452,7 @@ Otro:
             GuardaSTR(Archivo, DirUbi)
             FilePut(Archivo, DegCAPA)
             FilePut(Archivo, RiesgoSel)
+            FilePut(Archivo, TipInfra)
             FilePut(Archivo, VerID)
             FilePut(Archivo, VerTag)
             FilePut(Archivo, TransFondo)

@@ -213,6 +213,8 @@ Partial Public Class SAIGView
                 DirUbi = LeerSTR(Archivo)
                 FileGet(Archivo, DegCAPA)
                 FileGet(Archivo, RiesgoSel)
+                ' Project files before version 3 carry no exposure flag (TipInfra).
+                If VersionFile > 2 Then FileGet(Archivo, TipInfra)
                 FileGet(Archivo, VerID)
                 FileGet(Archivo, VerTag)
                 FileGet(Archivo, TransFondo)
