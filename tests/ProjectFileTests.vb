@@ -14,6 +14,23 @@ Public Class ProjectFileTests
         Return O.GetType().GetProperty(Nombre, Inst).GetValue(O, Nothing)
     End Function
 
+    ' Runs Accion while a timer answers each message box it shows with Respuesta; the number of
+    ' boxes answered.
+    Private Shared Function Mensajes(ByVal Accion As Action, ByVal Respuesta As DialogResult) As Integer
+        Dim N As Integer = 0
+        Dim Tm As New Timer With {.Interval = 100}
+        AddHandler Tm.Tick, Sub()
+                                For Each D As Form In Application.OpenForms.Cast(Of Form).Where(Function(X) X.Visible And X.GetType.Name = "MessageBoxForm").ToList
+                                    D.DialogResult = Respuesta
+                                    N += 1
+                                Next
+                            End Sub
+        Tm.Start()
+        Accion()
+        Tm.Dispose()
+        Return N
+    End Function
+
     ' A computed project (Datos.Riesgo's, as WizardTests: its exposure layer marked and selected)
     ' saved and opened again: the wizard still lists the exposure layer, the results are joined
     ' to it again and discarding them deletes its result table.
@@ -48,16 +65,28 @@ Public Class ProjectFileTests
         Assert.Contains("PAE_FIS(TOT)", SAIGView.Capas(0).TablaObjetos.Columns.Cast(Of Data.DataColumn).Select(Function(X) X.ColumnName))
         Dim Tabla As String = IO.Path.Combine(Dir, "edificios_Riesgo.dbf")
         Assert.True(IO.File.Exists(Tabla))
-        Dim Confirma As New Timer With {.Interval = 100}
-        AddHandler Confirma.Tick, Sub()
-                                      Dim D As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X.Visible And X.GetType.Name = "MessageBoxForm")
-                                      If D IsNot Nothing Then D.DialogResult = DialogResult.Yes
-                                  End Sub
-        Confirma.Start()
-        F.btCAPDESP_Click(Nothing, Nothing)
-        Confirma.Dispose()
+        Mensajes(Sub() F.btCAPDESP_Click(Nothing, Nothing), DialogResult.Yes)
         Assert.Equal(0, P.Totalcálculo)
         Assert.False(IO.File.Exists(Tabla))
+    End Sub
+
+    ' A project exported to a folder, opened from there once the originals are moved away, reads
+    ' the folder's own files (the grid in the folder of its folder's name) and asks for none.
+    <Fact>
+    Public Sub ProyectoExportadoAbreDesdeSuCarpeta()
+        F.LoadFiles({Zonas(), Malla()})
+        Assert.True(M("Proyecto").Save(IO.Path.Combine(Dir, "proyecto.cpv")))
+        Dim Carpeta As String = IO.Path.Combine(Dir, "copia")
+        Assert.True(F.ExportarProyecto(Carpeta, False))
+        Assert.True(F.CerrarPROYECTO())
+        IO.Directory.Move(IO.Path.Combine(Dir, "amenazas"), IO.Path.Combine(Dir, "movidas"))
+        For Each A As String In IO.Directory.GetFiles(Dir, "zonas.*")
+            IO.File.Delete(A)
+        Next
+        Assert.Equal(0, Mensajes(Sub() F.AbrirPROYECTO(IO.Path.Combine(Carpeta, "proyecto.cpv"), False), DialogResult.No))
+        Assert.Equal(IO.Path.Combine(Carpeta, "zonas.shp"), SAIGView.Capas(0).ShapeAsoc.Archivo.Replace("\", "/"))
+        Assert.Equal(2, SAIGView.Capas(0).TablaObjetos.Rows.Count)
+        Assert.Equal(IO.Path.Combine(Carpeta, "amenazas", "malla.grd"), SAIGView.Grillas(0).Archivo.Replace("\", "/"))
     End Sub
 
 End Class

@@ -281,6 +281,9 @@ Public Class ClsProyCAPRA
             mCambios = False
             If Cargar Then
                 RaiseEvent Avance(0.1)
+                ' Files no longer at their stored paths are looked for in the project's own folder
+                ' (beside the .cpv or in a folder of their folder's name, as the export lays them).
+                SAIG.SAIGView.DirBusqueda = {NombreDIR(NomArchivo)}
                 If Not Plano.Open(NomArchivo, CInt(Inicio + 1), Version) Then
                     RaiseEvent Mensaje("")
                     Return False
