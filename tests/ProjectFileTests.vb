@@ -89,4 +89,14 @@ Public Class ProjectFileTests
         Assert.Equal(IO.Path.Combine(Carpeta, "amenazas", "malla.grd"), SAIGView.Grillas(0).Archivo.Replace("\", "/"))
     End Sub
 
+    ' A project holding a grid, opened, is unchanged: closing it asks nothing.
+    <Fact>
+    Public Sub ProyectoConMallaAbiertoSinCambios()
+        F.LoadFiles({Malla()})
+        Dim Cpv As String = IO.Path.Combine(Dir, "proyecto.cpv")
+        Assert.True(M("Proyecto").Save(Cpv))
+        F.AbrirPROYECTO(Cpv, False)
+        Assert.Equal(0, Mensajes(Sub() F.CerrarPROYECTO(), DialogResult.Cancel))
+    End Sub
+
 End Class
