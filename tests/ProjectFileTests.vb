@@ -99,4 +99,20 @@ Public Class ProjectFileTests
         Assert.Equal(0, Mensajes(Sub() F.CerrarPROYECTO(), DialogResult.Cancel))
     End Sub
 
+    ' A project file given on the command line, followed through Main's steps after the licence
+    ' check (LeerComandos, then ActProyectosArbol), opens under its own text: its folder Riesgo is
+    ' no /R switch, and the lower-case /nologo is a switch.
+    <Fact>
+    Public Sub ProyectoDeLaLineaDeComandos()
+        IO.Directory.CreateDirectory(IO.Path.Combine(Dir, "Riesgo"))
+        Dim Cpv As String = IO.Path.Combine(Dir, "Riesgo", "Proyecto.cpv")
+        Assert.True(M("Proyecto").Save(Cpv))
+        Assert.True(F.CerrarPROYECTO())
+        Dim Args As Object() = {"/nologo """ & Cpv & """", Nothing, True}
+        Dim Linea As String = Modulo.GetMethod("LeerComandos").Invoke(Nothing, Args)
+        Assert.Equal({Cpv, Nothing, False}, {Linea, Args(1), Args(2)})
+        Assert.True(F.ActProyectosArbol(Linea))
+        Assert.Equal(Cpv, M("Proyecto").Archivo)
+    End Sub
+
 End Class

@@ -42,9 +42,8 @@ Sub Main()
 
     Dim I As Integer
     Dim EsperaPub As Single
-    ' Upper-cased so that the switch tests ignore case. The path left after the switches is
-    ' upper-cased too.
-    Dim ComLine As String = UCase(Command())
+    ' The command line with its own text; LeerComandos matches the switches ignoring case.
+    Dim ComLine As String = Command()
     Dim IntCOM As Integer
     Dim FilCOM As String
     Dim SigProy As String
@@ -83,38 +82,15 @@ Sub Main()
     
     'COMANDOS DE EJECUCIÓN DE CAPRA DESDE LA LÍNEA DE COMANDOS
     
-    If InStr(ComLine, "/R") > 0 Then
-        Dim DirTmp As String
-        ' Everything after the first "/R" in the line is taken as the .cpr file to run, with
-        ' quotes removed and spaces trimmed. For example, /R "C:\P\X.CPR" gives C:\P\X.CPR.
-        DirTmp = Mid(ComLine, InStr(ComLine, "/R") + 2)
+    Dim DirTmp As String = Nothing
+    ComLine = LeerComandos(ComLine, DirTmp, BandLogoPub)
+    If DirTmp IsNot Nothing Then
         Dim frmTmp As New frmRunCAPRA
-        
-        DirTmp = modManFiles.BuscaReemplaza(DirTmp, Chr(34), "")
-        DirTmp = Trim(DirTmp)
-        
         frmTmp.FileCpr = DirTmp
         ' Batch mode never creates the main window. End stops the process once the run dialog
         ' closes.
         frmTmp.ShowDialog()
         End
-    Else
-        
-        'DEFINICIÓN DE COMANDOS DE INICIALIZACIÓN DE LA APLICACIÓN
-        '=========================================================
-        
-        If InStr(ComLine, "/NOLOGO") > 0 Then
-            ' Switches are removed from ComLine so that any remaining text can be opened as a
-            ' project file at the end of Main.
-            ComLine = modManFiles.BuscaReemplaza(ComLine, "/NOLOGO", "")
-            BandLogoPub = False
-        End If
-       
-        If InStr(ComLine, "/SEGUROS") > 0 Then
-            ComLine = modManFiles.BuscaReemplaza(ComLine, "/SEGUROS", "")
-            TIPOSEGURO = True
-        End If
-       
     End If
     
 
@@ -331,7 +307,6 @@ Sub Main()
     ' The remaining command text, without quotes, is opened as a project only if such a file
     ' exists.
     If ComLine <> "" Then
-        ComLine = modManFiles.BuscaReemplaza(ComLine, Chr(34), "")
         If My.Computer.FileSystem.FileExists(ComLine) Then
             FrmPrin.Visible = True
             FrmPrin.ActProyectosArbol(ComLine)
@@ -387,6 +362,30 @@ Sub Main()
     
     End
 End Sub
+
+''' <summary>
+''' The command line's switches, matched ignoring case: everything after /R (a word of its own, so
+''' that a folder such as /home/user/Riesgo is none), without quotes and spaces, is the .cpr file to
+''' run in batch mode (Lote; Nothing without /R); /NOLOGO clears Logo; /SEGUROS sets TIPOSEGURO.
+''' Returns the rest, without quotes and spaces, with its own text: the project file to open.
+''' For example, /nologo "/home/ana/Riesgo/P.cpv" gives /home/ana/Riesgo/P.cpv.
+''' </summary>
+Public Function LeerComandos(ByVal ComLine As String, ByRef Lote As String, ByRef Logo As Boolean) As String
+    Dim PosR As Integer = InStr(" " & UCase(ComLine) & " ", " /R ")
+    If PosR > 0 Then
+        Lote = Trim(modManFiles.BuscaReemplaza(Mid(ComLine, PosR + 2), Chr(34), ""))
+        Return ""
+    End If
+    If InStr(1, ComLine, "/NOLOGO", CompareMethod.Text) > 0 Then
+        ComLine = Replace(ComLine, "/NOLOGO", "", Compare:=CompareMethod.Text)
+        Logo = False
+    End If
+    If InStr(1, ComLine, "/SEGUROS", CompareMethod.Text) > 0 Then
+        ComLine = Replace(ComLine, "/SEGUROS", "", Compare:=CompareMethod.Text)
+        TIPOSEGURO = True
+    End If
+    Return Trim(modManFiles.BuscaReemplaza(ComLine, Chr(34), ""))
+End Function
 
 ''' <summary>
 ''' Writes this executable's FEATURE_BROWSER_EMULATION value under HKCU. The embedded WebBrowser
