@@ -14,13 +14,13 @@ Public Class ProjectFileTests
         Return O.GetType().GetProperty(Nombre, Inst).GetValue(O, Nothing)
     End Function
 
-    ' Runs Accion while a timer answers each message box it shows with Respuesta; the number of
-    ' boxes answered.
-    Private Shared Function Mensajes(ByVal Accion As Action, ByVal Respuesta As DialogResult) As Integer
+    ' Runs Accion while a timer answers each message box (or dialog of the form type Tipo) it shows
+    ' with Respuesta; the number of boxes answered.
+    Private Shared Function Mensajes(ByVal Accion As Action, ByVal Respuesta As DialogResult, Optional ByVal Tipo As String = "MessageBoxForm") As Integer
         Dim N As Integer = 0
         Dim Tm As New Timer With {.Interval = 100}
         AddHandler Tm.Tick, Sub()
-                                For Each D As Form In Application.OpenForms.Cast(Of Form).Where(Function(X) X.Visible And X.GetType.Name = "MessageBoxForm").ToList
+                                For Each D As Form In Application.OpenForms.Cast(Of Form).Where(Function(X) X.Visible And X.GetType.Name = Tipo).ToList
                                     D.DialogResult = Respuesta
                                     N += 1
                                 Next
@@ -113,6 +113,21 @@ Public Class ProjectFileTests
         Assert.Equal({Cpv, Nothing, False}, {Linea, Args(1), Args(2)})
         Assert.True(F.ActProyectosArbol(Linea))
         Assert.Equal(Cpv, M("Proyecto").Archivo)
+    End Sub
+
+    ' The example project that ships in Plantillas is listed in the Project menu and opens from
+    ' there with its layer, read-only: Save goes to Save As (its dialog cancelled here) and the
+    ' example stays as it was.
+    <Fact>
+    Public Sub EjemploDePlantillasSoloLectura()
+        Dim Ejemplo As MenuItem = CType(C("mnuProyEjem"), MenuItem).MenuItems.Cast(Of MenuItem).Single(Function(X) X.Text = "Ejemplo")
+        Dim Cpv As String = CStr(Ejemplo.Tag)
+        Dim Antes() As Byte = IO.File.ReadAllBytes(Cpv)
+        Ejemplo.PerformClick()
+        Assert.Equal(Cpv, M("Proyecto").Archivo)
+        Assert.Equal(4, SAIGView.Capas(0).TablaObjetos.Rows.Count)
+        Assert.Equal(1, Mensajes(Sub() C("mnuGuarProy").PerformClick(), DialogResult.Cancel, "DialogForm"))
+        Assert.Equal(Antes, IO.File.ReadAllBytes(Cpv))
     End Sub
 
 End Class

@@ -277,7 +277,7 @@ Public Class ClsProyCAPRA
             End Using
             mArchivo = NomArchivo
             mSoloLectura = (File.GetAttributes(NomArchivo) And FileAttributes.ReadOnly) <> 0 OrElse
-                           UCase(NombreDIR(NomArchivo)) = UCase(DIR_APP & "\Plantillas")
+                           UCase(Replace(NombreDIR(NomArchivo), "/", "\")) = UCase(Replace(DIR_APP & "\Plantillas", "/", "\"))
             mCambios = False
             If Cargar Then
                 RaiseEvent Avance(0.1)
