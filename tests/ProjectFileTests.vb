@@ -20,7 +20,7 @@ Public Class ProjectFileTests
         Dim N As Integer = 0
         Dim Tm As New Timer With {.Interval = 100}
         AddHandler Tm.Tick, Sub()
-                                For Each D As Form In Application.OpenForms.Cast(Of Form).Where(Function(X) X.Visible And X.GetType.Name = Tipo).ToList
+                                For Each D As Form In Application.OpenForms.Cast(Of Form).Where(Function(X) X.Visible And X.GetType.Name = Tipo And X.DialogResult = DialogResult.None).ToList
                                     D.DialogResult = Respuesta
                                     N += 1
                                 Next

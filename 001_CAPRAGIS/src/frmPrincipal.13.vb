@@ -25,7 +25,8 @@ Partial Public Class frmPrincipal
         PROY_ACT = Array.FindIndex(Proyectos, Function(P) UCase(P) = UCase(Archivo)) + 1
         VINCULAR_RESULTADOS()
         saigConPLANO.Regenerar()
-        ' The window's set-up after the open (the tool reset with a grid) is no change to the project.
+        ' The window's set-up after the open (the tool reset with a grid) is no change to the
+        ' project.
         saigConPLANO.Cambios = False
         WinLibre()
     End Sub
