@@ -25,7 +25,7 @@ Public Class ClsProyCAPRA
     Public Event Cerrado()
 
     Private Const Firma As String = "CAPRA-CPV"
-    Private Const VersionArchivo As Single = 2
+    Private Const VersionArchivo As Single = 3
     Private Const AnchoMiniVista As Integer = 240
 
     Private Plano As SAIG.SAIGView
@@ -283,10 +283,13 @@ Public Class ClsProyCAPRA
             End Using
             mArchivo = NomArchivo
             mSoloLectura = (File.GetAttributes(NomArchivo) And FileAttributes.ReadOnly) <> 0 OrElse
-                           UCase(NombreDIR(NomArchivo)) = UCase(DIR_APP & "\Plantillas")
+                           UCase(Replace(NombreDIR(NomArchivo), "/", "\")) = UCase(Replace(DIR_APP & "\Plantillas", "/", "\"))
             mCambios = False
             If Cargar Then
                 RaiseEvent Avance(0.1)
+                ' Files no longer at their stored paths are looked for in the project's own folder
+                ' (beside the .cpv or in a folder of their folder's name, as the export lays them).
+                SAIG.SAIGView.DirBusqueda = {NombreDIR(NomArchivo)}
                 If Not Plano.Open(NomArchivo, CInt(Inicio + 1), Version) Then
                     RaiseEvent Mensaje("")
                     Return False
