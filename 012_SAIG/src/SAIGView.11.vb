@@ -6,6 +6,7 @@ Partial Public Class SAIGView
 
     Partial Public Class Capa
 
+        Public Const Tipo As TipoDato = TipoDato.Layer
         Private WithEvents Shape As clsShapeFile
 
         Private IniArch As Long
