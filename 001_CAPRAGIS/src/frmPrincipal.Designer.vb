@@ -491,7 +491,6 @@ Partial Class frmPrincipal
         'saigConPLANO
         '
         resources.ApplyResources(Me.saigConPLANO, "saigConPLANO")
-        Me.saigConPLANO.ActivarPunto = True
         Me.saigConPLANO.BackColorPlano = System.Drawing.Color.White
         Me.saigConPLANO.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.saigConPLANO.Cambios = True
