@@ -192,7 +192,6 @@ Partial Class frmPrincipal
         Me.ToolStripMenuItem4.Name = "ToolStripMenuItem4"
         Me.ofdOpenFile.AutoUpgradeEnabled = False
         resources.ApplyResources(Me.ofdOpenFile, "ofdOpenFile")
-        Me.sfdSaveFile.CheckFileExists = True
         resources.ApplyResources(Me.sfdSaveFile, "sfdSaveFile")
         Me.ilApliExtra.ColorDepth = System.Windows.Forms.ColorDepth.Depth16Bit
         resources.ApplyResources(Me.ilApliExtra, "ilApliExtra")
