@@ -74,7 +74,6 @@ SigControl:
         End If
         Xml = Nothing
         GC.Collect()
-        GC.WaitForFullGCComplete()
     End Sub
 #End Region
 
