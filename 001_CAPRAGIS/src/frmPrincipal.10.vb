@@ -60,6 +60,12 @@ Partial Public Class frmPrincipal
         EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt63
     End Sub
 
+    ' The point picked on the map (btUbicar) fills the coordinates btApliPunCal reads.
+    Private Sub saigConPLANO_CambioPunto() Handles saigConPLANO.CambioPunto
+        tbLonPunCal.Text = saigConPLANO.PuntoCalculo.X
+        tbLatPunCal.Text = saigConPLANO.PuntoCalculo.Y
+    End Sub
+
     Private Sub btApliPunCal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btApliPunCal.Click
         Dim cbNoCheck() As System.Windows.Forms.ComboBox = {cbEscAME, cbIntAME, cbMomAME}
         Dim cbCheck() As System.Windows.Forms.CheckBox = {cbEscAMEGra, cbIntAMEGra, cbMomAMEGra}
@@ -86,6 +92,7 @@ Partial Public Class frmPrincipal
             ArrEsc(0) = cbEscAME.SelectedIndex
         Else
             Mensaje = modManFiles.ArregloCodIndx(cbEscAME.Text, ArrEsc)
+            ArrEsc = ArrEsc.Select(Function(n) n - 1).ToArray ' typed from 1, as the list shows them
             If Mensaje = "" Then
             Else
                 cbEscAME.Text = Mensaje
@@ -98,9 +105,9 @@ Partial Public Class frmPrincipal
         ' With the scenario box checked any number of scenarios is accepted; otherwise exactly one
         ' is required.
         If cbCheck(0).Checked Then
-            If ArrEsc.Length <= 0 Then Mensaje = My.Resources.ModPrin.ProyPrinTxt65 & vbCrLf
+            If ArrEsc.Length <= 0 Then Mensaje = Mensaje & My.Resources.ModPrin.ProyPrinTxt65 & vbCrLf
         Else
-            If ArrEsc.Length <> 1 Then Mensaje = My.Resources.ModPrin.ProyPrinTxt66 & vbCrLf
+            If ArrEsc.Length <> 1 Then Mensaje = Mensaje & My.Resources.ModPrin.ProyPrinTxt66 & vbCrLf
         End If
         ' Intensity and moment must have text unless their box is checked; only the first missing
         ' one is reported.
@@ -217,6 +224,7 @@ Partial Public Class frmPrincipal
                         Next j
                     Else
                         Mensaje = modManFiles.ArregloCodIndx(cbIntAME.Text, ArrInt)
+                        ArrInt = ArrInt.Select(Function(n) n - 1).ToArray ' typed from 1, as the list shows them
                         If Mensaje = "" Then
                         Else
                             cbIntAME.Text = Mensaje
@@ -245,6 +253,7 @@ Partial Public Class frmPrincipal
                             Next k
                         Else
                             Mensaje = modManFiles.ArregloCodIndx(cbMomAME.Text, ArrMom)
+                            ArrMom = ArrMom.Select(Function(n) n - 1).ToArray ' typed from 1, as the list shows them
                             If Mensaje = "" Then
                             Else
                                 cbMomAME.Text = Mensaje

@@ -155,7 +155,7 @@ Partial Public Class frmPrincipal
     End Sub
 
     ' Empty: all; PRIMERA/ÚLTIMA: the first/last; the item chosen: its index; else a list of
-    ' indexes ("1-3;5").
+    ' numbers counted from 1 ("1-3;5").
     Private Function IndicesAME(ByVal Lista As ComboBox, ByVal Ultimo As Integer) As Integer()
         Dim Indices() As Integer = {}
         Select Case UCase(Lista.Text)
@@ -169,6 +169,7 @@ Partial Public Class frmPrincipal
                 Indices = {Lista.SelectedIndex}
             Case Else
                 SAIG.modManFiles.ArregloCodIndx(Lista.Text, Indices)
+                Indices = Indices.Select(Function(n) n - 1).ToArray ' typed from 1, as the list shows them
         End Select
         Return Indices
     End Function
