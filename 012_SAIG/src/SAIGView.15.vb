@@ -121,9 +121,9 @@ Partial Public Class SAIGView
                 Dim Hilo As Thread = Thread.CurrentThread
                 Hilo.Priority = ThreadPriority.AboveNormal
                 CapIso.CapPoliLineas.Clear()
-                ' Cell size along X; with FinX - IniX = 100 and NumDX = 9 it is 10.
-                DeltaX = (ObjVis.FinX - ObjVis.IniX) / (NumDX + 1)
-                DeltaY = (ObjVis.FinY - ObjVis.IniY) / (NumDY + 1)
+                ' Node spacing along X (NumDX counts intervals); with FinX - IniX = 100 and NumDX = 10 it is 10.
+                DeltaX = (ObjVis.FinX - ObjVis.IniX) / NumDX
+                DeltaY = (ObjVis.FinY - ObjVis.IniY) / NumDY
                 ColIni = CInt((Dib2GeoX(0, 0) - ObjVis.IniX) / DeltaX)
                 ' DistMax is a squared distance, twice the squared cell diagonal; with DeltaX =
                 ' DeltaY = 1 it is 4, so points up to 2 units apart count as connected.
