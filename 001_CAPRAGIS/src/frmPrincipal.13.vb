@@ -207,7 +207,7 @@ Partial Public Class frmPrincipal
 
     ''' <summary>
     ''' Sets the palette limits of the active grid after its data changed, as the palette mode
-    ''' (tscAMEPal) asks: 1 the limits of the whole file (LMinZ..LMaxZ), 2 those of the data shown
+    ''' (tscAMEPal) asks: 1 the limits of the data shown (LMinZ..LMaxZ), 2 those of the whole file
     ''' (MinDatos..MaxDatos), 0 keeps them.
     ''' </summary>
     Public Sub EstimarEscala()
