@@ -150,7 +150,7 @@ Public Class MapHazardTests
         Assert.Empty(Errores)
     End Sub
 
-    ' Scenarios "0;2" of the hazard panel's file, the first intensity and every moment give the
+    ' Scenarios "1;3" of the hazard panel's file, the first intensity and every moment give the
     ' animation two frames, rendered at once. Double-clicking a result field of the calculation
     ' tree colours its layer by that field (the result table joined to the layer), a hazard node puts
     ' it into the calculation and the scenarios node sets that kind of analysis.
@@ -158,7 +158,7 @@ Public Class MapHazardTests
     Public Sub AnimacionYArbolDelCalculo()
         F.LoadFiles({Zonas(), Amenaza()})
         CType(C("cbArcAME"), ComboBox).SelectedIndex = 0
-        C("cbEscAME").Text = "0;2"
+        C("cbEscAME").Text = "1;3"
         C("cbIntAME").Text = "PRIMERA"
         C("cbMomAME").Text = ""
         Dim DirApp As String = M("DIR_APP")
