@@ -46,7 +46,7 @@ Public Class WizardTests
     End Function
 
     ' Runs Accion while a timer works the first dialog of type T it opens with Llenar.
-    Private Shared Sub Dialogo(Of T As Form)(ByVal Accion As Action, ByVal Llenar As Action(Of T), Optional ByVal Nombre As String = Nothing)
+    Friend Shared Sub Dialogo(Of T As Form)(ByVal Accion As Action, ByVal Llenar As Action(Of T), Optional ByVal Nombre As String = Nothing)
         Dim Hecho As Boolean = False
         Dim Tm As New Timer With {.Interval = 100}
         AddHandler Tm.Tick, Sub()
@@ -62,7 +62,7 @@ Public Class WizardTests
     End Sub
 
     ' Runs Accion and returns the text of the message box it shows (answered Yes).
-    Private Shared Function Mensaje(ByVal Accion As Action) As String
+    Friend Shared Function Mensaje(ByVal Accion As Action) As String
         Dim Texto As String = Nothing
         Dialogo(Of Form)(Accion, Sub(Fo)
                                      Texto = CStr(Fo.GetType.GetField("msgbox_text", Inst).GetValue(Fo))
@@ -188,13 +188,13 @@ Public Class WizardTests
     End Function
 
     ' Runs Accion, choosing the folder Ruta in the wizard's folder dialog (its accept button).
-    Private Shared Sub Carpeta(ByVal A As frmConfCAL, ByVal Ruta As String, ByVal Accion As Action)
+    Friend Shared Sub Carpeta(ByVal A As frmConfCAL, ByVal Ruta As String, ByVal Accion As Action)
         W(A, "fbdBuscaDestino").SelectedPath = Ruta
         Dialogo(Of Form)(Accion, Sub(D) CType(D.AcceptButton, Button).PerformClick(), "DialogForm")
     End Sub
 
     ' A Surfer grid's values, row by row from the south.
-    Private Shared Function Grd(ByVal Archivo As String) As Single(,)
+    Friend Shared Function Grd(ByVal Archivo As String) As Single(,)
         Using R As New IO.BinaryReader(IO.File.OpenRead(Archivo))
             R.ReadBytes(4)
             Dim Nx As Integer = R.ReadInt16(), Ny As Integer = R.ReadInt16()
@@ -233,7 +233,7 @@ Public Class WizardTests
         W(A, "rbPanCon1").Checked = True
         W(A, "cbAmeDisp").SelectedIndex = 0
         W(A, "lbEscAMEs").SelectedIndex = 1
-        W(A, "tbDelX3").Text = "1" : W(A, "tbDelY3").Text = "1" : W(A, "cbUseGra2").Checked = True
+        W(A, "tbDelX3").Text = "1" : W(A, "tbDelY3").Text = "1" : W(A, "cbUseGra3").Checked = True
         Carpeta(A, Salida, Sub() W(A, "btIniExpESC").PerformClick())
         G = Grd(IO.Path.Combine(Salida, "sismo[ESC_2_INT_1_MOM_1].grd"))
         Assert.Equal({0.25F, 0.5F, 0.75F}, {G(0, 0), G(0, 1), G(0, 2)})

@@ -556,8 +556,8 @@ Partial Public Class frmConfCAL
             lbGrillaY2.Text = My.Resources.ModVentanas.ConPlayTxt102 & " Y(" & un & ")"
             Exit Sub
         ElseIf sender Is cbUseGra3 Then
-            lbGrillaX2.Text = My.Resources.ModVentanas.ConPlayTxt102 & " X(" & un & ")"
-            lbGrillaY2.Text = My.Resources.ModVentanas.ConPlayTxt102 & " Y(" & un & ")"
+            lbGrillaX3.Text = My.Resources.ModVentanas.ConPlayTxt102 & " X(" & un & ")"
+            lbGrillaY3.Text = My.Resources.ModVentanas.ConPlayTxt102 & " Y(" & un & ")"
         End If
     End Sub
 End Class

@@ -259,9 +259,9 @@ Partial Public Class frmConfCAL
                 newDx = ValNum(tbDelX3.Text)
                 newDy = ValNum(tbDelY3.Text)
 
-                ' The divisor is applied only when cbUseGra2 is unchecked. The result is the same
+                ' The divisor is applied only when cbUseGra3 is unchecked. The result is the same
                 ' as for the layer export: 5 becomes about 0.0452.
-                If cbUseGra2.Checked = False Then
+                If cbUseGra3.Checked = False Then
                     newDx = newDx / 110.57
                     newDy = newDy / 110.57
                 End If

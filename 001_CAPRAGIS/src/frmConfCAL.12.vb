@@ -62,10 +62,10 @@ Partial Public Class frmConfCAL
 
                 ActualMensaje(My.Resources.ModVentanas.ConPlayTxt91)
                 datmalla = AME.GetBoundsXYZ(HR + 1, 1)
-                ' Cell counts come from the extent divided by the new cell size, with CInt
-                ' rounding. For example, a width of 1.0 with newDx = 0.25 gives 4 columns.
-                cM = CInt((datmalla.Xhi - datmalla.Xlo) / newDx)
-                cN = CInt((datmalla.Yhi - datmalla.Ylo) / newDy)
+                ' Node counts come from the extent divided by the new cell size, with CInt
+                ' rounding, plus one. For example, a width of 1.0 with newDx = 0.25 gives 5 columns.
+                cM = CInt((datmalla.Xhi - datmalla.Xlo) / newDx) + 1
+                cN = CInt((datmalla.Yhi - datmalla.Ylo) / newDy) + 1
                 MyMalla.LlenaMalla(Enumerations.TipoSitios.Grilla, datmalla.Xlo, datmalla.Ylo, cM, cN, newDx, newDy, "")
 
                 ActualMensaje(My.Resources.ModVentanas.ConPlayTxt92)

@@ -221,11 +221,14 @@ SigCell:
             Dim cY As Short = (ObjVis.FinY - ObjVis.IniY) / newDy 'Numero de celdas en Y - En el modelo invertido
             i = 0
             Dim valor As Single
-            For yi As Double = ObjVis.IniY To ObjVis.FinY Step newDy
+            For iy As Integer = 0 To cY
+                ' Each node from its index (no rounding builds up), the last one kept inside the grid.
+                Dim yi As Double = Math.Min(ObjVis.IniY + iy * newDy, ObjVis.FinY)
 
                 cellSize = 0 'No se emplea en estos archivos
 
-                For xi = ObjVis.IniX To ObjVis.FinX Step newDx
+                For ix As Integer = 0 To cX
+                    xi = Math.Min(ObjVis.IniX + ix * newDx, ObjVis.FinX)
                     valor = ObjVis.Valor(xi, yi)
                     If vMin > valor Then vMin = valor
                     If vMax < valor Then vMax = valor
@@ -234,7 +237,7 @@ SigCell:
                     cellSize = cellSize + 1 'Aca actualizo el numero de columnas leidas 
                     ' Example: with cX = 100 and cY = 50, row 10 at column 25 reports 100 × (10 +
                     ' 0.25) / 50 = 20.5 percent. Both For loops include their end value, so there
-                    ' can be one more row or column than cX or cY.
+                    ' is one more row and column than cX and cY.
                     RaiseEvent Avance(CSng(100 * (i + (cellSize / cX)) / cY))
                 Next
 
