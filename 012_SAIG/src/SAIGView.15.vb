@@ -121,7 +121,7 @@ Partial Public Class SAIGView
                 Dim Hilo As Thread = Thread.CurrentThread
                 Hilo.Priority = ThreadPriority.AboveNormal
                 CapIso.CapPoliLineas.Clear()
-                ' Node spacing along X (NumDX counts intervals); with FinX - IniX = 100 and NumDX = 10 it is 10.
+                ' Node spacing along X (NumDX counts intervals); FinX - IniX = 100 and NumDX = 10 give 10.
                 DeltaX = (ObjVis.FinX - ObjVis.IniX) / NumDX
                 DeltaY = (ObjVis.FinY - ObjVis.IniY) / NumDY
                 ColIni = CInt((Dib2GeoX(0, 0) - ObjVis.IniX) / DeltaX)
