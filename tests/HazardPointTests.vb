@@ -3,8 +3,8 @@ Imports CAPRAGIS
 Imports SAIG
 Imports Xunit
 
-' The hazard panel's curve at a point, the isolines, the palette limits and the exported grids of
-' the main window behind the licence check, on an AME the test writes: three scenarios on a 5 x 4
+' The hazard panel's curve at a point, the isolines, the palette limits, the exported grids and the
+' wizard's export page of the main window behind the licence check, on an AME the test writes: three scenarios on a 5 x 4
 ' grid of spacing Paso from (0, 0) whose intensity is 100 x scenario + 10 x node column (110..350).
 Public Class HazardPointTests
     Inherits VentanaPrincipal
