@@ -15,13 +15,13 @@ Public Class LanguageTests
     Private NotInheritable Class Ventana
         Inherits VentanaPrincipal
 
-        ' The map's context menu item that zooms in, and the message of loading from the data
-        ' explorer with no file chosen.
+        ' The main window's File menu, the map's context menu item that zooms in, and the message
+        ' of loading from the data explorer with no file chosen.
         Public Function Textos() As String()
             CType(C("twExpDatos"), TreeView).SelectedNode = Nothing
             GetType(frmPrincipal).GetMethod("btCargarDat_Click", Oculto).Invoke(F, {Nothing, Nothing})
             Dim Menu As ToolStripItem = GetType(SAIGView).GetProperty("mnuMas", Oculto).GetValue(C("saigConPLANO"), Nothing)
-            Return {Menu.Text, C("EstadoMensaje").Text}
+            Return {C("mnuArchivo").Text, Menu.Text, C("EstadoMensaje").Text}
         End Function
     End Class
 
@@ -30,13 +30,13 @@ Public Class LanguageTests
         Dim Hilo As Threading.Thread = Threading.Thread.CurrentThread
         Dim Cultura As CultureInfo = Hilo.CurrentCulture, Iu As CultureInfo = Hilo.CurrentUICulture
         Try
-            For Each Idioma In {({"es-CO", "Acercar", "Seleccione un archivo del explorador de datos."}),
-                                ({"en-US", "Zoom in", "Select a file of the data explorer."})}
+            For Each Idioma In {({"es-CO", "&Archivo", "Acercar", "Seleccione un archivo del explorador de datos."}),
+                                ({"en-US", "&File", "Zoom in", "Select a file of the data explorer."})}
                 ' What My.Application.ChangeCulture and ChangeUICulture do in Main.
                 Hilo.CurrentCulture = New CultureInfo(Idioma(0))
                 Hilo.CurrentUICulture = New CultureInfo(Idioma(0))
                 Using V As New Ventana
-                    Assert.Equal({Idioma(1), Idioma(2)}, V.Textos())
+                    Assert.Equal(Idioma.Skip(1), V.Textos())
                 End Using
             Next
         Finally
