@@ -108,7 +108,8 @@ Public Class MapWindowTests
         Assert.Equal({"CAPA_0"}, Etiquetas().Where(Function(T) T.StartsWith("CAPA_")))
     End Sub
 
-    ' The properties window shows the selected layer's box.
+    ' The properties window shows the selected layer's box; Apply, its palette untouched, gives the
+    ' layer an edit made there.
     <Fact>
     Public Sub PropiedadesDeUnaCapa()
         Capas()
@@ -116,6 +117,10 @@ Public Class MapWindowTests
         Dim V As frmVenConf = Application.OpenForms.OfType(Of frmVenConf).Single
         Assert.True(D(V, "gbPropCAPAS").Visible)
         Assert.False(D(V, "gbPropGrillas").Visible)
+        Dim Nuevo As Boolean = Not D(V, "cbShpBorFon").Checked
+        D(V, "cbShpBorFon").Checked = Nuevo
+        D(V, "btRedib").PerformClick()
+        Assert.Equal(Nuevo, CBool(SAIGView.Capas(0).BordeFondo))
         V.Close()
     End Sub
 
