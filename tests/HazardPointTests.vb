@@ -139,8 +139,8 @@ Public Class HazardPointTests
         Assert.Empty(Errores)
     End Sub
 
-    ' The wizard's export page at 0.25°: the scenario in degrees (its own box, cbUseGra3) and the
-    ' hazard map of the first return period (27.6425 km) keep the file's 5 x 4 nodes.
+    ' The wizard's export page at 0.25°: the scenario and the hazard map of the first return period,
+    ' each in degrees by its own box (cbUseGra3, cbUseGra2), keep the file's 5 x 4 nodes.
     <Fact>
     Public Sub MallasDelAsistente()
         F.LoadFiles({Amenaza(0.25)})
@@ -162,7 +162,7 @@ Public Class HazardPointTests
         For i As Integer = 0 To Per.Items.Count - 1
             Per.SetItemChecked(i, i = 0)
         Next
-        W(A, "tbDelX2").Text = "27.6425" : W(A, "tbDelY2").Text = "27.6425"
+        W(A, "tbDelX2").Text = "0.25" : W(A, "tbDelY2").Text = "0.25" : W(A, "cbUseGra2").Checked = True
         W(A, "cbForExpor").SelectedIndex = Enumerable.Range(0, W(A, "cbForExpor").Items.Count).First(Function(i) CStr(W(A, "cbForExpor").Items(i)).Contains("Surfer"))
         WizardTests.Carpeta(A, Salida, Sub() W(A, "btIniExpor").PerformClick())
         G = WizardTests.Grd(IO.Path.Combine(Salida, "sismo_TR" & CStr(Per.Items(0)) & "_INT1.grd"))

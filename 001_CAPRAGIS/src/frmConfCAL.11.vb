@@ -430,10 +430,14 @@ Partial Public Class frmConfCAL
                 ' SelectedIndex 0 is replaced by 1000000. Any other index, including -1 for no
                 ' selection, is kept as is.
                 If NumInt = 0 Then NumInt = 1000000
-                ' This export always divides by 110.57 and has no checkbox to skip it. A size of 5
-                ' becomes about 0.0452.
-                newDx = ValNum(tbDelX2.Text) / 110.57
-                newDy = ValNum(tbDelY2.Text) / 110.57
+                ' As in the scenario export, the divisor is applied only when cbUseGra2 is
+                ' unchecked. A size of 5 then becomes about 0.0452.
+                newDx = ValNum(tbDelX2.Text)
+                newDy = ValNum(tbDelY2.Text)
+                If cbUseGra2.Checked = False Then
+                    newDx = newDx / 110.57
+                    newDy = newDy / 110.57
+                End If
                 NPunt = ValNum(udPuntos.Text)
 
                 gbRetornos.Enabled = False
