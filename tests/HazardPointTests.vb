@@ -117,10 +117,12 @@ Public Class HazardPointTests
     End Sub
 
     ' Hazard files just added, no project file: mnuEXPAme opens the wizard at its export page once
-    ' its Load has ended (or given up).
+    ' its Load has ended (or given up), and the page's hazard map export writes the map.
     <Fact>
     Public Sub ExportarSinProyecto()
         F.LoadFiles({Amenaza(0.25)})
+        Dim Salida As String = IO.Path.Combine(Dir, "salida")
+        IO.Directory.CreateDirectory(Salida)
         Dim Pagina As Integer = -1, Vueltas As Integer = 0
         Dim Tm As New Timer With {.Interval = 100}
         AddHandler Tm.Tick, Sub()
@@ -130,12 +132,18 @@ Public Class HazardPointTests
                                 If Not GetType(frmConfCAL).GetField("FormLoad", Inst).GetValue(A) And Vueltas < 20 Then Exit Sub
                                 Tm.Stop()
                                 Pagina = If(W(A, "pnPaso5").Visible, A.ContHOJA, -1)
+                                ' An error box from the export's worker thread is answered, so a failure ends the run.
+                                Dim Caja As New Timer With {.Interval = 300, .Enabled = True}
+                                AddHandler Caja.Tick, Sub() Array.ForEach(Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").ToArray, Sub(X) X.DialogResult = DialogResult.OK)
+                                WizardTests.Carpeta(A, Salida, Sub() W(A, "btIniExpor").PerformClick())
+                                Caja.Dispose()
                                 A.Close()
                             End Sub
         Tm.Start()
         C("mnuEXPAme").PerformClick()
         Tm.Dispose()
         Assert.Equal(4, Pagina)
+        Assert.NotEmpty(IO.Directory.GetFiles(Salida, "sismo_TR*_INT1.grd"))
         Assert.Empty(Errores)
     End Sub
 

@@ -39,8 +39,9 @@ Partial Public Class frmConfCAL
         Try
             ' The last four characters of the project path are dropped, so a path like
             ' "C:\p\risk.cpr" gives "C:\p\risk_Mapa.err". This assumes a three-letter extension.
+            ' With no project file the log goes beside the output folder ("C:\out_Mapa.err").
             ' The old log is deleted so it lists only this run's failures.
-            FILX = Mid(ModPrincipal.Proyecto.Archivo, 1, Len(ModPrincipal.Proyecto.Archivo) - 4) & "_Mapa.err"
+            If ModPrincipal.Proyecto.Archivo = "" Then FILX = DirSalida & "_Mapa.err" Else FILX = Mid(ModPrincipal.Proyecto.Archivo, 1, Len(ModPrincipal.Proyecto.Archivo) - 4) & "_Mapa.err"
             If My.Computer.FileSystem.FileExists(FILX) Then My.Computer.FileSystem.DeleteFile(FILX)
             Dim grid = SAIG.SAIGView.Grillas(AMEIndx).Archivo
             AME = AMEFactory.getAME(grid)
@@ -115,7 +116,7 @@ Partial Public Class frmConfCAL
             ' failure text.
             If NF > 0 Then
                 Dim MF As Integer = FreeFile()
-                FileOpen(MF, Mid(ModPrincipal.Proyecto.Archivo, 1, Len(ModPrincipal.Proyecto.Archivo) - 4) & "_Mapa.err", OpenMode.Output)
+                FileOpen(MF, FILX, OpenMode.Output)
                 For r = 0 To NF - 1
                     PrintLine(MF, ArMsg(r))
                 Next
