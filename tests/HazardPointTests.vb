@@ -117,10 +117,12 @@ Public Class HazardPointTests
     End Sub
 
     ' Hazard files just added, no project file: mnuEXPAme opens the wizard at its export page once
-    ' its Load has ended (or given up).
+    ' its Load has ended (or given up), and the page's hazard map export writes the map.
     <Fact>
     Public Sub ExportarSinProyecto()
         F.LoadFiles({Amenaza(0.25)})
+        Dim Salida As String = IO.Path.Combine(Dir, "salida")
+        IO.Directory.CreateDirectory(Salida)
         Dim Pagina As Integer = -1, Vueltas As Integer = 0
         Dim Tm As New Timer With {.Interval = 100}
         AddHandler Tm.Tick, Sub()
@@ -130,17 +132,23 @@ Public Class HazardPointTests
                                 If Not GetType(frmConfCAL).GetField("FormLoad", Inst).GetValue(A) And Vueltas < 20 Then Exit Sub
                                 Tm.Stop()
                                 Pagina = If(W(A, "pnPaso5").Visible, A.ContHOJA, -1)
+                                ' An error box from the export's worker thread is answered, so a failure ends the run.
+                                Dim Caja As New Timer With {.Interval = 300, .Enabled = True}
+                                AddHandler Caja.Tick, Sub() Array.ForEach(Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name = "MessageBoxForm").ToArray, Sub(X) X.DialogResult = DialogResult.OK)
+                                WizardTests.Carpeta(A, Salida, Sub() W(A, "btIniExpor").PerformClick())
+                                Caja.Dispose()
                                 A.Close()
                             End Sub
         Tm.Start()
         C("mnuEXPAme").PerformClick()
         Tm.Dispose()
         Assert.Equal(4, Pagina)
+        Assert.NotEmpty(IO.Directory.GetFiles(Salida, "sismo_TR*_INT1.grd"))
         Assert.Empty(Errores)
     End Sub
 
-    ' The wizard's export page at 0.25°: the scenario in degrees (its own box, cbUseGra3) and the
-    ' hazard map of the first return period (27.6425 km) keep the file's 5 x 4 nodes.
+    ' The wizard's export page at 0.25°: the scenario and the hazard map of the first return period,
+    ' each in degrees by its own box (cbUseGra3, cbUseGra2), keep the file's 5 x 4 nodes.
     <Fact>
     Public Sub MallasDelAsistente()
         F.LoadFiles({Amenaza(0.25)})
@@ -162,7 +170,7 @@ Public Class HazardPointTests
         For i As Integer = 0 To Per.Items.Count - 1
             Per.SetItemChecked(i, i = 0)
         Next
-        W(A, "tbDelX2").Text = "27.6425" : W(A, "tbDelY2").Text = "27.6425"
+        W(A, "tbDelX2").Text = "0.25" : W(A, "tbDelY2").Text = "0.25" : W(A, "cbUseGra2").Checked = True
         W(A, "cbForExpor").SelectedIndex = Enumerable.Range(0, W(A, "cbForExpor").Items.Count).First(Function(i) CStr(W(A, "cbForExpor").Items(i)).Contains("Surfer"))
         WizardTests.Carpeta(A, Salida, Sub() W(A, "btIniExpor").PerformClick())
         G = WizardTests.Grd(IO.Path.Combine(Salida, "sismo_TR" & CStr(Per.Items(0)) & "_INT1.grd"))
