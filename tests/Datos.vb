@@ -118,6 +118,25 @@ Friend Module Datos
                    Exposicion(Carpeta, {{0.0, 0.0, 1000.0, 10.0, "A"}, {1.0, 1.0, 2000.0, 20.0, "B"}, {2.0, 0.0, 4000.0, 0.0, "A"}}, Campo))
     End Function
 
+    ' Carpeta\zonas2.shp: two zones over -1..3 in y, -1..1.5 and 1.5..3 in x (the first holding
+    ' Riesgo's points (0,0) and (1,1), the second (2,0)), field ZONA.
+    Function ZonasDeRiesgo(ByVal Carpeta As String) As String
+        Dim Zonas As String = IO.Path.Combine(Carpeta, "zonas2")
+        Dim s As New Shape
+        s.OpenCreate(Zonas, ShapeRecord.ShapeTypes.Polygon, {Nothing, New DBFFieldDescriptor("ZONA", "N"c, 4, 0)})
+        For Each Z In {({-1.0, 1.5}), ({1.5, 3.0})}
+            Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Polygon)
+            For Each P In {({Z(0), -1}), ({Z(0), 3}), ({Z(1), 3}), ({Z(1), -1}), ({Z(0), -1})}
+                r.AddPoint(New PointType(P(0), P(1), 0), 0)
+            Next
+            Dim d As New DBFRecord(True, 1)
+            d.Valor(1) = Z(0)
+            s.AddRecord(d, r)
+        Next
+        s.Close()
+        Return Zonas & ".shp"
+    End Function
+
 End Module
 
 ' The map control alone in a form (under Xvfb), with a temporary folder for the test's data; the

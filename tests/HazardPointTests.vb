@@ -9,8 +9,6 @@ Imports Xunit
 Public Class HazardPointTests
     Inherits VentanaPrincipal
 
-    Private Const Inst As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
-
     Private Function Amenaza(ByVal Paso As Double) As String
         Return Datos.Amenaza(IO.Path.Combine(Dir, "amenazas", "sismo.ame"), {0.01, 0.01, 0.01}, 5, 4, 4 * Paso, 3 * Paso, Function(S, I) 100 * S + 10 * I)
     End Function
@@ -24,10 +22,6 @@ Public Class HazardPointTests
     Private Shared Sub Invocar(ByVal Control As Control, ByVal Metodo As String, ByVal e As EventArgs)
         Control.GetType().GetMethod(Metodo, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(Control, {e})
     End Sub
-
-    Private Shared Function W(ByVal O As Object, ByVal Nombre As String) As Object
-        Return O.GetType().GetProperty(Nombre, Inst).GetValue(O, Nothing)
-    End Function
 
     ' A point picked on the map (btUbicar, then a click at x 0.5) fills the point's coordinates, and
     ' scenarios "1-2", intensity "1" and moment "1" graph the file's values there: 130 and 230.

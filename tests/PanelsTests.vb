@@ -14,21 +14,6 @@ Public Class PanelsTests
 
     Private ReadOnly DirLoc(,) As String = GetAllSettings("CAPRASIG", "DIR_LOC")
 
-    ' When a modal window of the given type (a message box: "MessageBoxForm") opens, Accion acts
-    ' on it; then it is closed with the given result.
-    Private Sub Responde(ByVal Tipo As String, ByVal Accion As Action(Of Form), Optional ByVal Resultado As DialogResult = DialogResult.Cancel)
-        Dim Reloj As New Timer With {.Interval = 50}
-        AddHandler Reloj.Tick, Sub()
-                                   Dim V As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X.GetType.Name = Tipo AndAlso X.Visible)
-                                   If V Is Nothing Then Return
-                                   Reloj.Stop()
-                                   Reloj.Dispose()
-                                   If Accion IsNot Nothing Then Accion(V)
-                                   If V.Visible Then V.DialogResult = Resultado
-                               End Sub
-        Reloj.Start()
-    End Sub
-
     Private Shared Function D(ByVal O As Object, ByVal Nombre As String) As Object
         Return O.GetType().GetProperty(Nombre, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(O, Nothing)
     End Function

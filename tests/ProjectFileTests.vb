@@ -8,12 +8,6 @@ Imports Xunit
 Public Class ProjectFileTests
     Inherits VentanaPrincipal
 
-    Private Const Inst As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
-
-    Private Shared Function W(ByVal O As Object, ByVal Nombre As String) As Object
-        Return O.GetType().GetProperty(Nombre, Inst).GetValue(O, Nothing)
-    End Function
-
     ' Runs Accion while a timer answers each message box (or dialog of the form type Tipo) it shows
     ' with Respuesta; the number of boxes answered.
     Private Shared Function Mensajes(ByVal Accion As Action, ByVal Respuesta As DialogResult, Optional ByVal Tipo As String = "MessageBoxForm") As Integer
@@ -36,23 +30,11 @@ Public Class ProjectFileTests
     ' to it again and discarding them deletes its result table.
     <Fact>
     Public Sub CapaDeExposicionGuardadaYAbierta()
-        Riesgo(Dir)
-        F.LoadFiles({IO.Path.Combine(Dir, "sismo.ame"), IO.Path.Combine(Dir, "edificios.shp")})
-        SAIGView.Grillas(0).SelRiesgo = SAIGView.YesNo.Yes
-        SAIGView.Grillas(0).Vulnerabilidad = IO.Path.Combine(Dir, "vul.dat")
-        SAIGView.Capas(0).Infraestructura = True
-        SAIGView.Capas(0).SelRiesgo = True
-        Dim P As ClsProyCAPRA = M("Proyecto")
-        P.MultiRiesgo = ClsProyCAPRA.TipoRiesgo.Multiriesgo
-        P.EvenMulti(0, 0) = 1
+        Dim P As ClsProyCAPRA = ProyectoDeRiesgo()
         Dim Cpv As String = IO.Path.Combine(Dir, "proy.cpv")
-        Assert.True(P.Save(Cpv))
         Using A As New frmConfCAL
             A.Show(F)
-            W(A, "btSiguiente").PerformClick()
-            GetType(frmConfCAL).GetProperty("Cpr", Inst).SetValue(A, New WELTEZO.Capra.ClaseProyectoCapra)
-            GetType(frmConfCAL).GetField("ArchSAL", Inst).SetValue(A, IO.Path.Combine(Dir, "proy.cpr"))
-            GetType(frmConfCAL).GetMethod("ProsCALCULO", Inst).Invoke(A, Nothing)
+            CalculoDelAsistente(A)
         End Using
         Assert.True(P.Totalcálculo > 0)
         Assert.True(P.Save(Cpv))

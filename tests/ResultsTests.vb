@@ -11,12 +11,6 @@ Imports Xunit
 Public Class ResultsTests
     Inherits VentanaPrincipal
 
-    Private Const Inst As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
-
-    Private Shared Function W(ByVal O As Object, ByVal Nombre As String) As Object
-        Return O.GetType().GetProperty(Nombre, Inst).GetValue(O, Nothing)
-    End Function
-
     Private Shared Sub Llama(ByVal A As frmConfCAL, ByVal Metodo As String)
         GetType(frmConfCAL).GetMethod(Metodo, Inst).Invoke(A, Nothing)
     End Sub
@@ -24,74 +18,15 @@ Public Class ResultsTests
     ' The project (hazard with its library, exposure selected, multi-hazard) saved as proy.cpv and
     ' the wizard shown; with Calcular, page 1's run after its licence checks (as WizardTests).
     Private Function Asistente(ByVal Calcular As Boolean) As frmConfCAL
-        Riesgo(Dir)
-        F.LoadFiles({IO.Path.Combine(Dir, "sismo.ame"), IO.Path.Combine(Dir, "edificios.shp")})
-        SAIGView.Grillas(0).SelRiesgo = SAIGView.YesNo.Yes
-        SAIGView.Grillas(0).Vulnerabilidad = IO.Path.Combine(Dir, "vul.dat")
-        SAIGView.Capas(0).Infraestructura = True
-        SAIGView.Capas(0).SelRiesgo = True
-        Dim P As ClsProyCAPRA = M("Proyecto")
-        P.MultiRiesgo = ClsProyCAPRA.TipoRiesgo.Multiriesgo
-        P.EvenMulti(0, 0) = 1
-        Assert.True(P.Save(IO.Path.Combine(Dir, "proy.cpv")))
+        ProyectoDeRiesgo()
         Dim A As New frmConfCAL
         A.Show(F)
         Application.DoEvents()
         If Not Calcular Then Return A
-        W(A, "btSiguiente").PerformClick()
-        GetType(frmConfCAL).GetProperty("Cpr", Inst).SetValue(A, New WELTEZO.Capra.ClaseProyectoCapra)
-        GetType(frmConfCAL).GetField("ArchSAL", Inst).SetValue(A, IO.Path.Combine(Dir, "proy.cpr"))
-        Llama(A, "ProsCALCULO")
+        CalculoDelAsistente(A)
         F.VINCULAR_RESULTADOS()
         Llama(A, "CrearListaSalidas")
         Return A
-    End Function
-
-    ' Runs Accion while a timer works the first dialog of type T (named Nombre) it opens with Llenar.
-    Private Shared Sub Dialogo(Of T As Form)(ByVal Accion As Action, ByVal Llenar As Action(Of T), Optional ByVal Nombre As String = Nothing)
-        Dim Hecho As Boolean = False
-        Dim Tm As New Timer With {.Interval = 100}
-        AddHandler Tm.Tick, Sub()
-                                Dim D As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(X) X.Visible And X.GetType.Name = If(Nombre, GetType(T).Name))
-                                If D Is Nothing Or Hecho Then Exit Sub
-                                Hecho = True
-                                Llenar(D)
-                            End Sub
-        Tm.Start()
-        Accion()
-        Tm.Dispose()
-        Assert.True(Hecho)
-    End Sub
-
-    ' A formula typed in frmCalCam: the field's name, then its steps ("n!FIELD" enters table n's
-    ' field, "cbEstadN" ticks that statistic first, anything else is a button).
-    Private Shared Sub Formula(ByVal D As frmCalCam, ByVal Campo As String, ByVal ParamArray Pasos() As String)
-        W(D, "tbNomCampo").Text = Campo
-        W(D, "btOK").PerformClick()
-        For Each P As String In Pasos
-            If P.Contains("!") Then
-                W(D, "cbTabla").SelectedIndex = CInt(P.Split("!"c)(0))
-                W(D, "cbCampo").SelectedItem = P.Split("!"c)(1)
-                W(D, "btAplicar").PerformClick()
-            ElseIf P.StartsWith("cbEstad") Then
-                W(D, P).Checked = True
-            Else
-                CType(D.Controls.Find(P, True)(0), Button).PerformClick()
-            End If
-        Next
-        W(D, "btAceptar").PerformClick()
-    End Sub
-
-    Private Shared Function Columna(ByVal Archivo As String, ByVal Campo As String) As Double()
-        Dim T As New Shape
-        Assert.True(T.OpenRead(IO.Path.ChangeExtension(Archivo, Nothing)))
-        Dim V(T.NumRecords - 1) As Double
-        For i As Integer = 1 To T.NumRecords
-            T.LeeRecord(i, Nothing)
-            V(i - 1) = CDbl(T.RecordDBF.Valor(T.GetFieldIndex(Campo)))
-        Next
-        T.Close()
-        Return V
     End Function
 
     ' Under Spanish (es-CO, decimal comma) the .fvu's "0.5" is still a half: the same losses.
@@ -104,7 +39,7 @@ Public Class ResultsTests
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = Cultura
         End Try
-        Assert.Equal({1.75, 3.5, 21}, Columna(IO.Path.Combine(Dir, "edificios_Riesgo.dbf"), "PAE_FIS").Select(Function(V) Math.Round(V, 5)))
+        Assert.Equal({1.75, 3.5, 21}, WizardTests.Columna(IO.Path.Combine(Dir, "edificios_Riesgo.dbf"), "PAE_FIS").Select(Function(V) Math.Round(V, 5)))
     End Sub
 
     ' Page 2: the zoom to the cell whose mean is nearest a value is shown with the statistics; 2
@@ -117,7 +52,7 @@ Public Class ResultsTests
         W(A, "cbDatAnal").SelectedItem = "PAE_FIS"
         Assert.True(W(A, "btCent").Visible)
         W(A, "cbValProm").Text = "2"
-        Dialogo(Of Form)(Sub() W(A, "btCent").PerformClick(), Sub(D) D.DialogResult = DialogResult.Yes, "MessageBoxForm")
+        WizardTests.Dialogo(Of Form)(Sub() W(A, "btCent").PerformClick(), Sub(D) D.DialogResult = DialogResult.Yes, "MessageBoxForm")
         Assert.EndsWith(": 1.75]", W(A, "lbMensaje").Text)
         A.Close()
     End Sub
@@ -129,23 +64,11 @@ Public Class ResultsTests
         Dim A As frmConfCAL = Asistente(True)
         A.ContHOJA = 3
         Llama(A, "Actualizar_Hoja")
-        Dim Zonas As String = IO.Path.Combine(Dir, "zonas2")
-        Dim s As New Shape
-        s.OpenCreate(Zonas, ShapeRecord.ShapeTypes.Polygon, {Nothing, New DBFFieldDescriptor("ZONA", "N"c, 4, 0)})
-        For Each Z In {({-1.0, 1.5}), ({1.5, 3.0})}
-            Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Polygon)
-            For Each P In {({Z(0), -1}), ({Z(0), 3}), ({Z(1), 3}), ({Z(1), -1}), ({Z(0), -1})}
-                r.AddPoint(New PointType(P(0), P(1), 0), 0)
-            Next
-            Dim d As New DBFRecord(True, 1)
-            d.Valor(1) = Z(0)
-            s.AddRecord(d, r)
-        Next
-        s.Close()
-        GetType(frmConfCAL).GetField("NomShaReunion2", Inst).SetValue(A, Zonas & ".shp")
-        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) Formula(D, "MAXIMO", "cbEstad2", "2!PAE_FIS"))
+        Dim Zonas As String = ZonasDeRiesgo(Dir)
+        GetType(frmConfCAL).GetField("NomShaReunion2", Inst).SetValue(A, Zonas)
+        WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) WizardTests.Formula(D, "MAXIMO", "cbEstad2", "2!PAE_FIS"))
         W(A, "btAplicarFun2").PerformClick()
-        Assert.Equal({3.5, 21}, Columna(Zonas & ".shp", "MAXIMO"))
+        Assert.Equal({3.5, 21}, WizardTests.Columna(Zonas, "MAXIMO"))
         Assert.Equal(IO.Path.Combine(Dir, "edificios.shp"), SAIGView.Capas(0).ShapeAsoc.Archivo)
         A.Close()
     End Sub
@@ -156,11 +79,11 @@ Public Class ResultsTests
         Dim A As frmConfCAL = Asistente(False)
         A.ContHOJA = 3
         Llama(A, "Actualizar_Hoja")
-        Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) Formula(D, "DOBLE", "0!VALFIS", "btOpeMat3", "btNum2"))
+        WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) WizardTests.Formula(D, "DOBLE", "0!VALFIS", "btOpeMat3", "btNum2"))
         W(A, "btAplicarFun1").PerformClick()
         A.Close()
         C("mnuGuarProy").PerformClick()
-        Assert.Equal({2000.0, 4000, 8000}, Columna(IO.Path.Combine(Dir, "edificios.dbf"), "DOBLE"))
+        Assert.Equal({2000.0, 4000, 8000}, WizardTests.Columna(IO.Path.Combine(Dir, "edificios.dbf"), "DOBLE"))
     End Sub
 
     ' Temporary copies of tables made one after another each get a name of their own.

@@ -147,29 +147,20 @@ Public Class TablesToolsTests
     ' groups' settings are put back as they were.
     <Fact>
     Public Sub ProgramaVinculadoEnSuMenu()
-        Dim Antes(,) As String = GetAllSettings("CAPRASIG", "CONFIGURACION")
-        Try
-            C("miElimTodRie").PerformClick()
-            Dim Exe As String = IO.Path.Combine(Dir, "Riesgo.exe")
-            F.AdicionarVinculo("HERR_RIE", Exe)
-            Dim Menu As MenuItem = C("miApliRie")
-            Assert.Equal(4, Menu.MenuItems.Count)
-            Assert.Equal(Exe, Menu.MenuItems(3).Tag)
-            Assert.Equal("Riesgo", Menu.MenuItems(3).Text)
-            Assert.Equal(Exe, C("tsmiRie").DropDownItems(0).Tag)
-            C("miElimTodRie").PerformClick()
-            Assert.Equal(3, Menu.MenuItems.Count)
-            Assert.Equal(0, C("tsmiRie").DropDownItems.Count)
-            Assert.Equal("0", GetSetting("CAPRASIG", "CONFIGURACION", "TOT_HERR_RIE"))
-        Finally
-            Dim Ahora(,) As String = GetAllSettings("CAPRASIG", "CONFIGURACION")
-            For I As Integer = 0 To If(Ahora Is Nothing, -1, Ahora.GetUpperBound(0))
-                If Ahora(I, 0) Like "*HERR_*" Or Ahora(I, 0) Like "*HYPERLINK*" Then DeleteSetting("CAPRASIG", "CONFIGURACION", Ahora(I, 0))
-            Next
-            For I As Integer = 0 To If(Antes Is Nothing, -1, Antes.GetUpperBound(0))
-                If Antes(I, 0) Like "*HERR_*" Or Antes(I, 0) Like "*HYPERLINK*" Then SaveSetting("CAPRASIG", "CONFIGURACION", Antes(I, 0), Antes(I, 1))
-            Next
-        End Try
+        Vinculos(Sub()
+                     C("miElimTodRie").PerformClick()
+                     Dim Exe As String = IO.Path.Combine(Dir, "Riesgo.exe")
+                     F.AdicionarVinculo("HERR_RIE", Exe)
+                     Dim Menu As MenuItem = C("miApliRie")
+                     Assert.Equal(4, Menu.MenuItems.Count)
+                     Assert.Equal(Exe, Menu.MenuItems(3).Tag)
+                     Assert.Equal("Riesgo", Menu.MenuItems(3).Text)
+                     Assert.Equal(Exe, C("tsmiRie").DropDownItems(0).Tag)
+                     C("miElimTodRie").PerformClick()
+                     Assert.Equal(3, Menu.MenuItems.Count)
+                     Assert.Equal(0, C("tsmiRie").DropDownItems.Count)
+                     Assert.Equal("0", GetSetting("CAPRASIG", "CONFIGURACION", "TOT_HERR_RIE"))
+                 End Sub)
     End Sub
 
 End Class

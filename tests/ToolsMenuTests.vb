@@ -7,37 +7,6 @@ Imports Xunit
 Public Class ToolsMenuTests
     Inherits VentanaPrincipal
 
-    ' When a modal window other than the main one opens, Accion acts on it; then it is closed with
-    ' the given result.
-    Private Sub Responde(ByVal Accion As Action(Of Form), ByVal Resultado As DialogResult)
-        Dim Reloj As New Timer With {.Interval = 50}
-        AddHandler Reloj.Tick, Sub()
-                                   Dim V As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) X IsNot F AndAlso X.Visible AndAlso X.Modal)
-                                   If V Is Nothing Then Return
-                                   Reloj.Stop()
-                                   Reloj.Dispose()
-                                   If Accion IsNot Nothing Then Accion(V)
-                                   If V.Visible Then V.DialogResult = Resultado
-                               End Sub
-        Reloj.Start()
-    End Sub
-
-    ' Runs Prueba and puts the linked tools' and hyperlinks' settings back as they were.
-    Private Sub Vinculos(ByVal Prueba As Action)
-        Dim Antes(,) As String = GetAllSettings("CAPRASIG", "CONFIGURACION")
-        Try
-            Prueba()
-        Finally
-            Dim Ahora(,) As String = GetAllSettings("CAPRASIG", "CONFIGURACION")
-            For I As Integer = 0 To If(Ahora Is Nothing, -1, Ahora.GetUpperBound(0))
-                If Ahora(I, 0) Like "*HERR_*" Or Ahora(I, 0) Like "*HYPERLINK*" Then DeleteSetting("CAPRASIG", "CONFIGURACION", Ahora(I, 0))
-            Next
-            For I As Integer = 0 To If(Antes Is Nothing, -1, Antes.GetUpperBound(0))
-                If Antes(I, 0) Like "*HERR_*" Or Antes(I, 0) Like "*HYPERLINK*" Then SaveSetting("CAPRASIG", "CONFIGURACION", Antes(I, 0), Antes(I, 1))
-            Next
-        End Try
-    End Sub
-
     ' A vulnerability tool whose file is missing: Yes to the question takes it off the menu and out
     ' of the settings; the group's default entry stays.
     <Fact>
@@ -47,7 +16,7 @@ Public Class ToolsMenuTests
                      F.AdicionarVinculo("HERR_VUL", IO.Path.Combine(Dir, "Falta.exe"))
                      Dim Menu As ToolStripMenuItem = C("tsmiVul")
                      Assert.Equal(2, Menu.DropDownItems.Count)
-                     Responde(Nothing, DialogResult.Yes)
+                     Responde(Nothing, Nothing, DialogResult.Yes)
                      Menu.DropDownItems(1).PerformClick()
                      Assert.Equal(1, Menu.DropDownItems.Count)
                      Assert.Equal("1", GetSetting("CAPRASIG", "CONFIGURACION", "TOT_HERR_VUL"))
@@ -60,7 +29,7 @@ Public Class ToolsMenuTests
     <Fact>
     Public Sub HipervinculoSeAgrega()
         Vinculos(Sub()
-                     Responde(Sub(V) V.Controls.OfType(Of TextBox).Single.Text = "http://www.example.org", DialogResult.OK)
+                     Responde(Nothing, Sub(V) V.Controls.OfType(Of TextBox).Single.Text = "http://www.example.org", DialogResult.OK)
                      C("miAdiHiper").PerformClick()
                      Dim Menu As ToolStripMenuItem = C("tsmiHyp")
                      Assert.Equal("http://www.example.org", Menu.DropDownItems(Menu.DropDownItems.Count - 1).Tag)
@@ -74,7 +43,7 @@ Public Class ToolsMenuTests
         F.LoadFiles({Zonas()})
         If Not C("pnGridDat").Visible Then C("tsbVisDat").PerformClick()
         CType(C("tabDatos"), TabControl).SelectedIndex = 0
-        Responde(Nothing, DialogResult.Cancel)
+        Responde(Nothing, Nothing, DialogResult.Cancel)
         C("tsmSoloTabla").PerformClick()
         Dim Filtro() As String = CType(C("sfdSaveFile"), SaveFileDialog).Filter.Split("|"c)
         Assert.Equal({"*.dbf", "*.csv", "*.mdb"}, Filtro.Where(Function(X, I) I Mod 2 = 1))

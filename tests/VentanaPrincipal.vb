@@ -33,6 +33,13 @@ Public MustInherit Class VentanaPrincipal
         If C IsNot Nothing Then C.SetValue(Nothing, Valor) Else Modulo.GetProperty(Nombre).SetValue(Nothing, Valor)
     End Sub
 
+    Protected Const Inst As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+
+    ' A property (a control) of a window, public or not.
+    Protected Shared Function W(ByVal O As Object, ByVal Nombre As String) As Object
+        Return O.GetType().GetProperty(Nombre, Inst).GetValue(O, Nothing)
+    End Function
+
     Protected Function C(ByVal Nombre As String) As Object
         Return GetType(frmPrincipal).GetProperty(Nombre, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(F, Nothing)
     End Function
@@ -106,6 +113,63 @@ Public MustInherit Class VentanaPrincipal
     Protected Function Malla() As String
         Return Datos.Malla(IO.Path.Combine(Dir, "amenazas", "malla.grd"), 100)
     End Function
+
+    ' Datos.Riesgo's project: hazard (with its library) and exposure loaded, the exposure layer
+    ' selected, multi-hazard with the hazard in event 1, saved as proy.cpv.
+    Protected Function ProyectoDeRiesgo() As ClsProyCAPRA
+        Riesgo(Dir)
+        F.LoadFiles({IO.Path.Combine(Dir, "sismo.ame"), IO.Path.Combine(Dir, "edificios.shp")})
+        SAIGView.Grillas(0).SelRiesgo = SAIGView.YesNo.Yes
+        SAIGView.Grillas(0).Vulnerabilidad = IO.Path.Combine(Dir, "vul.dat")
+        SAIGView.Capas(0).Infraestructura = True
+        SAIGView.Capas(0).SelRiesgo = True
+        Dim P As ClsProyCAPRA = M("Proyecto")
+        P.MultiRiesgo = ClsProyCAPRA.TipoRiesgo.Multiriesgo
+        P.EvenMulti(0, 0) = 1
+        Assert.True(P.Save(IO.Path.Combine(Dir, "proy.cpv")))
+        Return P
+    End Function
+
+    ' The wizard's Next on page 0 (it writes proy.cpr), then page 1's calculation body after its
+    ' licence checks (as WizardTests).
+    Protected Sub CalculoDelAsistente(ByVal A As frmConfCAL)
+        W(A, "btSiguiente").PerformClick()
+        GetType(frmConfCAL).GetProperty("Cpr", Inst).SetValue(A, New WELTEZO.Capra.ClaseProyectoCapra)
+        GetType(frmConfCAL).GetField("ArchSAL", Inst).SetValue(A, IO.Path.Combine(Dir, "proy.cpr"))
+        GetType(frmConfCAL).GetMethod("ProsCALCULO", Inst).Invoke(A, Nothing)
+    End Sub
+
+    ' When a modal window of the given type (a message box: "MessageBoxForm"; Nothing: any modal
+    ' window other than the main one) opens, Accion acts on it; then it is closed with the given
+    ' result.
+    Protected Sub Responde(ByVal Tipo As String, ByVal Accion As Action(Of Form), Optional ByVal Resultado As DialogResult = DialogResult.Cancel)
+        Dim Reloj As New Timer With {.Interval = 50}
+        AddHandler Reloj.Tick, Sub()
+                                   Dim V As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(X) If(Tipo Is Nothing, X IsNot F AndAlso X.Modal, X.GetType.Name = Tipo) AndAlso X.Visible)
+                                   If V Is Nothing Then Return
+                                   Reloj.Stop()
+                                   Reloj.Dispose()
+                                   If Accion IsNot Nothing Then Accion(V)
+                                   If V.Visible Then V.DialogResult = Resultado
+                               End Sub
+        Reloj.Start()
+    End Sub
+
+    ' Runs Prueba and puts the linked tools' and hyperlinks' settings back as they were.
+    Protected Shared Sub Vinculos(ByVal Prueba As Action)
+        Dim Antes(,) As String = GetAllSettings("CAPRASIG", "CONFIGURACION")
+        Try
+            Prueba()
+        Finally
+            Dim Ahora(,) As String = GetAllSettings("CAPRASIG", "CONFIGURACION")
+            For I As Integer = 0 To If(Ahora Is Nothing, -1, Ahora.GetUpperBound(0))
+                If Ahora(I, 0) Like "*HERR_*" Or Ahora(I, 0) Like "*HYPERLINK*" Then DeleteSetting("CAPRASIG", "CONFIGURACION", Ahora(I, 0))
+            Next
+            For I As Integer = 0 To If(Antes Is Nothing, -1, Antes.GetUpperBound(0))
+                If Antes(I, 0) Like "*HERR_*" Or Antes(I, 0) Like "*HYPERLINK*" Then SaveSetting("CAPRASIG", "CONFIGURACION", Antes(I, 0), Antes(I, 1))
+            Next
+        End Try
+    End Sub
 
     Protected Function Etiquetas() As List(Of String)
         Return Nodos(C("ArbolCapas")).Select(Function(N) CStr(N.Tag)).ToList

@@ -15,12 +15,7 @@ Imports Xunit
 Public Class WizardTests
     Inherits VentanaPrincipal
 
-    Private Const Inst As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
     Private Ame, Dat, Shp As String
-
-    Private Shared Function W(ByVal O As Object, ByVal Nombre As String) As Object
-        Return O.GetType().GetProperty(Nombre, Inst).GetValue(O, Nothing)
-    End Function
 
     ' The project: hazard and exposure loaded, the exposure layer selected, multi-hazard with the
     ' hazard in event 1, saved as proy.cpv (with Otra, another layer); the wizard shown (not modal).
@@ -73,7 +68,7 @@ Public Class WizardTests
 
     ' A formula typed in frmCalCam: the field's name, then its buttons (a step "n!FIELD" chooses
     ' table n's field and presses Enter; a step "cbEstadN" ticks that statistic first).
-    Private Shared Sub Formula(ByVal D As frmCalCam, ByVal Campo As String, ByVal ParamArray Pasos() As String)
+    Friend Shared Sub Formula(ByVal D As frmCalCam, ByVal Campo As String, ByVal ParamArray Pasos() As String)
         W(D, "tbNomCampo").Text = Campo
         W(D, "btOK").PerformClick()
         For Each P As String In Pasos
@@ -98,11 +93,8 @@ Public Class WizardTests
     <Fact>
     Public Sub CalculoYEstadisticas()
         Dim A As frmConfCAL = Asistente()
-        W(A, "btSiguiente").PerformClick()
+        CalculoDelAsistente(A)
         Dim T As Type = GetType(frmConfCAL)
-        T.GetProperty("Cpr", Inst).SetValue(A, New WELTEZO.Capra.ClaseProyectoCapra)
-        T.GetField("ArchSAL", Inst).SetValue(A, IO.Path.Combine(Dir, "proy.cpr"))
-        T.GetMethod("ProsCALCULO", Inst).Invoke(A, Nothing)
         Assert.Equal(2, M("CALCAPRA"))
         F.VINCULAR_RESULTADOS()
         T.GetMethod("CrearListaSalidas", Inst).Invoke(A, Nothing)
@@ -155,27 +147,15 @@ Public Class WizardTests
         W(A, "btAplicarFun1").PerformClick()
         Assert.Equal({2000.0, 4000, 8000}, SAIGView.Capas(0).TablaObjetos.Rows.Cast(Of Data.DataRow).Select(Function(R) CDbl(R("DOBLE"))))
 
-        Dim Zonas As String = IO.Path.Combine(Dir, "zonas2")
-        Dim s As New Shape
-        s.OpenCreate(Zonas, ShapeRecord.ShapeTypes.Polygon, {Nothing, New DBFFieldDescriptor("ZONA", "N"c, 4, 0)})
-        For Each Z In {({-1.0, 1.5}), ({1.5, 3.0})}
-            Dim r As New ShapeRecord(ShapeRecord.ShapeTypes.Polygon)
-            For Each P In {({Z(0), -1}), ({Z(0), 3}), ({Z(1), 3}), ({Z(1), -1}), ({Z(0), -1})}
-                r.AddPoint(New PointType(P(0), P(1), 0), 0)
-            Next
-            Dim d As New DBFRecord(True, 1)
-            d.Valor(1) = Z(0)
-            s.AddRecord(d, r)
-        Next
-        s.Close()
-        GetType(frmConfCAL).GetField("NomShaReunion2", Inst).SetValue(A, Zonas & ".shp")
+        Dim Zonas As String = ZonasDeRiesgo(Dir)
+        GetType(frmConfCAL).GetField("NomShaReunion2", Inst).SetValue(A, Zonas)
         Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) Formula(D, "TOTAL", "cbEstad5", "1!VALFIS"))
         W(A, "btAplicarFun2").PerformClick()
-        Assert.Equal({3000.0, 4000}, Columna(Zonas & ".shp", "TOTAL"))
+        Assert.Equal({3000.0, 4000}, Columna(Zonas, "TOTAL"))
         A.Close()
     End Sub
 
-    Private Shared Function Columna(ByVal Archivo As String, ByVal Campo As String) As Double()
+    Friend Shared Function Columna(ByVal Archivo As String, ByVal Campo As String) As Double()
         Dim T As New Shape
         Assert.True(T.OpenRead(IO.Path.ChangeExtension(Archivo, Nothing)))
         Dim V(T.NumRecords - 1) As Double
