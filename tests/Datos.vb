@@ -10,6 +10,20 @@ Imports WELTEZO.RandomFunctions
 ' The data the tests write into their temporary folders.
 Friend Module Datos
 
+    ' Runs Prueba under the language Nombre (es-CO: decimal comma), set as Main sets the one chosen.
+    Sub EnIdioma(ByVal Nombre As String, ByVal Prueba As Action)
+        Dim Hilo = Threading.Thread.CurrentThread
+        Dim Cultura = Hilo.CurrentCulture, Iu = Hilo.CurrentUICulture
+        Hilo.CurrentCulture = New Globalization.CultureInfo(Nombre)
+        Hilo.CurrentUICulture = Hilo.CurrentCulture
+        Try
+            Prueba()
+        Finally
+            Hilo.CurrentCulture = Cultura
+            Hilo.CurrentUICulture = Iu
+        End Try
+    End Sub
+
     ' A shapefile Base.shp of the given figures, whose field VALOR holds 1, 2, ...
     Function Shapefile(ByVal Base As String, ByVal Tipo As ShapeRecord.ShapeTypes, ByVal Figuras()() As PointType) As String
         Dim s As New Shape

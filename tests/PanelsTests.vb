@@ -224,34 +224,34 @@ Public Class PanelsTests
         End Try
     End Sub
 
-    ' The results window from the main window on a finished calculation's files: the overall
-    ' premium (the expected annual loss, 26.25) and one entry per time window besides the total.
-    ' The culture is one Main applies (the premiums are read after their "$").
+    ' The results window from the main window on a finished calculation's files, all under Spanish
+    ' (es-CO, decimal comma): the overall premium (the expected annual loss, 26.25) to the cent, the
+    ' loss at 100 years as the calculation has it (to the file's three figures) and one entry per
+    ' time window besides the total.
     <Fact>
     Public Sub ResultadosDelCalculo()
-        Dim Cultura = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-        Try
-            Dim Cpr As New WELTEZO.Capra.ClaseProyectoCapra
-            Assert.Single(Cpr.Lee(Riesgo(Dir)))
-            Assert.Single(Cpr.ComputeRisk(0.5, 0, ""))
-            Dim Raiz As String = IO.Path.Combine(Dir, "proyecto")
-            Cpr.ResultadosRiesgo.EscribeResultados(Raiz, WELTEZO.LossFunctions.ClaseDePerdida.Total, True)
-            Cpr.ResultadosRiesgo.EscribeResultados(Raiz, WELTEZO.LossFunctions.ClaseDePerdida.Humana, True)
-            Cpr.Close()
-            M("Proyecto").Totalcálculo = 1
-            Assert.True(M("Proyecto").Save(Raiz & ".cpv"))
-            Dim Prima As String = "", Entradas As Integer
-            Responde("frmResultados", Sub(V)
-                                          Prima = D(V, "txtPrima").Text
-                                          Entradas = D(V, "ComboAmenaza").Items.Count
-                                      End Sub)
-            Llama("btGrafPML_Click", Nothing, Nothing)
-            Assert.Equal(Format(26.25, "currency"), Prima)
-            Assert.Equal(2, Entradas)
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = Cultura
-        End Try
+        EnIdioma("es-CO", Sub()
+                              Dim Cpr As New WELTEZO.Capra.ClaseProyectoCapra
+                              Assert.Single(Cpr.Lee(Riesgo(Dir)))
+                              Assert.Single(Cpr.ComputeRisk(0.5, 0, ""))
+                              Dim Raiz As String = IO.Path.Combine(Dir, "proyecto")
+                              Cpr.ResultadosRiesgo.EscribeResultados(Raiz, WELTEZO.LossFunctions.ClaseDePerdida.Total, True)
+                              Cpr.ResultadosRiesgo.EscribeResultados(Raiz, WELTEZO.LossFunctions.ClaseDePerdida.Humana, True)
+                              Dim Pml As Double = Cpr.ResultadosRiesgo.NuABeta(0.01, 0, WELTEZO.LossFunctions.ClaseDePerdida.Total)
+                              Cpr.Close()
+                              M("Proyecto").Totalcálculo = 1
+                              Assert.True(M("Proyecto").Save(Raiz & ".cpv"))
+                              Dim Prima As String = "", Pml100 As Double, Entradas As Integer
+                              Responde("frmResultados", Sub(V)
+                                                            Prima = D(V, "txtPrima").Text
+                                                            Pml100 = V.GetType.GetField("ResFis", Inst).GetValue(V).NuABeta(0.01, 0, WELTEZO.LossFunctions.ClaseDePerdida.Total)
+                                                            Entradas = D(V, "ComboAmenaza").Items.Count
+                                                        End Sub)
+                              Llama("btGrafPML_Click", Nothing, Nothing)
+                              Assert.EndsWith("26,25", Prima)
+                              Assert.InRange(Pml100, Pml * 0.99, Pml * 1.01)
+                              Assert.Equal(2, Entradas)
+                          End Sub)
     End Sub
 
 End Class

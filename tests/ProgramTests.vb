@@ -76,39 +76,36 @@ Public Class ProgramTests
     End Function
 
     ' The batch run (/R) after its licence check, as frmRunCAPRA.IniCAL_Tick does it: Lee,
-    ' ComputeRisk, both result files; then the results window reads them and draws the total
-    ' loss curve (red) with the premium of the physical losses.
+    ' ComputeRisk, both result files, under English; then the results window, under Spanish (es-CO,
+    ' decimal comma), reads them and draws the total loss curve (red) with the premium of the
+    ' physical losses.
     <Fact>
     Public Sub CalculoPorLotesYCurvaDeResultados()
         Dim cpr As String = Calculo()
-        ' The results files show the premiums in the culture's currency; the window reads them after "$".
-        Dim Cultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
-        Try
-            Dim Calc As New ClaseProyectoCapra
-            Assert.Single(Calc.Lee(cpr))
-            Assert.Single(Calc.ComputeRisk(frmRunCAPRA.ParBus, 0, ""))
-            Dim raiz As String = NombreRAIZ(cpr)
-            Calc.ResultadosRiesgo.EscribeResultados(raiz, ClaseDePerdida.Total, True)
-            Calc.ResultadosRiesgo.EscribeResultados(raiz, ClaseDePerdida.Humana, True)
-            Calc.Close()
-
-            Using f As New frmResultados
-                f.Show()
-                Assert.True(f.Inicia(raiz))
-                Dim bm As Bitmap = CType(CType(f.Controls.Find("picRes", True)(0), PictureBox).Image, Bitmap)
-                Dim rojos As Integer = 0
-                For x As Integer = 0 To bm.Width - 1
-                    For y As Integer = 0 To bm.Height - 1
-                        If bm.GetPixel(x, y).ToArgb = Color.Red.ToArgb Then rojos += 1
-                    Next
-                Next
-                Assert.True(rojos > bm.Width \ 4)
-                Assert.Equal("$5.00", f.Controls.Find("txtPrima", True)(0).Text)
-            End Using
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = Cultura
-        End Try
+        Dim raiz As String = NombreRAIZ(cpr)
+        EnIdioma("en-US", Sub()
+                              Dim Calc As New ClaseProyectoCapra
+                              Assert.Single(Calc.Lee(cpr))
+                              Assert.Single(Calc.ComputeRisk(frmRunCAPRA.ParBus, 0, ""))
+                              Calc.ResultadosRiesgo.EscribeResultados(raiz, ClaseDePerdida.Total, True)
+                              Calc.ResultadosRiesgo.EscribeResultados(raiz, ClaseDePerdida.Humana, True)
+                              Calc.Close()
+                          End Sub)
+        EnIdioma("es-CO", Sub()
+                              Using f As New frmResultados
+                                  f.Show()
+                                  Assert.True(f.Inicia(raiz))
+                                  Dim bm As Bitmap = CType(CType(f.Controls.Find("picRes", True)(0), PictureBox).Image, Bitmap)
+                                  Dim rojos As Integer = 0
+                                  For x As Integer = 0 To bm.Width - 1
+                                      For y As Integer = 0 To bm.Height - 1
+                                          If bm.GetPixel(x, y).ToArgb = Color.Red.ToArgb Then rojos += 1
+                                      Next
+                                  Next
+                                  Assert.True(rojos > bm.Width \ 4)
+                                  Assert.EndsWith("5,00", f.Controls.Find("txtPrima", True)(0).Text)
+                              End Using
+                          End Sub)
     End Sub
 
 End Class

@@ -56,7 +56,7 @@ Public Class RiskEngineTests
         Loop
         Assert.Equal(cpr.ResultadosRiesgo.NumPuntosDeCurva, puntos)
         Dim total As String = lineas(Array.FindIndex(lineas, Function(l) l.Contains("Todas las temporalidades")) + 1)
-        Assert.Contains(Format(26.25, "currency"), total)
+        Assert.Contains("$26.25", total)
 
         Dim res As New Shape
         Assert.True(res.OpenRead(IO.Path.Combine(Dir, "edificios_Riesgo")))

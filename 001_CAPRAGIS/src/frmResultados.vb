@@ -104,18 +104,19 @@ Public Class frmResultados
                 LinEnt = LineInput(NarFil)
             Loop Until InStr(LinEnt, "Primas") > 0
 
-            ' Each window's premium is on the third line of its block, after "$". A final block of
-            ' three lines holds the overall premium, stored in index 0.
+            ' Each window's premium is on the third line of its block, after "$", written with "."
+            ' as decimal whatever the culture. A final block of three lines holds the overall
+            ' premium, stored in index 0.
             For Temp As Integer = 1 To Res.NumTemporalidades
                 LinEnt = LineInput(NarFil)
                 LinEnt = LineInput(NarFil)
                 LinEnt = LineInput(NarFil)
-                Primas(Temp) = ValNum(Mid(LinEnt, InStr(LinEnt, "$") + 1))
+                Primas(Temp) = Double.Parse(Mid(LinEnt, InStr(LinEnt, "$") + 1), NumberStyles.Number, CultureInfo.InvariantCulture)
             Next
             LinEnt = LineInput(NarFil)
             LinEnt = LineInput(NarFil)
             LinEnt = LineInput(NarFil)
-            Primas(0) = ValNum(Mid(LinEnt, InStr(LinEnt, "$") + 1))
+            Primas(0) = Double.Parse(Mid(LinEnt, InStr(LinEnt, "$") + 1), NumberStyles.Number, CultureInfo.InvariantCulture)
 
             FileClose(NarFil)
             Return True
@@ -191,10 +192,11 @@ Public Class frmResultados
         Mg.DibujaENPictureBox(picRes, True, True, False, False)
 
         If chkFisicas.Checked Then
-            ' interm 0 selects the overall premium read from the last block.
-            txtPrima.Text = Format(PrimaFisica(interm), "currency")
+            ' interm 0 selects the overall premium read from the last block. It is shown to the cent
+            ' in the culture's currency, also where the culture's currency has no decimals.
+            txtPrima.Text = FormatCurrency(PrimaFisica(interm), 2)
         Else
-            txtPrima.Text = Format(PrimaHumana(interm), "currency")
+            txtPrima.Text = FormatCurrency(PrimaHumana(interm), 2)
         End If
 
 

@@ -9,6 +9,11 @@ Public Class ResultadosCapra
   ''' Passed to ConvierteEnIndividual for every scenario written to the report.
   ''' </summary>
   Const Rho = 0.2
+  ''' <summary>
+  ''' The loss curve and the premiums are written in one form whatever the culture, the one
+  ''' frmResultados reads.
+  ''' </summary>
+  Private Shared ReadOnly Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
 
 #Region "Miembros públicos"
   ''' <summary>
@@ -161,19 +166,19 @@ Public Class ResultadosCapra
     For i = 1 To NumPuntosDeCurva
       Select Case clase
         Case ClaseDePerdida.Total
-          Print(nd, Format$(PerdidaAbscisasFis(i), "scientific"), Format(PerdidaTasasFis(i, 0), "scientific") & "   ")
+          Print(nd, PerdidaAbscisasFis(i).ToString("0.00E+00", Inv), PerdidaTasasFis(i, 0).ToString("0.00E+00", Inv) & "   ")
         Case ClaseDePerdida.Humana
-          Print(nd, Format$(PerdidaAbscisasHum(i), "scientific"), Format(PerdidaTasasHum(i, 0), "scientific") & "   ")
+          Print(nd, PerdidaAbscisasHum(i).ToString("0.00E+00", Inv), PerdidaTasasHum(i, 0).ToString("0.00E+00", Inv) & "   ")
       End Select
 
       If PMLPorAmenaza Then
         For j = 1 To NumTemporalidades
           Select Case clase
             Case ClaseDePerdida.Total
-              Print(nd, Format(PerdidaTasasFis(i, j), "scientific") & "   ")
+              Print(nd, PerdidaTasasFis(i, j).ToString("0.00E+00", Inv) & "   ")
 
             Case ClaseDePerdida.Humana
-              Print(nd, Format(PerdidaTasasHum(i, j), "scientific") & "   ")
+              Print(nd, PerdidaTasasHum(i, j).ToString("0.00E+00", Inv) & "   ")
           End Select
         Next
       End If
@@ -185,12 +190,12 @@ Public Class ResultadosCapra
     For i = 1 To NumTemporalidades
       PrintLine(nd, "  ")
       PrintLine(nd, "Amenaza ", i)
-      PrintLine(nd, "Prima total  :", Format(PerdidasPorAmenaza(i).Prima.PorClase(clase), "currency"))
+      PrintLine(nd, "Prima total  :", PerdidasPorAmenaza(i).Prima.PorClase(clase).ToString("$#,##0.00", Inv))
     Next
     PrintLine(nd, "  ")
     PrintLine(nd, "Todas las temporalidades y archivos de exposición")
     Dim u = PrimaTotal
-    PrintLine(nd, "Prima total  :", Format(u.PorClase(clase), "currency"))
+    PrintLine(nd, "Prima total  :", u.PorClase(clase).ToString("$#,##0.00", Inv))
     PrintLine(nd, "  ")
 
     PrintLine(nd, "  ")
