@@ -32,13 +32,7 @@ Public Class ResultsTests
     ' Under Spanish (es-CO, decimal comma) the .fvu's "0.5" is still a half: the same losses.
     <Fact>
     Public Sub CalculoEnEspanol()
-        Dim Cultura = Threading.Thread.CurrentThread.CurrentCulture
-        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-CO")
-        Try
-            Asistente(True).Close()
-        Finally
-            Threading.Thread.CurrentThread.CurrentCulture = Cultura
-        End Try
+        EnIdioma("es-CO", Sub() Asistente(True).Close())
         Assert.Equal({1.75, 3.5, 21}, WizardTests.Columna(IO.Path.Combine(Dir, "edificios_Riesgo.dbf"), "PAE_FIS").Select(Function(V) Math.Round(V, 5)))
     End Sub
 
@@ -57,8 +51,8 @@ Public Class ResultsTests
         A.Close()
     End Sub
 
-    ' Page 3: Max(PAE_FIS) of the result table by zone (the first holding (0,0) and (1,1), the
-    ' second (2,0)) is 3.5 and 21; the layer lending its shapes keeps them.
+    ' Page 3 under Spanish: Max(PAE_FIS) of the result table by zone (the first holding (0,0) and
+    ' (1,1), the second (2,0)) is 3.5 and 21; the layer lending its shapes keeps them.
     <Fact>
     Public Sub AgrupacionDeResultados()
         Dim A As frmConfCAL = Asistente(True)
@@ -67,23 +61,33 @@ Public Class ResultsTests
         Dim Zonas As String = ZonasDeRiesgo(Dir)
         GetType(frmConfCAL).GetField("NomShaReunion2", Inst).SetValue(A, Zonas)
         WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) WizardTests.Formula(D, "MAXIMO", "cbEstad2", "2!PAE_FIS"))
-        W(A, "btAplicarFun2").PerformClick()
+        EnIdioma("es-CO", Sub() W(A, "btAplicarFun2").PerformClick())
         Assert.Equal({3.5, 21}, WizardTests.Columna(Zonas, "MAXIMO"))
         Assert.Equal(IO.Path.Combine(Dir, "edificios.shp"), SAIGView.Capas(0).ShapeAsoc.Archivo)
         A.Close()
     End Sub
 
-    ' Page 3: a column computed on the loaded exposure layer is in its .dbf once the project is saved.
+    ' Page 3 under Spanish: a column computed on the loaded exposure layer (MEDIO = VALFIS * 0.5) is
+    ' in its .dbf once the project is saved.
     <Fact>
     Public Sub ColumnaGuardada()
         Dim A As frmConfCAL = Asistente(False)
         A.ContHOJA = 3
         Llama(A, "Actualizar_Hoja")
-        WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) WizardTests.Formula(D, "DOBLE", "0!VALFIS", "btOpeMat3", "btNum2"))
-        W(A, "btAplicarFun1").PerformClick()
+        WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) WizardTests.Formula(D, "MEDIO", "0!VALFIS", "btOpeMat3", "btNum0", "btOpeMat6", "btNum5"))
+        EnIdioma("es-CO", Sub() W(A, "btAplicarFun1").PerformClick())
         A.Close()
         C("mnuGuarProy").PerformClick()
-        Assert.Equal({2000.0, 4000, 8000}, WizardTests.Columna(IO.Path.Combine(Dir, "edificios.dbf"), "DOBLE"))
+        Assert.Equal({500.0, 1000, 2000}, WizardTests.Columna(IO.Path.Combine(Dir, "edificios.dbf"), "MEDIO"))
+    End Sub
+
+    ' A formula's numbers under Spanish: PI() and the typed "0.5" keep their decimals.
+    <Fact>
+    Public Sub FormulaEnEspanol()
+        Dim Resultado As Double, Fallo As modManFiles.TipErrorEvaluar
+        EnIdioma("es-CO", Sub() Resultado = modManFiles.Evaluar("PI() * 0.5", 0, Fallo))
+        Assert.Equal(Math.PI / 2, Resultado, 10)
+        Assert.Equal(modManFiles.TipErrorEvaluar.Ninguno, Fallo)
     End Sub
 
     ' Temporary copies of tables made one after another each get a name of their own.

@@ -318,9 +318,9 @@ Partial Public Class frmConfCAL
                     ' Aggregated tokens take the value computed for destination row j. Plain
                     ' tokens are read from field Campo of the destination row itself.
                     If DescFuns(i).Campos(m).Tipo Then
-                        strTemp2 = BuscaReemplaza(strTemp2, DescFuns(i).Campos(m).NomComp, CStr(DescFuns(i).Campos(m).Estad(j)))
+                        strTemp2 = BuscaReemplaza(strTemp2, DescFuns(i).Campos(m).NomComp, Convert.ToString(DescFuns(i).Campos(m).Estad(j), InvariantCulture))
                     Else
-                        strTemp2 = BuscaReemplaza(strTemp2, DescFuns(i).Campos(m).NomComp, CStr(TabVinDBF(0).Rows(j)(DescFuns(i).Campos(m).Campo)))
+                        strTemp2 = BuscaReemplaza(strTemp2, DescFuns(i).Campos(m).NomComp, Convert.ToString(TabVinDBF(0).Rows(j)(DescFuns(i).Campos(m).Campo), InvariantCulture))
                     End If
                 Next
                 Try

@@ -287,7 +287,7 @@ Partial Public Class frmConfCAL
                         If k <> 0 Then
 
                             ' From here on the formula text is upper-case.
-                            lin = BuscaReemplaza(UCase(lin), UCase(NomColaborador(0, i)), CStr(Resultado))
+                            lin = BuscaReemplaza(UCase(lin), UCase(NomColaborador(0, i)), Convert.ToString(Resultado, Globalization.CultureInfo.InvariantCulture))
 
                             ' The aggregate is now a constant in the formula, so its token is
                             ' dropped from the list by shifting later columns left, leaving only
@@ -325,7 +325,7 @@ Partial Public Class frmConfCAL
 
                     If NomColaborador(1, j) = 0 Then
                         ' Main-table tokens take the value from the same row.
-                        b = BuscaReemplaza(b, NomColaborador(0, j), TabColaborador(NomColaborador(1, j)).Rows(i).Item(NomColaborador(2, j)))
+                        b = BuscaReemplaza(b, NomColaborador(0, j), Convert.ToString(TabColaborador(NomColaborador(1, j)).Rows(i).Item(NomColaborador(2, j)), Globalization.CultureInfo.InvariantCulture))
                     Else
                         fin = NomColaborador(3, j)
                         ini = NomColaborador(4, j)
@@ -337,7 +337,7 @@ Partial Public Class frmConfCAL
                         If ConfVinc(0, k) = 0 Then
                             ' Si es de "1 MUchos" debe copiar los valores todo el tiempo
                             If i < TabColaborador(NomColaborador(1, j)).Rows.Count Then
-                                b = BuscaReemplaza(b, NomColaborador(0, j), TabColaborador(NomColaborador(1, j)).Rows(i).Item(NomColaborador(2, j)))
+                                b = BuscaReemplaza(b, NomColaborador(0, j), Convert.ToString(TabColaborador(NomColaborador(1, j)).Rows(i).Item(NomColaborador(2, j)), Globalization.CultureInfo.InvariantCulture))
                             End If
 
                         ElseIf fin > 0 And ini > 0 Then
@@ -353,7 +353,7 @@ Partial Public Class frmConfCAL
 
                                     If resto = resto11 Then
                                         conrgvalo(j, LinTra) = True
-                                        b = BuscaReemplaza(b, NomColaborador(0, j), TabColaborador(NomColaborador(1, j)).Rows(LinTra).Item(NomColaborador(2, j)))
+                                        b = BuscaReemplaza(b, NomColaborador(0, j), Convert.ToString(TabColaborador(NomColaborador(1, j)).Rows(LinTra).Item(NomColaborador(2, j)), Globalization.CultureInfo.InvariantCulture))
                                         Exit For
                                     End If
                                 End If

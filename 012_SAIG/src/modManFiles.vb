@@ -750,10 +750,11 @@ Public Module modManFiles
         ' función con un valor nulo, indicando el tipo de error en ErrorInfo.
         ErrorInfo = TipErrorEvaluar.Ninguno : Code = UCase("(" & Code & ")")
         'Constantes PI() y RND()
-        Code = BuscaReemplaza(Code, "PI()", Math.PI)
-        ' PI() and RND() are replaced by number text before tokenizing, so they are read as plain
-        ' numbers. Each call draws a new Rnd() value.
-        Code = BuscaReemplaza(Code, "RND()", Rnd())
+        Code = BuscaReemplaza(Code, "PI()", Str(Math.PI))
+        ' PI() and RND() are replaced by number text before tokenizing (Str writes "." as decimal
+        ' whatever the culture), so they are read as plain numbers. Each call draws a new Rnd()
+        ' value.
+        Code = BuscaReemplaza(Code, "RND()", Str(Rnd()))
         'Handles scientific notation "E"
         Dim i, j, k As Integer
         ' An E followed by an optional sign and digits becomes a power of ten, e.g. "2.5E-3"
@@ -817,8 +818,8 @@ Public Module modManFiles
                     Trm(j) = Trm(j) & s
                     k += 1 : s = Mid(Code, CInt(k), 1)
                 End While
-                ' Number text goes through ValNum, so the current culture's separators apply.
-                Trm(j) = ValNum(Trm(j))
+                ' Number text is read with "." as decimal whatever the culture.
+                Trm(j) = Val(Trm(j))
                 j += 1
             ElseIf s = "^" Or s = "*" Or s = "/" Or s = "(" _
                 Or s = ")" Then
