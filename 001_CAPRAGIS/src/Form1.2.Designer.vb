@@ -2488,7 +2488,7 @@ Partial Class Form1
         '
         'hpAyuda
         '
-        Me.hpAyuda.HelpNamespace = "D:\Proyectos\CAPRA-GIS\bin\Debug\CAPRA-GIS.chm"
+        Me.hpAyuda.HelpNamespace = System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "CAPRA-GIS.chm")
         '
         'TtMensaje
         '
