@@ -91,6 +91,7 @@ Public Class Tutoring
         If FrmPrin.InvokeRequired Then
             Dim d As New TmpOpenFile(AddressOf FrmPrin.AbrirPROYECTO)
             Call FrmPrin.Invoke(d, FileName)
+            Return True
         Else
             Call FrmPrin.AbrirPROYECTO(FileName)
             Return True
@@ -130,6 +131,7 @@ Public Class Tutoring
         If FrmPrin.InvokeRequired Then
             Dim d As New TmpAddFile(AddressOf FrmPrin.LoadFiles)
             Call FrmPrin.Invoke(d, Arr)
+            Return True
         Else
             Call FrmPrin.LoadFiles(Arr)
             Return True
@@ -176,6 +178,7 @@ Sale:
         If Anim.Ventana.InvokeRequired Then
             Dim d As New TmpFindControls(AddressOf Anim.FindControls)
             Call Anim.Ventana.Invoke(d)
+            Return True
         Else
             Call Anim.FindControls()
             Return True
@@ -338,9 +341,9 @@ Sale:
 
     Private Function TmpZoomOBJ(ByVal NameObj As String) As Boolean
         ' Capas is tried first by name. Only when it gives Nothing is NameObj read as a grid
-        ' index. A name that is neither a layer nor numeric makes CInt throw InvalidCastException.
+        ' index. A name that is neither a layer nor numeric gives False.
         Dim dato As Object = SAIG.SAIGView.Capas(NameObj)
-        If IsNothing(dato) Then dato = SAIG.SAIGView.Grillas(CInt(NameObj))
+        If IsNothing(dato) AndAlso IsNumeric(NameObj) Then dato = SAIG.SAIGView.Grillas(CInt(NameObj))
         If IsNothing(dato) Then
             Return False
         End If
@@ -430,7 +433,7 @@ Sale:
     Private Function TmpEditOBJ(ByVal NameObj As String) As Boolean
         Dim dato As Object
         dato = SAIG.SAIGView.Capas(NameObj)
-        If IsNothing(dato) Then dato = SAIG.SAIGView.Grillas(CInt(NameObj))
+        If IsNothing(dato) AndAlso IsNumeric(NameObj) Then dato = SAIG.SAIGView.Grillas(CInt(NameObj))
 
         If IsNothing(dato) Then
             Return False
