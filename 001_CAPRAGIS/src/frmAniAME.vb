@@ -20,6 +20,8 @@ Public Class frmAniAME
     Private TotCom As Integer
     Private BAND As Boolean = False
     Private Cancelar As Boolean = False
+    Private Renderizando As Boolean = False
+    Private CierrePendiente As Boolean = False
     Public BanAni As Boolean = False
     Private Sub tbVelAniAme_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbVelAniAme.Scroll
         TtMensaje.SetToolTip(tbVelAniAme, tbVelAniAme.Value & " ms")
@@ -38,7 +40,7 @@ Public Class frmAniAME
 
     Private Sub btAniUlt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAniUlt.Click
         ' One before the last column, so the step that follows lands on the last one.
-        ConAct = UBound(CombGraf, 2) - 1
+        ConAct = TotCom - 1
         btAniSig_Click(Nothing, Nothing)
     End Sub
 
@@ -74,7 +76,10 @@ Public Class frmAniAME
                     Exit For
                 End If
             Next i
+            ' With no matching grid there is nothing to render.
+            If CualGrilla Is Nothing Then Cancelar = True
             TotCom = -1
+            Renderizando = True
             For i = 0 To UBound(CombGraf, 2)
                 ' Stop is only checked before each step, so frames already saved are kept and can
                 ' still be stepped through.
@@ -96,6 +101,12 @@ Public Class frmAniAME
                 Retardo(0.05, True)
                 TotCom += 1
             Next i
+            Renderizando = False
+            If CierrePendiente Then
+                WinLibre()
+                Me.Close()
+                Exit Sub
+            End If
         End If
         tmTieAni.Enabled = True
         btAniPause.Enabled = True
@@ -149,6 +160,12 @@ Public Class frmAniAME
     Private Sub frmAniAME_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         tmTieAni.Enabled = False
         Cancelar = True
+        ' Rendering runs further up the call stack, so the close is put off until its loop stops.
+        If Renderizando Then
+            e.Cancel = True
+            CierrePendiente = True
+            Return
+        End If
         Do While Cancelar = False
             Retardo(0.1, True)
         Loop
