@@ -12,6 +12,9 @@ Public Class frmCalCam
     Public ModAgrupar As Boolean = False
     Private Undos() As String = {}
     Private af As Boolean
+    ' Bold font of the highlighted parts, made once per dialog and released with it: the box
+    ' keeps the font it is given (Mono draws with it later), so it must not be disposed sooner.
+    Private FuenteSel As Font
     Public Structure Tabla
         Dim ID As Integer, Nombre As String, Columnas() As String
     End Structure
@@ -115,7 +118,7 @@ Public Class frmCalCam
                 If Not (Asc(Caracter) >= 48 And Asc(Caracter) <= 57) Then Exit For
             Next i
         End If
-        If Len(Cadena) = 1 AndAlso Asc(Cadena) >= 48 And Asc(Cadena) <= 57 Then
+        If Len(Cadena) = 1 AndAlso (Asc(Cadena) >= 48 And Asc(Cadena) <= 57) Then
             Caracter = Mid$(rtbSalCal.Text, Len(rtbSalCal.Text))
             If Caracter = ")" Then
                 lbMensaje.Text = My.Resources.ModVentanas.CalCamErr1
@@ -262,6 +265,7 @@ Salir:
         Par(25) = "SDEV("
         Par(26) = "SUMA("
         Par(27) = "CONTAR("
+        If FuenteSel Is Nothing Then FuenteSel = New Font(rtbSalCal.Font.FontFamily, rtbSalCal.Font.Size + 1, FontStyle.Bold)
         For i = 0 To Par.Length - 1
             ' The search starts after the first "=", so the field name is never highlighted.
             ' Overlapping entries, such as "SIN(" inside "ASIN(", colour the same span.
@@ -272,7 +276,7 @@ Salir:
                 rtbSalCal.SelectionColor = Color.Yellow
                 rtbSalCal.SelectionStart = j - 1
                 rtbSalCal.SelectionLength = Len(Par(i))
-                rtbSalCal.SelectionFont = New Font(rtbSalCal.Font.FontFamily, rtbSalCal.Font.Size + 1, FontStyle.Bold)
+                rtbSalCal.SelectionFont = FuenteSel
                 j = InStr(j + Len(Par(i)), Texto, Par(i))
             End While
         Next i
@@ -407,6 +411,9 @@ Salto1:
             btFun8.Text = "Sqr"
         End If
         btAplicar.Focus()
+    End Sub
+    Private Sub frmCalCam_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If FuenteSel IsNot Nothing Then FuenteSel.Dispose()
     End Sub
     Private Sub btCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCancelar.Click
         ' An empty Funcion tells the caller the dialog was cancelled. Closing the modal dialog leaves
