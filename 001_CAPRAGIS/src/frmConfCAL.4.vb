@@ -139,6 +139,7 @@ Partial Public Class frmConfCAL
         If Proyecto.Totalcálculo = 0 Or My.Computer.FileSystem.FileExists(strFiltr) = False Then
             FicheroO = FreeFile()
             FileOpen(FicheroO, strFiltr, OpenMode.Output)
+            Try
             PrintLine(FicheroO, My.Resources.ModVentanas.ConfCreaLog1)
             PrintLine(FicheroO, "")
             strFiltr = My.Resources.ModVentanas.ConfCreaLog2
@@ -167,7 +168,7 @@ Partial Public Class frmConfCAL
                 If SAIGView.Capas(J).Infraestructura And SAIGView.Capas(J).SelRiesgo Then
                     CamposCAlin(0) = NomDirCorto(NombreFILE(SAIGView.Capas(J).ShapeAsoc.Archivo), 25)
                     InV = My.Computer.FileSystem.GetFileInfo(SAIGView.Capas(J).ShapeAsoc.Archivo)
-                    CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy hh:mm:ss")
+                    CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy HH:mm:ss")
                     ' The element count is the number of polylines plus circles in the layer.
                     CamposCAlin(2) = SAIGView.Capas(J).CapPoliLineas.Count + SAIGView.Capas(J).CapCirculos.Count
                     PrintLine(FicheroO, FilaTabla(CamposCAlin, AnchoBs))
@@ -204,7 +205,7 @@ Partial Public Class frmConfCAL
                 For J = 0 To SAIGView.Grillas.Count
                     CamposCAlin(0) = NomDirCorto(NombreFILE(SAIGView.Grillas(J).Archivo), 25)
                     InV = My.Computer.FileSystem.GetFileInfo(SAIGView.Grillas(J).Archivo)
-                    CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy hh:mm:ss")
+                    CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy HH:mm:ss")
                     For K = 0 To Proyecto.NumEven
                         CamposCAlin(K + 2) = ""
                         If Proyecto.EvenMulti(J, K) <> 0 Then CamposCAlin(K + 2) = " X "
@@ -214,7 +215,7 @@ Partial Public Class frmConfCAL
                     If SAIGView.Grillas(J).Vulnerabilidad <> "" Then
                         CamposCAlin(0) = NomDirCorto(NombreFILE(SAIGView.Grillas(J).Vulnerabilidad), 25)
                         InV = My.Computer.FileSystem.GetFileInfo(SAIGView.Grillas(J).Vulnerabilidad)
-                        CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy hh:mm:ss")
+                        CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy HH:mm:ss")
                         PrintLine(FicheroO, FilaTabla(CamposCAlin, AnchoBs))
                     End If
                     strFiltr = New String("-"c, Anch)
@@ -240,11 +241,11 @@ Partial Public Class frmConfCAL
                     If SAIGView.Grillas(J).SelRiesgo <> 0 Then
                         CamposCAlin(0) = NomDirCorto(NombreFILE(SAIGView.Grillas(J).Archivo), 25)
                         InV = My.Computer.FileSystem.GetFileInfo(SAIGView.Grillas(J).Archivo)
-                        CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy hh:mm:ss")
+                        CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy HH:mm:ss")
                         PrintLine(FicheroO, FilaTabla(CamposCAlin, AnchoBs))
                         CamposCAlin(0) = NomDirCorto(NombreFILE(SAIGView.Grillas(J).Vulnerabilidad), 25)
                         InV = My.Computer.FileSystem.GetFileInfo(SAIGView.Grillas(J).Vulnerabilidad)
-                        CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy hh:mm:ss")
+                        CamposCAlin(1) = Format(InV.LastWriteTime, "dd/MM/yy HH:mm:ss")
                         PrintLine(FicheroO, FilaTabla(CamposCAlin, AnchoBs))
                         strFiltr = New String("-"c, Anch)
                         PrintLine(FicheroO, strFiltr)
@@ -257,7 +258,9 @@ Partial Public Class frmConfCAL
                 Next
             End If
             PrintLine(FicheroO, "")
-            FileClose(FicheroO)
+            Finally
+                FileClose(FicheroO)
+            End Try
         End If
 
     End Sub
@@ -276,6 +279,9 @@ Partial Public Class frmConfCAL
         Ch = Mid(Ch, 1, Len(Ch) - 3)
         FilaTabla = Ch
     End Function
+    ' Made once per wizard: the box keeps the font it is given (Mono draws with it later), so it
+    ' must outlive the formatting.
+    Private FuenteNegrita As System.Drawing.Font
     Private Sub FormateaVisual()
         Dim NAFac As String
         Dim Ini As Integer, Fin As Integer
@@ -290,6 +296,7 @@ Partial Public Class frmConfCAL
         End If
         Application.DoEvents()
         rtbProyPros.LoadFile(NAFac, RichTextBoxStreamType.PlainText)
+        If FuenteNegrita Is Nothing Then FuenteNegrita = New System.Drawing.Font(rtbProyPros.Font.FontFamily, rtbProyPros.Font.Size + 2, Drawing.FontStyle.Bold)
         'Formatea en negrita cada nombre de fichero
         Ch = vbLf & "* "
         Ini = 1
@@ -306,7 +313,7 @@ Partial Public Class frmConfCAL
             rtbProyPros.SelectionStart = Ini - 1
             rtbProyPros.SelectionLength = Fin - Ini
             ' File-name lines are shown two points larger and in bold.
-            rtbProyPros.SelectionFont = New System.Drawing.Font(rtbProyPros.Font.FontFamily, rtbProyPros.Font.Size + 2, Drawing.FontStyle.Bold)
+            rtbProyPros.SelectionFont = FuenteNegrita
             ' Moving past the "* " prefix lets the next InStr call find the following match rather
             ' than the current one.
             Ini += 3
@@ -330,6 +337,7 @@ Partial Public Class frmConfCAL
 
         FicheroO = FreeFile()
         FileOpen(FicheroO, ArchSAL, OpenMode.Output)
+        Try
         GenerarCprFile = ArchSAL
 
         'Ameanazas----
@@ -360,11 +368,13 @@ Partial Public Class frmConfCAL
         ' In multi-hazard mode, each selected hazard gets one line of event flags separated by
         ' spaces. Otherwise a single "1" is written.
         If Proyecto.MultiRiesgo = ClsProyCAPRA.TipoRiesgo.Multiriesgo Then
-            For J = 0 To K - 1
+            For J = 0 To SAIGView.Grillas.Count
+                If SAIGView.Grillas(J).SelRiesgo <> 0 Then
                 For NumEle = 0 To Proyecto.NumEven
                     Print(FicheroO, CStr(Proyecto.EvenMulti(J, NumEle)) & " ")
                 Next
                 Print(FicheroO, vbCrLf)
+                End If
             Next
         Else
             PrintLine(FicheroO, "1")
@@ -389,7 +399,7 @@ Partial Public Class frmConfCAL
         Next
         'Mapas vectoriales base
         NumEle = 0
-        ReDim GrillasVul(0, 50)
+        ReDim GrillasVul(0, SAIGView.Capas.Count)
         For J = 0 To SAIGView.Capas.Count
             If Not (SAIGView.Capas(J).Infraestructura And SAIGView.Capas(J).SelRiesgo) Then
                 GrillasVul(0, J) = SAIGView.Capas(J).ShapeAsoc.Archivo
@@ -405,7 +415,9 @@ Partial Public Class frmConfCAL
         PrintLine(FicheroO, Ch)
         GrillasVul = Nothing
 
-        FileClose(FicheroO)
+        Finally
+            FileClose(FicheroO)
+        End Try
 
     End Function
 
