@@ -110,8 +110,8 @@ Partial Public Class frmConfCAL
    End Sub
    Private Sub GuardarMatriz() 'actualiza la matriz
       Dim I, J As Integer
-      ' Per-row count of selected seasons, with room for rows 0 to 50 only.
-      Dim SUMATIA(50) As Integer
+      ' Per-row count of selected seasons, with room for every table row and grid.
+      Dim SUMATIA(Math.Max(SetDATOS.Tables(0).Rows.Count - 1, SAIGView.Grillas.Count)) As Integer
       ' Commits the edit in the current grid cell so its value is included below.
       dgTempor_CurrentCellChanged(Nothing, Nothing)
       For I = 0 To Proyecto.NumEven
@@ -213,7 +213,7 @@ Partial Public Class frmConfCAL
 
       ' The stored scenario is reselected only when it is a valid index in the new list; this
       ' fires the change handler again with the same value.
-      If lbEscenario.Items.Count - 1 > SUMA And SUMA >= 0 Then
+      If lbEscenario.Items.Count - 1 >= SUMA And SUMA >= 0 Then
          lbEscenario.SelectedIndex = SUMA
       End If
       CUERPO = Nothing
@@ -285,7 +285,7 @@ Partial Public Class frmConfCAL
       clbInfraestructura_SelectedValueChanged(Nothing, Nothing)
    End Sub
    Private Sub clbInfraestructura_SelectedValueChanged(sender As Object, e As EventArgs) Handles clbInfraestructura.SelectedValueChanged
-      Dim SB1 As Boolean
+      Static SB1 As Boolean
       Dim I, UUIDF As Integer
 
       If SB1 = True Then
