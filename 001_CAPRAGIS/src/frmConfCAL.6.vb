@@ -31,6 +31,7 @@ Partial Public Class frmConfCAL
         Dim j As Integer
         Dim [ME] As MallaEfectosSitioSismo
         Dim BanError As Boolean = False
+        Dim ArchEntrada As String = ArchSAL
 
 10:         Do
 20:             CALCAPRA = 0
@@ -116,7 +117,7 @@ Partial Public Class frmConfCAL
 720:                EscribirLog(My.Resources.ModVentanas.ConPlayTxt11)
 730:                EscribirLog(EX.Message)
 740:                EscribirLog("")
-750:                If BanError = False Then
+750:                If BanError = False AndAlso Not TypeOf EX Is ThreadAbortException Then
 760:                    Dim ArcsTabla(Cpr.Exposicion.Count - 2) As String
 770:                    For i = 1 To Cpr.Exposicion.Count - 1
 780:                        ArcsTabla(i - 1) = Cpr.Exposicion(i)
@@ -151,6 +152,7 @@ Partial Public Class frmConfCAL
 1000:                   BanError = True
 1010:                   EscribirLog(My.Resources.ModVentanas.ConPlayTxt11a)
 1020:                   Cpr = New WELTEZO.Capra.ClaseProyectoCapra
+                        ArchSAL = ArchEntrada
 1030:                   GoTo 10 'Estilo Fortran
 1040:               End If
 1050:               If UCase(EX.Message) <> "SUBPROCESO ANULADO." And UCase(EX.Message) <> "THREAD WAS BEING ABORTED." Then
