@@ -183,6 +183,7 @@ Partial Public Class frmConfCAL
         Next
         If Not My.Computer.FileSystem.FileExists(BaseResul) Or IsNothing(CapaBASE) Then
             lbMensaje.Text = My.Resources.ModVentanas.ConPlayTxt36
+            WinLibre()
             Exit Sub
         Else
             ' From here on BaseORG holds the full result path. Later it is written to the copied
@@ -261,6 +262,7 @@ Partial Public Class frmConfCAL
         lbMensaje.Text = My.Resources.ModVentanas.ConPlayTxt38
         If Not My.Computer.FileSystem.FileExists(BaseResul) Then
             lbMensaje.Text = My.Resources.ModVentanas.ConPlayTxt36
+            WinLibre()
             Exit Sub
         End If
         If BaseMapa Then
@@ -282,12 +284,14 @@ Partial Public Class frmConfCAL
         End If
         RdDB = CmDB.ExecuteReader
         If RdDB.Read Then
-            MinDat = CSng(RdDB.Item("MINIMO"))
-            MaxDat = CSng(RdDB.Item("MAXIMO"))
-            tbMax.Text = Format(MaxDat, "0.00")
-            tbMin.Text = Format(MinDat, "0.00")
+            If Not IsDBNull(RdDB.Item("MAXIMO")) Then
+                MinDat = CSng(RdDB.Item("MINIMO"))
+                MaxDat = CSng(RdDB.Item("MAXIMO"))
+                tbMax.Text = Format(MaxDat, "0.00")
+                tbMin.Text = Format(MinDat, "0.00")
+            End If
             ' Standard deviation is the square root of the variance the engine returns.
-            tbDesSt.Text = Format(Math.Sqrt(CDbl(RdDB.Item("VARIANZA"))), "0.00")
+            If Not IsDBNull(RdDB.Item("VARIANZA")) Then tbDesSt.Text = Format(Math.Sqrt(CDbl(RdDB.Item("VARIANZA"))), "0.00")
             ' COUNT skips nulls, so the mean is SUM over non-null values. With none, no mean is
             ' shown.
             If RdDB.Item("CONTAR") > 0 Then
@@ -295,6 +299,7 @@ Partial Public Class frmConfCAL
                 media = CDbl(RdDB.Item("SUMA") / NumDat)
                 tbProm.Text = Format(media, "0.00")
             Else
+                NumDat = 0
                 tbProm.Text = "-"
             End If
         End If
@@ -360,9 +365,9 @@ Partial Public Class frmConfCAL
             cbValProm.Items.Add(Format((Frecs(0, h) + Frecs(1, h)) / 2, "0.00"))
         Next
         AnchoCombo(cbValProm)
-        ' The queries count values with a strict "<" on the upper bound. Doubling the last bound
-        ' keeps a positive maximum, which would equal that bound, inside the last class.
-        Frecs(1, nudNumClases.Value - 1) = 2 * SEnt
+        ' The queries count values with a strict "<" on the upper bound. Taking twice the magnitude
+        ' of the last bound keeps the maximum, which would equal that bound, inside the last class.
+        Frecs(1, nudNumClases.Value - 1) = Math.Abs(2 * SEnt)
 
         If UsaCod Then
             If BaseMapa Then
@@ -400,8 +405,12 @@ Partial Public Class frmConfCAL
             RdDB.Close()
         Next
         lbMensaje.Text = My.Resources.ModVentanas.ConPlayTxt40
+        Dim ImgAnt As Image = pbGrafEst.Image
         pbGrafEst.Image = New Bitmap(pbGrafEst.Width + 5, pbGrafEst.Height + 5, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-        GraficaFrecuencias(pbGrafEst.Image, New Font("Arial", 7, FontStyle.Regular), AuxCad, Frecs)
+        If ImgAnt IsNot Nothing Then ImgAnt.Dispose()
+        Using FntGraf As New Font("Arial", 7, FontStyle.Regular)
+            GraficaFrecuencias(pbGrafEst.Image, FntGraf, AuxCad, Frecs)
+        End Using
         ' A command from the layer (BaseMapa) belongs to the layer and is left open.
         If UsaCod And Not BaseMapa Then
             CoDB.Close()
@@ -438,7 +447,7 @@ Partial Public Class frmConfCAL
         ArchDatos = ArchDatos & vbCrLf & My.Resources.ModVentanas.ConPlayTxt42 & vbTab & BaseORG
         ArchDatos = ArchDatos & vbCrLf & My.Resources.ModVentanas.ConPlayTxt43 & vbTab & cbDatAnal.Items.Item(cbDatAnal.SelectedIndex)
         ArchDatos = ArchDatos & vbCrLf & My.Resources.ModVentanas.ConPlayTxt44
-        ArchDatos = ArchDatos & vbCrLf & My.Resources.ModVentanas.ConPlayTxt45 & vbTab & NumDat + 1
+        ArchDatos = ArchDatos & vbCrLf & My.Resources.ModVentanas.ConPlayTxt45 & vbTab & NumDat
         ArchDatos = ArchDatos & vbCrLf & My.Resources.ModVentanas.ConPlayTxt46 & vbTab & MaxDat
         ArchDatos = ArchDatos & vbCrLf & My.Resources.ModVentanas.ConPlayTxt47 & vbTab & MinDat
         ArchDatos = ArchDatos & vbCrLf & My.Resources.ModVentanas.ConPlayTxt48 & vbTab & tbProm.Text
@@ -459,9 +468,12 @@ Partial Public Class frmConfCAL
         ' The copy is drawn at twice the on-screen size with a larger font.
         FrmPrin.TempCopy.Height = pbGrafEst.Height * 2
         FrmPrin.TempCopy.Width = pbGrafEst.Width * 2
+        If FrmPrin.TempCopy.Image IsNot Nothing Then FrmPrin.TempCopy.Image.Dispose()
         FrmPrin.TempCopy.Image = New Bitmap(FrmPrin.TempCopy.Width, FrmPrin.TempCopy.Height, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
         AuxCad = cbDatAnal.Items.Item(cbDatAnal.SelectedIndex)
-        GraficaFrecuencias(FrmPrin.TempCopy.Image, New Font("Arial", 10, FontStyle.Regular), AuxCad, Frecs)
+        Using FntGraf As New Font("Arial", 10, FontStyle.Regular)
+            GraficaFrecuencias(FrmPrin.TempCopy.Image, FntGraf, AuxCad, Frecs)
+        End Using
         Clipboard.SetDataObject(FrmPrin.TempCopy.Image)
         lbMensaje.Text = My.Resources.ModVentanas.ConPlayTxt55
     End Sub
