@@ -64,6 +64,7 @@ Partial Public Class frmConfCAL
                 bxIn.CommandText = "SELECT [" & AA & "] FROM [" & NombreRAIZ(NombreFILE(BaseResul)) & "]"
             End If
             bN = bxIn.ExecuteReader
+            Try
             i = -1
             Do While bN.Read
                 i = i + 1
@@ -79,6 +80,7 @@ Partial Public Class frmConfCAL
                 Else
                     Exit Do
                 End If
+                If CapaBASE.LMaxX = CapaBASE.LMinX Or CapaBASE.LMaxY = CapaBASE.LMinY Then Exit Do
                 b = -1
                 ' Stepping by a tenth of the extent on each axis gives a roughly 10 x 10 grid; b
                 ' numbers the cells column by column.
@@ -111,6 +113,16 @@ Partial Public Class frmConfCAL
                     WinOcupada()
                 End If
             Loop
+            Catch
+                bN.Close()
+                If BaseMapa = False Then
+                    bf.Close()
+                    bxIn.Dispose()
+                    bf.Dispose()
+                End If
+                WinLibre()
+                Throw
+            End Try
             bN.Close()
             CapDiv = CapaBASE
             ColCal = cbDatAnal.Text
@@ -260,10 +272,10 @@ Partial Public Class frmConfCAL
                 lbComAgrup.Items.Add(bxIn.Funcion)
                 btAplicarFun2.Enabled = True
             End If
-            bxIn.Close()
-            bxIn.Dispose()
-            bxIn = Nothing
         End If
+        bxIn.Close()
+        bxIn.Dispose()
+        bxIn = Nothing
     End Sub
 
     Private Sub btAgrVinc_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btAgrVinc.Click
@@ -303,6 +315,7 @@ Partial Public Class frmConfCAL
             lbRelTablas.Items.Add(Vinc)
         End If
         bN.Close()
+        bN.Dispose()
         bN = Nothing
         If lbRelTablas.Items.Count = 0 Then
             btEliVinc.Enabled = False
