@@ -39,13 +39,13 @@ Public Class frmMetEdit
                 If UCase(ArrObjsCam(I).tag) = UCase(N.Name) Then
                     ' Only the first child's value is replaced, so the node's other content stays
                     ' as it was.
-                    N.FirstChild.Value = ArrObjsCam(I).text
+                    If N.FirstChild Is Nothing Then N.InnerText = ArrObjsCam(I).text Else N.FirstChild.Value = ArrObjsCam(I).text
                     GoTo SigControl
                 End If
                 For Each N2 As Xml.XmlNode In N.ChildNodes
-                    If UCase(ArrObjsCam(I).tag) = UCase(N2.Name) Then
-                        N2.FirstChild.Value = ArrObjsCam(I).text
-                        Exit For
+                    If UCase(ArrObjsCam(I).tag) = UCase(N2.Name) OrElse UCase(ArrObjsCam(I).tag) = UCase(N.Name & "/" & N2.Name) Then
+                        If N2.FirstChild Is Nothing Then N2.InnerText = ArrObjsCam(I).text Else N2.FirstChild.Value = ArrObjsCam(I).text
+                        GoTo SigControl
                     End If
                 Next
             Next
@@ -101,7 +101,9 @@ SigControl:
                 Dim NT2 As TreeNode = NT1.Nodes.Add(N2.Name)
                 NT2.ImageIndex = 0 : NT2.SelectedImageIndex = 0 : NT2.Tag = "DIR"
                 'Recorremos los nodos del nodo padre para saber si son de tipo "DIR" o "MULTI" o "UNICO"
+                Dim Pos As Integer = -1
                 For Each N3 As Xml.XmlNode In N2.ChildNodes
+                    Pos += 1
                     ' A third-level node gets its own tree entry only when it is compound: several
                     ' children, or one child that has children.
                     Cont = False
@@ -116,6 +118,7 @@ SigControl:
                         'Creamos el nodo independiente
                         Dim NT3 As TreeNode = NT2.Nodes.Add(N3.Name)
                         NT3.ImageIndex = 2 : NT3.SelectedImageIndex = 2
+                        NT3.Name = CStr(Pos)
                     End If
                 Next
             Next
@@ -151,7 +154,11 @@ SigControl:
             End If
         End If
         btAplicar.Enabled = False
+        ReDim ArrObjsCam(-1)
         pConExt.Visible = False
+        Do While pConExt.Controls.Count > 0
+            pConExt.Controls(0).Dispose()
+        Loop
         pConExt.Controls.Clear()
         'Creamos los nuevos controles arrastrados de su padre
         UltListXml = Xml.ChildNodes
@@ -165,6 +172,10 @@ SigControl:
                 RutaNodo = Mid(RutaNodo, InStr(RutaNodo, "\") + 1)
             Else
                 NombreNodoXml = RutaNodo
+            End If
+            If I = 2 AndAlso Nodo.Level = 2 AndAlso CInt(Nodo.Name) < UltListXml.Count AndAlso UltListXml.Item(CInt(Nodo.Name)).Name = NombreNodoXml Then
+                UltListXml = UltListXml.Item(CInt(Nodo.Name)).ChildNodes
+                Continue For
             End If
             For Each NodoXml As Xml.XmlNode In UltListXml
                 If NodoXml.Name = NombreNodoXml Then
@@ -255,7 +266,7 @@ SigControl:
         Next
         ' A section with no simple values leaves no empty group behind.
         If Contador = 0 Then
-            pConExt.Controls.Remove(GB1)
+            GB1.Dispose()
         End If
     End Sub
 
