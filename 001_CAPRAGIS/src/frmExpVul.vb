@@ -79,11 +79,13 @@ Public Class frmExpVul
 
             Try ' Lee el archivo plano
                 If Not VulFile.Lee(Archivo) Then
-                    MsgBox("Vulnerability file has errors. Process cancelled" & vbNewLine & VulFile.LastError, MsgBoxStyle.Critical)
+                    If Not Flotante Then MsgBox("Vulnerability file has errors. Process cancelled" & vbNewLine & VulFile.LastError, MsgBoxStyle.Critical)
+                    If Flotante Then TmClose.Enabled = True
                     Return False
                 End If
             Catch ex As Exception
-                MsgBox("Vulnerability file has errors. Process cancelled", MsgBoxStyle.Critical)
+                If Not Flotante Then MsgBox("Vulnerability file has errors. Process cancelled", MsgBoxStyle.Critical)
+                If Flotante Then TmClose.Enabled = True
                 Return False
             End Try
 
@@ -225,14 +227,15 @@ Public Class frmExpVul
         Suma = 0
         For I = 0 To LeerFVUFile.Fisica.TotPun - 1
             ' Dif of the last point is never assigned, so it stays 0 and that point adds nothing.
-            ' With the example above, Suma = 0.5*0.25 + 0.5*0.25 = 0.25, and dividing by (3-2)
-            ' then taking the root gives DesStd 0.5.
+            ' With the example above, Suma = 0.5*0.25 + 0.5*0.25 = 0.25, and taking the root
+            ' gives DesStd 0.5.
             Suma = Suma + (Dif(I) / DamageMax) * ((LeerFVUFile.Fisica.Curva(0, I) - LeerFVUFile.Fisica.Media) ^ 2)
         Next
-        LeerFVUFile.Fisica.DesStd = (Suma / (LeerFVUFile.Fisica.TotPun - 2)) ^ (1 / 2)
+        LeerFVUFile.Fisica.DesStd = Suma ^ (1 / 2)
 
         LeerFVUFile.Humana.TotPun = Vul.FVHumana.NumPuntos
         ReDim LeerFVUFile.Humana.Curva(2, LeerFVUFile.Humana.TotPun - 1)
+        ReDim Damage(LeerFVUFile.Humana.TotPun - 1)
         DamageMax = Single.NegativeInfinity
         For I = 0 To LeerFVUFile.Humana.TotPun - 1
             LeerFVUFile.Humana.Curva(0, I) = Vul.FVHumana.Intensity(I + 1)
@@ -252,7 +255,7 @@ Public Class frmExpVul
         For I = 0 To LeerFVUFile.Humana.TotPun - 1
             Suma = Suma + (Dif(I) / DamageMax) * ((LeerFVUFile.Humana.Curva(0, I) - LeerFVUFile.Humana.Media) ^ 2)
         Next
-        LeerFVUFile.Humana.DesStd = (Suma / (LeerFVUFile.Humana.TotPun - 2)) ^ (1 / 2)
+        LeerFVUFile.Humana.DesStd = Suma ^ (1 / 2)
 
         LeerFVUFile.InfoExtra = "Tipo Amenaza: " & Vul.Description
 
@@ -307,6 +310,7 @@ Public Class frmExpVul
 
         lvFunIndi.Items(Ind).Selected = True
         lvFunIndi.Items(Ind).EnsureVisible()
+        Me.Cursor = Cursors.Default
     End Sub
 
     Private Sub btBuscar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btBuscar.Click
@@ -341,6 +345,7 @@ Public Class frmExpVul
         Print(fi, LibFunVul.Archivos(Item).InfoExtra)
         FileClose(fi)
         rtbProyPros.LoadFile(Arc, RichTextBoxStreamType.PlainText)
+        My.Computer.FileSystem.DeleteFile(Arc)
 
         Dim PosIni As Integer
         Dim PosDosPts As Integer
@@ -377,7 +382,9 @@ Public Class frmExpVul
         Ext = Nothing
         Me.Cursor = Cursors.WaitCursor
         ' A new bitmap is made on every redraw, five pixels larger than the box on each side.
+        Dim OldImg As Image = pbVisPrevia.Image
         pbVisPrevia.Image = New System.Drawing.Bitmap(pbVisPrevia.Width + 5, pbVisPrevia.Height + 5, Imaging.PixelFormat.Format24bppRgb)
+        If OldImg IsNot Nothing Then OldImg.Dispose()
         If rbFisica.Checked Then
             Ext = 100
             ReDim myCurva(1, LibFunVul.Archivos(Ind).Fisica.TotPun - 1)
@@ -403,6 +410,7 @@ Public Class frmExpVul
         Else
             lbErrorGraf.Visible = False
         End If
+        EstTra.Dispose()
         Me.Cursor = Cursors.Default
 
     End Sub
