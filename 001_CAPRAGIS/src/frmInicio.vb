@@ -15,6 +15,11 @@ Public Class frmInicio
 
     Private Sub Inicio_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
         FrmPrin.Cursor = Cursors.Default
+        If Not IsNothing(Grafico) Then Grafico.Dispose()
+        Grafico = Nothing
+        Brocha.Dispose()
+        Brocha2.Dispose()
+        Lapiz.Dispose()
     End Sub
 
     Public Sub Progreso(ByVal NivelOpaco As Single, Optional Valor As Single = 0)
@@ -29,7 +34,9 @@ Public Class frmInicio
         End If
 
         ' Redrawing the full background each call erases the previous bar and message.
-        Grafico.DrawImage(My.Resources.Inicio, 0, 0, Me.Width, Me.Height)
+        Using Fondo As Image = My.Resources.Inicio
+            Grafico.DrawImage(Fondo, 0, 0, Me.Width, Me.Height)
+        End Using
 
         Dim Rect As Rectangle
 
