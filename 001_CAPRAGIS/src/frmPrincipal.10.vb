@@ -307,6 +307,9 @@ Partial Public Class frmPrincipal
             ReDim Preserve indices(2, cont)
             VALCALC(0, cont) = VALCALC(0, cont - 1)
             VALCALC(1, cont) = VALCALC(1, cont - 1)
+            indices(0, cont) = indices(0, cont - 1)
+            indices(1, cont) = indices(1, cont - 1)
+            indices(2, cont) = indices(2, cont - 1)
         Else
             ReDim Preserve VALCALC(1, cont)
             ReDim Preserve indices(2, cont)
@@ -330,6 +333,7 @@ Partial Public Class frmPrincipal
             pbGrafEspectro.Image = Nothing
             GoTo EliminarGrilla
         End If
+        If pbGrafEspectro.Image IsNot Nothing Then pbGrafEspectro.Image.Dispose()
         pbGrafEspectro.Image = New Bitmap(pbGrafEspectro.Width + 5, pbGrafEspectro.Height + 5, Format24bppRgb)
         If GraficaXY(pbGrafEspectro.Image, New Font("Arial", 7), Mensaje, "Amplitud", Grillaint.Nombre, VALCALC, Nothing) Then
             ' Binary mode writes strings with no length, so each string is preceded by its Len.
@@ -428,6 +432,7 @@ EliminarGrilla:
                 ' screen, giving a bigger clipboard image.
                 TempCopy.Height = pbGrafEspectro.Height * 2
                 TempCopy.Width = pbGrafEspectro.Width * 2.5
+                If TempCopy.Image IsNot Nothing Then TempCopy.Image.Dispose()
                 TempCopy.Image = New Bitmap(TempCopy.Width, TempCopy.Height, Format24bppRgb)
                 GraficaXY(TempCopy.Image, New Font("Arial", 10), NomArc, "Amplitud", LneStr, VALCALC, Nothing)
                 Clipboard.SetDataObject(TempCopy.Image)
@@ -444,7 +449,12 @@ EliminarGrilla:
                     If sfdSaveFile.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
                         GoTo fin
                     End If
-                    FileOpen(arch_grafico, sfdSaveFile.FileName, OpenMode.Output)
+                    Try
+                        FileOpen(arch_grafico, sfdSaveFile.FileName, OpenMode.Output)
+                    Catch ex As Exception
+                        EstadoMensaje.Text = ex.Message
+                        GoTo fin
+                    End Try
                 Else
                     ' contp is still the stored upper bound here, so the clipboard copy is refused
                     ' above 1001 rows; saving to a file has no such limit.
