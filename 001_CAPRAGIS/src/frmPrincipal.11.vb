@@ -59,6 +59,7 @@ Partial Public Class frmPrincipal
                 ' gives a 600 x 300 bitmap.
                 TempCopy.Height = pbGrafEst.Height * 2
                 TempCopy.Width = pbGrafEst.Width * 3
+                If TempCopy.Image IsNot Nothing Then TempCopy.Image.Dispose()
                 TempCopy.Image = New Bitmap(TempCopy.Width, TempCopy.Height, Imaging.PixelFormat.Format24bppRgb)
 
                 GraficaFrecuencias(TempCopy.Image, New Font("Arial", 10, FontStyle.Regular), CaracSerie, Est)
@@ -80,7 +81,12 @@ Partial Public Class frmPrincipal
                     If sfdSaveFile.ShowDialog(Me) <> DialogResult.OK Then
                         GoTo fin
                     End If
-                    FileOpen(ArcEst, sfdSaveFile.FileName, OpenMode.Output)
+                    Try
+                        FileOpen(ArcEst, sfdSaveFile.FileName, OpenMode.Output)
+                    Catch ex As Exception
+                        EstadoMensaje.Text = ex.Message
+                        GoTo fin
+                    End Try
                 End If
 
                 If Environment.Is64BitProcess() Then
