@@ -189,7 +189,8 @@ Public Class MapWindowTests
                                   Editor = V
                                   D(V, "btCerrar").PerformClick()
                               End Sub, Sub() Lanza(Arbol, "DoubleClick", EventArgs.Empty))
-        Assert.False(Editor.Visible Or Editor.IsDisposed)
+        Assert.False(Editor.Visible)
+        Assert.True(Editor.IsDisposed)
         Assert.Empty(Errores)
     End Sub
 

@@ -474,6 +474,9 @@ Encontrado:
                     Nodo.SelectedImageIndex = 19
                 End If
                 Nodo.ToolTipText = SAIGView.Capas(Ind).Descripcion
+                IndMeta1 = -1
+                IndMeta2 = -1
+                ArchRes = ""
                 ' Existing metadata children are looked up so a node is never added twice on
                 ' repeated redraws.
                 For J = 0 To Nodo.Nodes.Count - 1
@@ -614,6 +617,7 @@ Encontrado:
                     End If
                 Next
                 FrmMeta.ShowDialog()
+                FrmMeta.Dispose()
                 Exit Sub
             End If
 
