@@ -127,6 +127,7 @@ Partial Public Class frmPrincipal
                     End If
 
                     GrafTABS.DrawString(PansCons(TabInd).Tag, LETRA, ELBR, 0, 0)
+                    LETRA.Dispose()
                     GrafTABS.ResetTransform()
 
                     ELRECT.Height = PosUbiY(TabInd + 1) - PosUbiY(TabInd) - 3
@@ -135,6 +136,7 @@ Partial Public Class frmPrincipal
                         ELRECT.Width = 3
                         DEGRAD = New Drawing2D.LinearGradientBrush(ELRECT, Color.DarkOrange, Color.White, Drawing2D.LinearGradientMode.Horizontal)
                         GrafTABS.FillRectangle(DEGRAD, ELRECT)
+                        DEGRAD.Dispose()
                     End If
                     ELRECT.Width = VALPIX - 2
                     GrafTABS.DrawRectangle(PLUM, ELRECT)
@@ -196,6 +198,7 @@ Partial Public Class frmPrincipal
             If Not PansCons(ConAct).Enabled Then
                 ConAct = PanACTANT
                 ESTACM = False
+                WinLibre()
                 Exit Sub
             End If
             PansCons(ConAct).SuspendLayout()
@@ -259,9 +262,9 @@ Partial Public Class frmPrincipal
                     ENBUC = True
                     btnConSIG_Click(Str(panact), Nothing)
                     ENBUC = False
-                    NoMoveMouse = False
                 End If
             End If
+            NoMoveMouse = False
 
         End If
     End Sub
@@ -293,6 +296,7 @@ Partial Public Class frmPrincipal
                         GrafTABS.FillRectangle(DEGRD, CUABR)
                         GrafTABS.DrawLine(ElPU, PosLef - 23, PosUbiY(TABH), PosLef - 10, PosUbiY(TABH))
                         GrafTABS.DrawLine(ElPU, PosLef - 23, PosUbiY(TABH + 1) - 3, PosLef - 10, PosUbiY(TABH + 1) - 3)
+                        ElPU.Dispose() : DEGRD.Dispose()
                         pcFondHerr.Refresh()
                         TABPASADO = TABH
                     End If
@@ -305,7 +309,10 @@ Partial Public Class frmPrincipal
         ' A Bitmap cannot be created with zero width or height, for example while the panel is
         ' collapsed.
         If pcFondHerr.Width <> 0 And pcFondHerr.Height <> 0 Then
+            If GrafTABS IsNot Nothing Then GrafTABS.Dispose()
+            Dim ImgAnt As Image = pcFondHerr.Image
             pcFondHerr.Image = New Bitmap(pcFondHerr.Width, pcFondHerr.Height, Imaging.PixelFormat.Format24bppRgb)
+            If ImgAnt IsNot Nothing Then ImgAnt.Dispose()
             GrafTABS = Graphics.FromImage(pcFondHerr.Image)
             RedibTABS(ConAct, True)
         End If
@@ -350,6 +357,7 @@ Partial Public Class frmPrincipal
             ReDim PosUbiY(UBound(PansCons))
             For i = 0 To UBound(PansCons)
                 PosUbiY(i) = DesYElm
+                If FPCONT IsNot Nothing Then FPCONT.Dispose()
                 If i = TABACT Then
                     FPCONT = New Font("Arial", 8, FontStyle.Bold)
                 Else
@@ -424,7 +432,9 @@ Partial Public Class frmPrincipal
         Dim GraControl As Graphics
         ' The same zero-size guard as for the tab strip, since a Bitmap needs a positive size.
         If Not (Control.Width <= 0 Or Control.Height <= 0) Then
+            Dim ImgAnt As Image = Control.Image
             Control.Image = New Bitmap(Control.Width, Control.Height, Imaging.PixelFormat.Format24bppRgb)
+            If ImgAnt IsNot Nothing Then ImgAnt.Dispose()
             GraControl = Graphics.FromImage(Control.Image)
             GraControl.Clear(Control.BackColor)
             ElFonTit = New Font("Arial", 8, FontStyle.Bold)
@@ -436,8 +446,10 @@ Partial Public Class frmPrincipal
             GraControl.RotateTransform(-90)
             GraControl.DrawString(Control.Tag, ElFonTit, BrCellTit, 0, 0)
             GraControl.ResetTransform()
+            GraControl.Dispose() : ElFonTit.Dispose()
             Control.Refresh()
         End If
+        BrCellTit.Dispose()
     End Sub
     Public Sub btDesWIN3_Click(sender As Object, e As EventArgs) Handles btDesWIN1.Click, btDesWIN2.Click, btDesWIN3.Click, btDesWIN4.Click
         Dim PANEL As Panel, ESTPANEL As Boolean, ElAlin As DockStyle
