@@ -239,7 +239,7 @@ Partial Public Class frmPrincipal
                             EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt16  '"El sitio de efecto ya estaba adicionado al proyecto"
                         End If
                     End If
-                    x = 7
+                    If x <> 2 Then x = 7
                 End If
             Next
 
@@ -440,7 +440,7 @@ Partial Public Class frmPrincipal
 
         'Crear una lista de las capas activas y borrar las que sobran (tablas)
         ReDim DataGridsLoad(ConDatGrid)
-        For OrdGrid As Int32 = 0 To ConDatGrid
+        For OrdGrid As Int32 = ConDatGrid To 0 Step -1
 
             Dim OrdCa As Int32
             For OrdCa = 0 To ConCap
