@@ -195,7 +195,7 @@ Partial Public Class frmPrincipal
         ' and the whole discard is aborted before anything is changed or deleted.
         For I = 0 To Salidas.Length - 1
             For Pertenece = 0 To SAIGView.Capas.Count
-                If UCase(NombreRAIZ(SAIGView.Capas(Pertenece).ShapeAsoc.Archivo)) = UCase(NombreRAIZ(Salidas(I))) Then
+                If Not IsNothing(SAIGView.Capas(Pertenece).ShapeAsoc) AndAlso UCase(NombreRAIZ(SAIGView.Capas(Pertenece).ShapeAsoc.Archivo)) = UCase(NombreRAIZ(Salidas(I))) Then
                     MEnsUSADO &= "* " & NomDirCorto(Salidas(I), 50) & vbCrLf
                     Exit For
                 End If
@@ -291,7 +291,11 @@ Partial Public Class frmPrincipal
         For I = 0 To 4
             RutaArch = NombreRAIZ(Proyecto.Archivo) & temp(I)
             If My.Computer.FileSystem.FileExists(RutaArch) Then
-                My.Computer.FileSystem.DeleteFile(RutaArch)
+                Try
+                    My.Computer.FileSystem.DeleteFile(RutaArch)
+                Catch
+
+                End Try
             End If
 
         Next
