@@ -275,7 +275,7 @@ Partial Public Class frmPrincipal
         ' the toggle.
         Me.SuspendLayout()
         saigConPLANO.SuspendLayout()
-        With pnGruHer.Parent
+        With pnAsisCALC.Parent
             If .name <> "frmVenHerr" Then
                 ' When the panel's parent is the floating "frmVenHerr" window, that window is
                 ' shown or hidden instead of the panel. Control.Visible reports False while a
@@ -381,6 +381,7 @@ Partial Public Class frmPrincipal
                 ' EjecCapra is True only when the click came from btCalPer.
                 .EjecCapra = (sender Is btCalPer)
                 .ShowDialog(Me)
+                .Dispose()
             End With
             WinLibre()
         End If
@@ -504,7 +505,7 @@ Partial Public Class frmPrincipal
     Public Sub btGuaShape_Click(sender As Object, e As EventArgs) Handles btGuaShape.Click
         Dim Posicion As Point
 
-        Posicion = System.Windows.Forms.Cursor.Position
+        Posicion = Me.PointToClient(System.Windows.Forms.Cursor.Position)
         ' Moves the menu 50 pixels up from the cursor position.
         Posicion.Y = Posicion.Y - 50
         cmsMenuGuar.Show(Me, Posicion)
