@@ -157,6 +157,8 @@ Public Class PanelsTests
             Llama("ExportarTabla", Grilla, Capa, IO.Path.Combine(Dir, "tabla." & Ext))
         Next
         Modulo.GetMethod("MDB2DBF").Invoke(Nothing, {IO.Path.Combine(Dir, "tabla.mdb"), "tabla", IO.Path.Combine(Dir, "mdb.dbf")})
+        ' Saved twice: the second copy replaces the first.
+        Llama("GuardarShape", Grilla, Capa, IO.Path.Combine(Dir, "copia.shp"))
         Llama("GuardarShape", Grilla, Capa, IO.Path.Combine(Dir, "copia.shp"))
         For Each Base As String In {"tabla", "mdb", "copia"}
             Assert.Equal({1.0, 2.0}, Valores(IO.Path.Combine(Dir, Base)))

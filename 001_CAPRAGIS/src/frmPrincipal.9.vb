@@ -143,7 +143,7 @@ Partial Public Class frmPrincipal
             ReDim arrArchivos(0)
             arrArchivos(0) = NombreRAIZ(NombreFILE(dataGridCap.ShapeAsoc.Archivo)) & ".*"
             For Each strNomArchDBF In My.Computer.FileSystem.GetFiles(NombreDIR(dataGridCap.ShapeAsoc.Archivo), FileIO.SearchOption.SearchTopLevelOnly, arrArchivos)
-                If UCase(NombreEXT(strNomArchDBF)) <> "DBF" Then My.Computer.FileSystem.CopyFile(strNomArchDBF, NombreDIR(strNomArchSHP) & "\" & NombreRAIZ(NombreFILE(strNomArchSHP)) & "." & NombreEXT(strNomArchDBF))
+                If UCase(NombreEXT(strNomArchDBF)) <> "DBF" Then My.Computer.FileSystem.CopyFile(strNomArchDBF, NombreDIR(strNomArchSHP) & "\" & NombreRAIZ(NombreFILE(strNomArchSHP)) & "." & NombreEXT(strNomArchDBF), True)
             Next strNomArchDBF
             EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt43
             Me.Refresh()
@@ -322,13 +322,13 @@ Partial Public Class frmPrincipal
                         ' The column is removed by the menu text, which is the column name.
                         capaN.TablaObjetos.Columns.Remove(sender.text)
                         capaN.ShapeAsoc.AceptarCambios()
+                        ' The DBF is marked as changed only when the removal succeeded.
+                        capaN.ShapeAsoc.CambiosDBF = True
+                        EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt48
                     Catch ex As Exception
                         Beep()
                         EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt47
                     End Try
-                    ' The DBF is marked as changed even when the removal failed.
-                    capaN.ShapeAsoc.CambiosDBF = True
-                    EstadoMensaje.Text = My.Resources.ModPrin.ProyPrinTxt48
                     ActDatGrid()
                     WinLibre()
                 End If
@@ -435,7 +435,7 @@ Partial Public Class frmPrincipal
                                 End If
                             End If
                         Next nc1
-                        tempPoint = Cursor.Position
+                        tempPoint = Me.PointToClient(Cursor.Position)
                         ' The menu opens 50 pixels above the cursor.
                         tempPoint.Y = tempPoint.Y - 50
                         ' The first two items are the cancel entry and the separator. Two items or
