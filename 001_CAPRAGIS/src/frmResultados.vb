@@ -162,7 +162,8 @@ Public Class frmResultados
         Dim tempFin As Integer = CInt(IIf(interm = 0, ResFis.NumTemporalidades, interm))
 
         Dim Trms As Double = 1.0
-        Dim TrMax As Double = CDbl(txtTrMax.Text)
+        Dim TrMax As Double
+        If Not Double.TryParse(txtTrMax.Text, TrMax) Then Exit Sub
         Dim Npasos As Integer = 50
         ' Gives 50 evenly spaced return periods from 1 to TrMax. With TrMax = 100, the step is 99
         ' / 49 ≈ 2.02.
@@ -185,8 +186,8 @@ Public Class frmResultados
                 xx(i) = Trans
             Next
             grosor = CInt(IIf(Temp = 0, 2, 1))
-            ' ClrTemp has five colours, so Temp must not exceed 4.
-            Mg.AddCurva(grosor, ClrTemp(Temp), xx, yy)
+            ' ClrTemp has five colours, so they repeat from Temp 5 on.
+            Mg.AddCurva(grosor, ClrTemp(Temp Mod ClrTemp.Length), xx, yy)
         Next
 
         Mg.DibujaENPictureBox(picRes, True, True, False, False)
@@ -213,7 +214,8 @@ Public Class frmResultados
     Private Sub txtTrMax_KeyDown(sender As Object, e As KeyEventArgs) Handles txtTrMax.KeyDown
         If Not Cargando Then
             If e.KeyCode = Keys.Enter Then
-                Dim val As Double = CDbl(txtTrMax.Text)
+                Dim val As Double
+                If Not Double.TryParse(txtTrMax.Text, val) Then val = 0
                 ' A value of zero or below resets to 10, and anything over 1e6 is capped. Dibuja
                 ' reads the corrected text, not val.
                 If val <= 0 Then
