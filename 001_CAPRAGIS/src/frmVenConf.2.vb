@@ -298,9 +298,14 @@ Partial Public Class frmVenConf
         If FrmPrin.ofdOpenFile.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             tbShpIma.Text = FrmPrin.ofdOpenFile.FileName
             Try
-                ' Image.FromFile keeps the file open while the image is in use. If loading fails,
-                ' the path is cleared and the previous preview stays.
-                pbShpImaVisPrev.Image = Image.FromFile(tbShpIma.Text)
+                ' The preview holds a copy of the image, so the file is not kept open, and the
+                ' previous preview is released. If loading fails, the path is cleared and the
+                ' previous preview stays.
+                Using Ima As Image = Image.FromFile(tbShpIma.Text)
+                    Dim ImaAnt As Image = pbShpImaVisPrev.Image
+                    pbShpImaVisPrev.Image = New Bitmap(Ima)
+                    If ImaAnt IsNot Nothing Then ImaAnt.Dispose()
+                End Using
             Catch ex As Exception
                 tbShpIma.Text = ""
                 lbMensaje.Text = My.Resources.ModVentanas.VenConfTxt4
