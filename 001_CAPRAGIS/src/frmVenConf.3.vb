@@ -11,6 +11,7 @@ Partial Public Class frmVenConf
     Private Sub btShpImaEli_Click(sender As System.Object, e As System.EventArgs) Handles btShpImaEli.Click
         ' The empty path is written to the layer only when the changes are applied.
         tbShpIma.Text = ""
+        If pbShpImaVisPrev.Image IsNot Nothing Then pbShpImaVisPrev.Image.Dispose()
         pbShpImaVisPrev.Image = Nothing
     End Sub
 
@@ -99,6 +100,9 @@ Partial Public Class frmVenConf
             tbShpNom.Text = CapaEdit.Nombre
             tbShpDes.Text = CapaEdit.Descripcion
             tbShpIma.Text = CapaEdit.Fotos
+            Dim ImaAnt As Image = pbShpImaVisPrev.Image
+            pbShpImaVisPrev.Image = Nothing
+            If ImaAnt IsNot Nothing Then ImaAnt.Dispose()
             If tbShpIma.Text = "" Then
                 pbShpImaVisPrev.Image = Nothing
             ElseIf My.Computer.FileSystem.FileExists(tbShpIma.Text) Then
@@ -136,7 +140,7 @@ Partial Public Class frmVenConf
         If VerficarPaleta() = False Then BEEP() : Exit Sub 'Verificar la paleta asociada
         'Continuar
 Aplicar:    FrmPrin.saigConPLANO.HabilitarRedibujado = False
-        If tbShpNom.Text = "" Then lbMensaje.Text = My.Resources.ModVentanas.VenConfTxt8 : BEEP() : Return
+        If tbShpNom.Text = "" Then lbMensaje.Text = My.Resources.ModVentanas.VenConfTxt8 : BEEP() : FrmPrin.saigConPLANO.HabilitarRedibujado = True : Return
         'VERIFICAR
         If CapaEdit.Visible <> cbShpIncVis.Checked Then CapaEdit.Visible = cbShpIncVis.Checked : Hay_Cambios = True
         If CapaEdit.Aerea <> cbShpIncAer.Checked Then CapaEdit.Aerea = cbShpIncAer.Checked : Hay_Cambios = True
