@@ -47,9 +47,9 @@ Partial Public Class frmVenConf
         Inx = -1
         If tbShpMaxRanPal.Enabled Then
             Inx += 1
-            ' CSng raises an exception when the box text is not a number. The recalculation below
-            ' reads the same boxes through ValNum.
-            If CSng(tbShpMaxRanPal.Text) <> PalEdit.Rangos(Idx1) Then
+            ' The box text is read through ValNum, as the recalculation below reads the same
+            ' boxes.
+            If CSng(ValNum(tbShpMaxRanPal.Text)) <> PalEdit.Rangos(Idx1) Then
                 Recalc = True
             End If
             If cbShpConRan1.BackColor <> PalEdit.Brocha(Idx1).Color Then
@@ -61,7 +61,7 @@ Partial Public Class frmVenConf
             ' Idx1 / 2 is a floating division, and the index rounds half to even. For example 4
             ' ranges give 3/2 = 1.5, read as 2, and 6 ranges give 5/2 = 2.5, also read as 2.
             ' ConfigurarPALETA picks the middle value the same way.
-            If CSng(tbShpMedRanPal.Text) <> PalEdit.Rangos((Idx1 / 2)) Then
+            If CSng(ValNum(tbShpMedRanPal.Text)) <> PalEdit.Rangos((Idx1 / 2)) Then
                 Recalc = True
             End If
             If cbShpConRan2.BackColor <> PalEdit.Brocha((Idx1 / 2)).Color Then
@@ -70,7 +70,7 @@ Partial Public Class frmVenConf
         End If
         If tbShpMinRanPal.Enabled Then
             Inx += 1
-            If CSng(tbShpMinRanPal.Text) <> PalEdit.Rangos(0) Then
+            If CSng(ValNum(tbShpMinRanPal.Text)) <> PalEdit.Rangos(0) Then
                 Recalc = True
             End If
             If cbShpConRan3.BackColor <> PalEdit.Brocha(0).Color Then
@@ -91,18 +91,18 @@ Partial Public Class frmVenConf
         End If
         'Volver a calcular los rangos y que generan las paletas
         If Recalc Then
-            ' Builds three straight segments: 0 runs middle to max over half the steps, 1 runs min
-            ' to middle over half, and 2 runs min to max over all steps.
+            ' Builds three straight segments: 0 runs middle to max over the remaining steps, 1 runs
+            ' min to middle over half, and 2 runs min to max over all steps.
             For Idx1 = 0 To 2
                 Dim Divisor As Integer = PalEdit.TotalRangos - 1
                 Select Case Idx1
                     Case 0
                         Val1 = CSng(ValNum(tbShpMaxRanPal.Text))
                         Val2 = CSng(ValNum(tbShpMedRanPal.Text))
-                        ' The result goes into an Integer, so the half rounds to even. For example
-                        ' 5 ranges give Divisor 4 and then 2, while 6 ranges give 5, then 2.5,
-                        ' then 2.
-                        Divisor = 0.5 * Divisor
+                        ' The lower half rounds to even, and this segment takes the remaining
+                        ' steps. For example 5 ranges give Divisor 4 and then 2, while 6 ranges
+                        ' give 5, then 5 - 2 = 3.
+                        Divisor = Divisor - CInt(0.5 * Divisor)
                     Case 1
                         Val1 = CSng(ValNum(tbShpMedRanPal.Text))
                         Val2 = CSng(ValNum(tbShpMinRanPal.Text))
@@ -132,10 +132,10 @@ Partial Public Class frmVenConf
                             If Inx = 1 Then
                                 PalEdit.Rangos(Idx1) = Rati(2) * Idx1 + Init(2)
                             Else
-                                If Idx1 < Fix((PalEdit.TotalRangos - 1) / 2) Then
+                                If Idx1 < CInt((PalEdit.TotalRangos - 1) / 2) Then
                                     PalEdit.Rangos(Idx1) = Rati(1) * Idx1 + Init(1)
                                 Else
-                                    PalEdit.Rangos(Idx1) = Rati(0) * (Idx1 - Fix((PalEdit.TotalRangos - 1) / 2)) + Init(0)
+                                    PalEdit.Rangos(Idx1) = Rati(0) * (Idx1 - CInt((PalEdit.TotalRangos - 1) / 2)) + Init(0)
                                 End If
                             End If
 
@@ -143,22 +143,22 @@ Partial Public Class frmVenConf
                             If Inx = 1 Then
                                 PalEdit.Rangos(Idx1) = Rati(2) * Idx1 + Init(2)
                             Else
-                                If Idx1 < Fix((PalEdit.TotalRangos - 1) / 2) Then
+                                If Idx1 < CInt((PalEdit.TotalRangos - 1) / 2) Then
                                     PalEdit.Rangos(Idx1) = Rati(1) * Idx1 + Init(1)
                                 Else
-                                    PalEdit.Rangos(Idx1) = Rati(0) * (Idx1 - Fix((PalEdit.TotalRangos - 1) / 2)) + Init(0)
+                                    PalEdit.Rangos(Idx1) = Rati(0) * (Idx1 - CInt((PalEdit.TotalRangos - 1) / 2)) + Init(0)
                                 End If
                             End If
 
                         ' Options 3 and 4 write only the end values and leave the loop early. Idx1
                         ' then stays within range and the type is not set to discrete below.
                         Case 3
-                            PalEdit.Rangos(PalEdit.TotalRangos - 1) = tbShpMaxRanPal.Text
-                            PalEdit.Rangos(0) = tbShpMinRanPal.Text
+                            PalEdit.Rangos(PalEdit.TotalRangos - 1) = CSng(ValNum(tbShpMaxRanPal.Text))
+                            PalEdit.Rangos(0) = CSng(ValNum(tbShpMinRanPal.Text))
                             Exit For
                         Case 4
-                            PalEdit.Rangos(PalEdit.TotalRangos - 1) = tbShpMaxRanPal.Text
-                            PalEdit.Rangos(0) = tbShpMinRanPal.Text
+                            PalEdit.Rangos(PalEdit.TotalRangos - 1) = CSng(ValNum(tbShpMaxRanPal.Text))
+                            PalEdit.Rangos(0) = CSng(ValNum(tbShpMinRanPal.Text))
                             Exit For
                     End Select
                 Next
@@ -257,10 +257,14 @@ Partial Public Class frmVenConf
 
         BroHat = New Drawing2D.HatchBrush(Drawing2D.HatchStyle.BackwardDiagonal, Color.Black, Color.Yellow)
         'Borrar los bitMAPS--------------------------------------------------------------------------------------------------------------------------------------
+        Dim ImgAnt As Image = pbShpVisPre.Image
         pbShpVisPre.Image = New Bitmap(pbShpVisPre.Width, pbShpVisPre.Height, Imaging.PixelFormat.Format24bppRgb)
+        If ImgAnt IsNot Nothing Then ImgAnt.Dispose()
+        ImgAnt = pbShpVisPal.Image
         ' New bitmaps are created on every call, so a resized picture box is redrawn at its
         ' current size.
         pbShpVisPal.Image = New Bitmap(pbShpVisPal.Width, pbShpVisPal.Height, Imaging.PixelFormat.Format24bppRgb)
+        If ImgAnt IsNot Nothing Then ImgAnt.Dispose()
 
         'Crear DibPre para la vista previa-----------------------------------------------------------------------------------------------------------------------
         DibPre = Graphics.FromImage(pbShpVisPre.Image)
@@ -297,10 +301,12 @@ Partial Public Class frmVenConf
                     PunMenPoli(Idx).X -= VxM
                     PunMenPoli(Idx).Y -= VyM
                 Next
-                ' Half extents of that box. A flat line gives zero here, and the division below
-                ' then has no finite result.
+                ' Half extents of that box. A flat line gives zero here, which is taken as one so
+                ' the line is drawn through the centre.
                 VxM = (CapaEdit.CapPoliLineas(0).MaxX - CapaEdit.CapPoliLineas(0).MinX) / 2
                 VyM = (CapaEdit.CapPoliLineas(0).MaxY - CapaEdit.CapPoliLineas(0).MinY) / 2
+                If VxM = 0 Then VxM = 1
+                If VyM = 0 Then VyM = 1
                 For Idx = 0 To CapaEdit.CapPoliLineas(0).TotalPuntos
                     ' Maps -VxM..VxM onto 0..Width-5, and the same for Y. Each axis is scaled on
                     ' its own, so the shape is stretched to fill the box.
@@ -360,6 +366,8 @@ Partial Public Class frmVenConf
 
         BroFon.Dispose()
         BroFon = Nothing
+        BroHat.Dispose()
+        DiSho.Dispose()
         DibMen.Dispose()
         DibMen = Nothing
     End Sub
