@@ -393,11 +393,12 @@ Public Module Clases
 			Dim Ntri As Integer
 			Dim I As Integer
 
-			' Tri and TriKN are copied over indices 1..Nver of R, so R's arrays need at least
-			' Nver + 1 slots. Seleccionada is not copied.
+			' Tri and TriKN are copied over indices 1..Nver of R, or fewer when R holds fewer
+			' triangles. Seleccionada is not copied.
 			Nver = R.Vertices.Nver
 			Nplo = R.Npolate
 			Ntri = R.Vertices.Nver
+			If R.Tri IsNot Nothing Then Ntri = System.Math.Min(Ntri, UBound(R.Tri))
 
 			mvarNombreReg = R.mvarNombreReg
 			mvarTipoFuente = R.mvarTipoFuente
@@ -1036,6 +1037,8 @@ Public Module Clases
 
 			' Lazo sobre las oscilaciones
 			For I = 1 To Norepresent
+				Array.Clear(AcumEsp, 0, AcumEsp.Length)
+				Array.Clear(AcumVar, 0, AcumVar.Length)
 
 				' lazo sobre los focos
 				For IFoco = 1 To NumFocos
@@ -1085,6 +1088,9 @@ Public Module Clases
 									Deriva(J) = FAM(J) * P
 
 									If FileEps = 1 Then
+										Dim TruncOrig As Boolean = Varia(J).Truncada
+										Dim XminOrig As Double = Varia(J).Xmin
+										Dim XmaxOrig As Double = Varia(J).Xmax
 										For IoV = 1 To Neps
 											' Epsilon levels are 1.0, 1.5, 2.0 and so on. The
 											' ground motion is capped at
@@ -1098,6 +1104,9 @@ Public Module Clases
 											P = Varia(J).ProbEx(UnaAceleracion)
 											FuEps(J, IoV) = P * Contr
 										Next IoV
+										Varia(J).Truncada = TruncOrig
+										Varia(J).Xmin = XminOrig
+										Varia(J).Xmax = XmaxOrig
 									End If
 								Next J
 
@@ -2187,13 +2196,13 @@ Public Module Clases
 			Dim TrasX As Single
 			Dim TrasY As Single
 
-			' Crea objetos graficos
-			bru = New SolidBrush(Nrelleno)
-			pen1 = New Pen(Nfrontera)
-
 			' IsEmpty depends only on the file name and whether that file still exists, not on
 			' the path contents.
 			If IsEmpty() Then Exit Sub
+
+			' Crea objetos graficos
+			bru = New SolidBrush(Nrelleno)
+			pen1 = New Pen(Nfrontera)
 
 			' clona el marco
 			Marcolor = ClonaRegion()
@@ -2305,7 +2314,12 @@ Public Module Clases
 			Cflota = DateAndTime.Timer
 
 			' Transforma el shape a mapita
-			From_SHP_to_Mapita(S)
+			Try
+				From_SHP_to_Mapita(S)
+			Catch
+				S.Close()
+				Throw
+			End Try
 
 			Cflota = DateAndTime.Timer - Cflota
 
@@ -2660,6 +2674,7 @@ Public Module Clases
 				Ptempo = New Geometry.PointType(PG.x, PG.y, 0)
 				Ciu = New DatoCiudad(Ptempo, "", "")
 				AddSitio(Ciu)
+				If NumerodeSitios < I Then Exit For
 
 				' Without City or State fields, names default to "City n" and "State 1".
 				If I_Campo_City = 0 And I_Campo_State = 0 Then
@@ -2714,7 +2729,12 @@ Public Module Clases
 			End If
 
 			' Lee todo el archivo
-			From_SHP_to_Lista(S)
+			Try
+				From_SHP_to_Lista(S)
+			Catch
+				S.Close()
+				Throw
+			End Try
 
 			' Ajusta el cursor
 			Windows.Forms.Cursor.Current = Cursors.Default
