@@ -612,12 +612,15 @@ Public Class HazardModel
                                 CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(3, tri(J).Vertice(3))
                             Case TipoSource.Segment
                                 CortinasN(Desplaz + NN).Foco.Centroide = seg(J).Centroide
-                                CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(1, tri(J).Vertice(1))
-                                CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(2, tri(J).Vertice(2))
+                                ' Sub-segment J is a quarter of segment (J - 1) \ 4 + 1, centred on its
+                                ' centroid, so its ends lie half a quarter either side.
+                                Dim MedioCuarto As PointType = (Reg(I).Tri((J - 1) \ 4 + 1).Vertice(2) - Reg(I).Tri((J - 1) \ 4 + 1).Vertice(1)) / 8
+                                CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(1, seg(J).Centroide - MedioCuarto)
+                                CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(2, seg(J).Centroide + MedioCuarto)
                             Case TipoSource.Point
                                 CortinasN(Desplaz + NN).Foco.Centroide = pointSrc(J)
-                                CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(1, tri(J).Vertice(1))
-                                CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(2, tri(J).Vertice(2))
+                                CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(1, Reg(I).Tri(J).Vertice(1))
+                                CortinasN(Desplaz + NN).RegTri.Vertices.SetVertex(2, Reg(I).Tri(J).Vertice(2))
                         End Select
                         CortinasN(Desplaz + NN).RegTri.Triangula()
                     Next NM
@@ -1558,11 +1561,13 @@ Public Class HazardModel
 
         'Instancia el StreamWriter para escribir el Archivo XML
         Dim Escritor As New StreamWriter(fileName)
-        'Serializa y Escribe los Datos en el Archivo
-        serie.Serialize(Escritor, Me)
-
-        'Cierra el archivo XML
-        Escritor.Close()
+        Try
+            'Serializa y Escribe los Datos en el Archivo
+            serie.Serialize(Escritor, Me)
+        Finally
+            'Cierra el archivo XML
+            Escritor.Close()
+        End Try
     End Sub
     ''' <summary>
     ''' Returns Nothing on any failure and puts the message in errores, with the inner message
