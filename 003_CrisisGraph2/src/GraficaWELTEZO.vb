@@ -251,6 +251,8 @@ Public Class GraficaWELTEZO
         G.DrawLine(Pluma, p1, p2)
         G.DrawLine(Pluma, p2, p3)
         G.DrawLine(Pluma, p3, p1)
+        G.Dispose()
+        Pluma.Dispose()
     End Sub
 
     Public Sub DibujaPolilinea(ByVal X As Double(), ByVal Y As Double(), ByVal N As Integer, _
@@ -258,7 +260,7 @@ Public Class GraficaWELTEZO
         Dim i As Integer
         Dim Pluma As New Pen(ColorFrontera)
         Dim G As Graphics
-        If N < 2 Then Exit Sub
+        If N < 2 Then Pluma.Dispose() : Exit Sub
         Dim p1 As Point
         Dim p2 As Point
         Pluma.Width = Ancho
@@ -271,6 +273,8 @@ Public Class GraficaWELTEZO
             G.DrawLine(Pluma, p1, p2)
             p1.X = p2.X : p1.Y = p2.Y
         Next
+        G.Dispose()
+        Pluma.Dispose()
     End Sub
 
     Public Sub DibujaShape(ByVal Sh As Shape, ByVal pluma As Pen)
@@ -319,6 +323,7 @@ Public Class GraficaWELTEZO
                     End If
                 Next
         End Select
+        G.Dispose()
     End Sub
 
     Public Shared Function DentroCuadro(ByVal P As PointType, ByVal Cuadro As RectangleF) As Boolean
@@ -363,13 +368,17 @@ Public Class GraficaWELTEZO
                 Dim BrochaTh As New HatchBrush(HatchStyle.DottedGrid, ColorRelleno, Tinta)
                 ' Winding fills self-overlapping areas instead of leaving them as holes.
                 G.FillPolygon(BrochaTh, ColPoli, FillMode.Winding)
+                BrochaTh.Dispose()
             Else
                 Dim BrochaSol As New SolidBrush(Tinta)
                 G.FillPolygon(BrochaSol, ColPoli, FillMode.Winding)
+                BrochaSol.Dispose()
             End If
         End If
         ' The outline is drawn after the fill so it stays on top.
         G.DrawPolygon(Pluma, ColPoli)
+        G.Dispose()
+        Pluma.Dispose()
     End Sub
 
     Public Sub DibujaPoligono(ByVal Poli As Poligono, ByVal ColorFrontera As Color, _
@@ -387,14 +396,18 @@ Public Class GraficaWELTEZO
         Next
         If Relleno Then
             If Hatch Then
-                Dim BrochaTh As New HatchBrush(HatchStyle.DottedGrid, ColorRelleno, ColorRelleno)
+                Dim BrochaTh As New HatchBrush(HatchStyle.DottedGrid, ColorRelleno, Color.Transparent)
                 G.FillPolygon(BrochaTh, ColPoli, FillMode.Winding)
+                BrochaTh.Dispose()
             Else
                 Dim BrochaSol As New SolidBrush(ColorRelleno)
                 G.FillPolygon(BrochaSol, ColPoli, FillMode.Winding)
+                BrochaSol.Dispose()
             End If
         End If
         G.DrawPolygon(Pluma, ColPoli)
+        G.Dispose()
+        Pluma.Dispose()
     End Sub
 
     Public Sub DibujaModTopo(ByVal topo As ModTopo, ByVal cl As ColorStructure)
@@ -450,6 +463,8 @@ Public Class GraficaWELTEZO
         PB.X = (x2 - mvarEscLogica.Left) * mvarEscPixels.Width / mvarEscLogica.Width
         PB.Y = (y2 - mvarEscLogica.Top) * mvarEscPixels.Height / mvarEscLogica.Height
         G.DrawLine(Pluma, PA, PB)
+        G.Dispose()
+        Pluma.Dispose()
 
     End Sub
 
@@ -491,6 +506,8 @@ Public Class GraficaWELTEZO
         PI = LogToPix(x1, y1)
         ' Integer division centres a disc of diameter Ancho on the point.
         G.FillEllipse(Pbrocha, PI.X - Ancho \ 2, PI.Y - Ancho \ 2, Ancho, Ancho)
+        G.Dispose()
+        Pbrocha.Dispose()
     End Sub
 
     Public Sub DibujaRectangulo(ByRef x1 As Double, ByRef y1 As Double, ByRef x2 As Double, ByRef y2 As Double, ByVal cc As Color)
@@ -504,6 +521,8 @@ Public Class GraficaWELTEZO
         ' World Y grows upward, so the corner with the larger world Y (y2) has the smaller pixel Y
         ' and becomes the top edge. This expects x1 < x2 and y1 < y2.
         G.FillRectangle(Pbrocha, Rectangle.FromLTRB(pi1.X, pi2.Y, pi2.X, pi1.Y))
+        G.Dispose()
+        Pbrocha.Dispose()
     End Sub
 
     Public Sub DibujaEscalaVer(ByVal YgMin As Double, ByVal YgMax As Double, ByRef Yi As Double, _
@@ -522,7 +541,7 @@ Public Class GraficaWELTEZO
             Yi = Incr * Int(YgMin / Incr) 'Y A que número "redondo"(1|4|7|10 * m3/s empezar a poner etiquetas
             Yf = Incr * (Int(YgMax / Incr) + 1) 'Y A que número "redondo"(1|4|7|10 * m3/s terminar las etiquetas
             N = Int((Yf - Yi) / Incr) + 1
-            If N >= 5 And N <= 11 Then Exit Do
+            If (N >= 5 And N <= 11) Or YgMin = YgMax Then Exit Do
             If N < 5 Then Incr = Incr / 2
             If N > 11 Then Incr = Incr * 2
         Loop
@@ -553,7 +572,7 @@ Public Class GraficaWELTEZO
             Xi = Incr * Int(XgMin / Incr) 'A que número "redondo" empezar a poner etiquetas
             Xf = Incr * (Int(XgMax / Incr) + 1) 'A que número "redondo" terminar las etiquetas
             N = Int((Xf - Xi) / Incr + 1)
-            If N >= 5 And N <= 11 Then Exit Do
+            If (N >= 5 And N <= 11) Or XgMin = XgMax Then Exit Do
             If N < 5 Then Incr = Incr / 2
             If N > 11 Then Incr = Incr * 2
         Loop
@@ -564,7 +583,7 @@ Public Class GraficaWELTEZO
             XEtiq = LogToPixX(x)
             AnchoTexto = Me.SacaAnchoTexto(etiqX)
             pixX1Etiq = XEtiq - AnchoTexto / 2
-            pixY1Etiq = XEtiq + AnchoTexto
+            pixY1Etiq = XEtiq + AnchoTexto / 2
             ' Labels are centred on their tick, and one that would spill past either side is
             ' skipped.
             If pixX1Etiq >= EscalaPixels.Left And pixY1Etiq <= EscalaPixels.Right Then _
@@ -579,6 +598,7 @@ Public Class GraficaWELTEZO
             Dim G As Graphics
             G = Graphics.FromImage(BM)
             G.Clear(mvarBackColor)
+            G.Dispose()
         End If
     End Sub
 
@@ -587,12 +607,15 @@ Public Class GraficaWELTEZO
         G = Graphics.FromImage(BM)
         Dim L As New SizeF
         L = G.MeasureString(A, mvarFont)
+        G.Dispose()
         SacaAlturaTexto = L.Height
     End Function
 
     Public Function SacaAnchoTexto(ByVal A As String) As Double
         Dim L As New SizeF
-        L = Graphics.FromImage(BM).MeasureString(A, mvarFont)
+        Using G As Graphics = Graphics.FromImage(BM)
+            L = G.MeasureString(A, mvarFont)
+        End Using
         SacaAnchoTexto = L.Width
     End Function
 
@@ -600,6 +623,7 @@ Public Class GraficaWELTEZO
         Dim G As Graphics
         G = Graphics.FromImage(BM)
         G.DrawString(A, mvarFont, mvarBrush, x1enPixels, y1enPixels)
+        G.Dispose()
     End Sub
 
     Public Function LogToPix(ByVal x1 As Double, ByVal y1 As Double) As Point
@@ -675,7 +699,7 @@ Public Class GraficaWELTEZO
                     Xmin = Math.Min(X(i), Xmin)
                 End If
                 If BanLogY Then
-                    If Y(i) > 0 Then Ymin = Math.Min(Y(i), Ymin)
+                    Ymin = Math.Min(Y(i), Ymin)
                 Else
                     Ymin = Math.Min(Y(i), Ymin)
                 End If
@@ -788,6 +812,9 @@ Public Class GraficaWELTEZO
         Else
             DibujaCirculo(XLog(1), YLog(1), ColorCurva, 10)
         End If
+        G.Dispose()
+        GHor1.Dispose()
+        GVer1.Dispose()
     End Function
 
 End Class
