@@ -81,7 +81,7 @@ Public Module Graficas
       Dim ruta As String
       Dim ZoomSize As ULong 'Number of pixels
       Dim DimLatLon As Integer 'Max Index of tiles
-      Dim TileCount As Integer
+      Dim TileCount As Long
       Dim NumTiles, TileCreated, PixelCount As Long
       Dim TileBitmap As Bitmap
       Dim Pxy0 As Point, Pxy As Point
@@ -123,7 +123,7 @@ Public Module Graficas
       ' 0 is never rendered.
       For m = 1 To zoomMax
          DimLatLon = (2 ^ m)
-         NumTiles = NumTiles + DimLatLon * DimLatLon
+         NumTiles = NumTiles + CLng(DimLatLon) * DimLatLon
       Next
       TileCreated = 0
       PixelCount = 0
@@ -178,6 +178,7 @@ Public Module Graficas
                   '------> Crea el archivo, guarda el bitmap y actualiza los contadore
                   ruta = rutaPrefix & QuadKey & ".png"
                   TileBitmap.Save(ruta, ImageFormat.Png)
+                  TileBitmap.Dispose()
                   TileCreated += 1
                End If
                ' Counts every tile examined, drawn or not, so the percentage reaches 100 after the
