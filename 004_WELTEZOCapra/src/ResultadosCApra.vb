@@ -120,6 +120,7 @@ Public Class ResultadosCapra
     nd = FreeFile()
 
     FileOpen(nd, nombreArchivoSalida, OpenMode.Output, OpenAccess.Write)
+    Try
 
     PrintLine(nd, "No. de temporalidades:             " & NumTemporalidades)
     PrintLine(nd, "No. de puntos:               " & NumPuntosDeCurva)
@@ -202,7 +203,7 @@ Public Class ResultadosCapra
     PrintLine(nd, "Escenarios críticos")
     PrintLine(nd, " N   Esc   Tmp     Frec      E(P)    Nombre")
     ' At most five critical scenarios are written, taken from index 0 of the lists.
-    For i = 1 To Math.Min(5, PeoresFisica.Count)
+    For i = 1 To Math.Min(5, If(clase = ClaseDePerdida.Humana, PeoresHumana.Count, PeoresFisica.Count))
       Dim mejorEscenario As New ResultadosEscenarioParciales(New PerdidaColectivaMultiple, 0, "", 0, 0)
 
 
@@ -221,7 +222,9 @@ Public Class ResultadosCapra
               mejorEscenario.Nombre)
     Next
 
+    Finally
     FileClose(nd)
+    End Try
 
   End Sub
   ''' <summary>
