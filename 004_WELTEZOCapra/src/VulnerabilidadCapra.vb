@@ -29,7 +29,7 @@ Public Class VulnerabilidadCapraRW
 
       ' Relative file names are resolved against the folder of archivoRW.
       If Not IO.Path.IsPathRooted(archivoFVU) Then
-        archivoFVU = IO.Path.GetDirectoryName(archivoRW) & "\" & archivoFVU
+        archivoFVU = IO.Path.Combine(IO.Path.GetDirectoryName(archivoRW), archivoFVU)
       End If
 
       Dim nuevoElemento As VulnerabilityItem = VulnerabilityItem.LeeFVU(archivoFVU)
@@ -121,8 +121,11 @@ Public Class VulnerabilidadCAPRA
     Dim objetoRw As VulnerabilidadCapraRW = ToRw(absolutePaths)
     Dim serializer As New Xml.Serialization.XmlSerializer(GetType(VulnerabilidadCapraRW))
     Dim textWriter As New IO.StreamWriter(filename)
-    serializer.Serialize(textWriter, objetoRw)
-    textWriter.Close()
+    Try
+      serializer.Serialize(textWriter, objetoRw)
+    Finally
+      textWriter.Close()
+    End Try
   End Sub
 
 
@@ -273,7 +276,7 @@ Public Class VulnerabilidadCAPRA
         ' The rest of the line after the intensity is taken as the file name.
         ArchivoFVU = Trim(LineInput(nf))
         If Not IO.Path.IsPathRooted(ArchivoFVU) Then
-          ArchivoFVU = IO.Path.GetDirectoryName(Archivo) & "\" & ArchivoFVU
+          ArchivoFVU = IO.Path.Combine(IO.Path.GetDirectoryName(Archivo), ArchivoFVU)
         End If
         If Not My.Computer.FileSystem.FileExists(ArchivoFVU) Then
           If UltimoError <> "" Then UltimoError = UltimoError & vbCrLf
@@ -312,7 +315,7 @@ Public Class VulnerabilidadCAPRA
         Input(nf, intensidad)
         ArchivoFVU = Trim(LineInput(nf))
         If Not IO.Path.IsPathRooted(ArchivoFVU) Then
-          ArchivoFVU = IO.Path.GetDirectoryName(Archivo) & "\" & ArchivoFVU
+          ArchivoFVU = IO.Path.Combine(IO.Path.GetDirectoryName(Archivo), ArchivoFVU)
         End If
 
         ' Errors in this pass are reported with the FVU file being read. Items added before the
@@ -378,11 +381,12 @@ Public Class VulnerabilidadCAPRA
     'Los archivos DAT hasta el momento no tienen primera línea 
     'que contenga la palabra XML. 
 
+    If Not My.Computer.FileSystem.FileExists(archivo) Then Return LeeDat(archivo)
     Dim nms As New IO.StreamReader(archivo)
     Dim linea As String = nms.ReadLine()
     ' The check is case-sensitive on the first line only. A DAT whose abstract contains "xml"
     ' would be parsed as XML.
-    If linea.Contains("xml") Then 'Así porque cabe la posibilidad de que hayan distintos tipos de codificación
+    If linea IsNot Nothing AndAlso linea.Contains("xml") Then 'Así porque cabe la posibilidad de que hayan distintos tipos de codificación
       tipo = "xml"
     Else
       tipo = "dat"
