@@ -163,6 +163,7 @@ Public Class AMELineal
 			mvarNombreEscenarios(i) = mvarEscLin.Name
 			mvarFrecuencias(i) = mvarEscLin.Frecuencia
 		Next
+		mvarCurrentScenarioNumber = 0
 		ReadScenario(1)
 		Return True
 
