@@ -215,6 +215,7 @@ Public Class AMENormal
 		End If
 		mvarFileName = ""
 		mvarScenario.Close()
+		mvarCurrentScenarioNumber = 0
 		ReDim mvarNombreEscenarios(0)
 		ReDim mvarFrecuencias(0)
 		ReDim mvarPointers(0)
