@@ -48,7 +48,7 @@ Public Module PMLFunctions
         Y1 = BetaAnu(X1, Clase, Amenazas, rho)(0)
         X2 = Lim * 0.99999995
 
-        Y2 = BetaAnu(X2, Clase, Amenazas, rho)(0)
+        Y2 = Math.Max(BetaAnu(X2, Clase, Amenazas, rho)(0), 1.0E-20)
         ' A target rate above the rate at the smallest loss cannot be reached inside the range, so
         ' the smallest loss is returned.
         If Yobj > Y1 Then
