@@ -280,9 +280,9 @@ Public Class ResultadosEscenario
                     Exit For
                 End If
             Next
-        Loop While Not found And iter <= Max_iter
+        Loop While Not found And iter < Max_iter
 
-        If iter >= Max_iter Then
+        If Not found Then
             Return "Se excedió el número de iteraciones en AjustaIntegrabilidad, con I=" & ii
         Else
             Return ""
