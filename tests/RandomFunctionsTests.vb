@@ -39,4 +39,12 @@ Public Class RandomFunctionsTests
         Assert.Equal(0.5, c(2).Weight, 1.0E-9)
     End Sub
 
+    ' A large shape (a small coefficient of variation) needs more than 100 terms, by the series below
+    ' a + 1 and by the continued fraction above: P(400, 400) = 0.50665, P(10000, 10001) = 0.50532.
+    <Fact>
+    Public Sub GammaConPocaDispersion()
+        Assert.Equal(0.50665, VariableAleatoria.GammaAcumulada(400, 400), 4)
+        Assert.Equal(0.50532, VariableAleatoria.GammaAcumulada(10001, 10000), 4)
+    End Sub
+
 End Class

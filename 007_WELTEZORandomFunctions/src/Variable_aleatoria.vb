@@ -689,19 +689,16 @@ End Enum
 #Region "Funciones muy optimizadas"
 
     ''' <summary>
-    ''' Sums x^n/(a(a+1)...(a+n)) and scales by e^-x*x^a/Gamma(a). Without convergence within ITMAX
-    ''' terms the result is 0.
+    ''' Sums x^n/(a(a+1)...(a+n)) and scales by e^-x*x^a/Gamma(a). Without convergence the result
+    ''' is 0.
     ''' </summary>
     Private Shared Function GamSer(ByVal a As Double, ByVal x As Double) As Double
         'Returns the incomplete gamma function P(a,x) evaluated by its series
         'representation as gamser().
 
         '{Numerical recipes}
-        'number of iterations
-        Const ITMAX As Integer = 100
         Const EPS As Double = 0.0000003
         Dim gln, ap, sum, Del As Double
-        Dim n As Integer
 
         If x < 0.0# Then
             GamSer = 0
@@ -713,7 +710,7 @@ End Enum
             sum = 1.0# / a
             Del = 1.0# / a
 
-            For n = 1 To ITMAX
+            Do While Del > 0
                 ap = ap + 1.0#
                 Del = (Del * x) / ap
                 sum = sum + Del
@@ -722,7 +719,7 @@ End Enum
                     Exit Function
                 End If
 
-            Next
+            Loop
             GamSer = 0
             'PROBLEMS WITH THIS ROUTINE FOR THE MOMENT; EXIT WITHOUT RESULT
 
@@ -741,8 +738,8 @@ End Enum
         'Returns incomplete Gamma function Q(a,x) evaluated by its continued fraction
         'repretation as gammcf().
         '#Numerical recipes
-        '#Number of interations
-        Const ITMAX As Integer = 100
+        '#Number of interations; a large shape (small coefficient of variation) needs more than 100
+        Const ITMAX As Integer = 10000
         'Relative accuracy
         Const EPS As Double = 0.0000003
         Const FPMIN As Double = 1.0E-30
