@@ -476,9 +476,9 @@ Public Structure ModeloAtenuacion
 
                                     If RR < 0 Then
                                         LerrorList.Add("Negative value found in attenuation table. J, K, L = " + CStr(k) + ", " + CStr(jj) + ", " + CStr(l))
-                                        Acel(k).Valor(jj, l) = 1.0E-20
+                                        Acel(k).Valor(jj, l) = Math.Log(1.0E-20)
                                     Else
-                                        Acel(k).Valor(jj, l) = Math.Log(RR)
+                                        Acel(k).Valor(jj, l) = Math.Log(Math.Max(RR, 1.0E-20))
                                     End If
 
                                 Next l
@@ -2441,7 +2441,7 @@ Public Structure ModelosBuiltIn
                 Case Is >= Coef_C1(M1)
                     F3 = Coef_6(M1)
                 Case Else
-                    F3 = Coef_5(M1) + (Coef_6(M1) - Coef_5(M1)) / (Coef_C1(M1) - 5.8)
+                    F3 = Coef_5(M1) + (Coef_6(M1) - Coef_5(M1)) / (Coef_C1(M1) - 5.8) * (Mag - 5.8)
             End Select
 
             ' Término del bloque colgante
