@@ -128,6 +128,9 @@ Public Class GeneralClassesTests
             Assert.Equal(7.0, es.GetFTValue(1, 2, 2), 5)
             ' Level 0.2 halfway: (3.4 + 6.4) / 2.
             Assert.Equal(4.9, malla.GetFTInterLevelAndPeriod(New PointType(0.4, 0.6, 0), 1, 0.2, 0.7), 5)
+            ' At and above the top level 0.3, that level's value.
+            Assert.Equal(6.4, malla.GetFTInterLevelAndPeriod(New PointType(0.4, 0.6, 0), 1, 0.3, 0.7), 5)
+            Assert.Equal(6.4, malla.GetFTInterLevelAndPeriod(New PointType(0.4, 0.6, 0), 1, 0.4, 0.7), 5)
             malla.Close()
         Finally
             IO.File.Delete(baseName & ".grd")

@@ -480,7 +480,7 @@ End Class
 
     Private Function GetIndiceNivel(ByVal Amax As Double) As Integer
         If Amax <= mvarNivelAcel(1) Then Return 1
-        If Amax >= mvarNivelAcel(NumNiveles) Then Return NumNiveles - 1
+        If Amax >= mvarNivelAcel(NumNiveles) Then Return NumNiveles
         ' Returns the first level at or above Amax, which is the upper end of the bracketing
         ' pair.
         For i As Integer = 2 To NumNiveles
@@ -522,8 +522,9 @@ End Class
                 iw.W2 = 0.5
             Else
                 ' Linear weight toward the lower level. Levels 0.1, 0.2, 0.4 with Amax = 0.3
-                ' give I2 = 3, I1 = 2 and W1 = (0.4 - 0.3) / (0.4 - 0.2) = 0.5.
-                iw.W1 = (Me.NivelAcel(iw.I2) - Amax) / (Me.NivelAcel(iw.I2) - Me.NivelAcel(iw.I1))
+                ' give I2 = 3, I1 = 2 and W1 = (0.4 - 0.3) / (0.4 - 0.2) = 0.5. Above the top
+                ' level W1 is 0, so the top level's value is kept.
+                iw.W1 = Math.Max(0, (Me.NivelAcel(iw.I2) - Amax) / (Me.NivelAcel(iw.I2) - Me.NivelAcel(iw.I1)))
                 iw.W2 = 1 - iw.W1
             End If
         End If
