@@ -370,10 +370,12 @@ Public Class FTSitioSismo
             For Each c1q As FTSimple In value
                 NT = Math.Max(NT, c1q.IDTipoSismo)
             Next
-            ' Level and period counts are read from the current array before it is replaced, so
-            ' that array must already have its final sizes.
-            ReDim mvarFT(NT, NumNiveles, NumPeriodos)
-            Dim bHay(NT, NumNiveles, NumPeriodos) As Boolean
+            ' Level and period counts are read from the level and period arrays, so those must
+            ' already have their final sizes.
+            Dim NN As Integer = If(mvarAcel Is Nothing, 0, UBound(mvarAcel))
+            Dim NP As Integer = If(mvarPeriodos Is Nothing, 0, UBound(mvarPeriodos))
+            ReDim mvarFT(NT, NN, NP)
+            Dim bHay(NT, NN, NP) As Boolean
             For a As Integer = 1 To NumTiposSismo
                 For b As Integer = 1 To NumNiveles
                     For c As Integer = 1 To NumPeriodos
