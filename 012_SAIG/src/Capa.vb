@@ -220,6 +220,7 @@ Partial Public Class SAIGView
                 If Sel = TipoSelección.Side Then
                     LapiY = LapSelec
                     HayLapiz = True
+                    BrochaC = Brocha
                 ElseIf Sel = TipoSelección.Background Then
                     HayBrocha = True
                     BrochaC = BrocSelec
@@ -309,8 +310,8 @@ Partial Public Class SAIGView
                     Labels = Labels & "[" & ID & "]"
                 End If
 
-                POINTCENTER.X = Geo2DibX((LMaxX + LMinX) / 2, (LMaxY + LMinY) / 2)
-                POINTCENTER.Y = Geo2DibY((LMaxY + LMinY) / 2, (LMaxX + LMinX) / 2)
+                POINTCENTER.X = Geo2DibX((LMaxX + LMinX) / 2 + RelX, (LMaxY + LMinY) / 2 + RelY)
+                POINTCENTER.Y = Geo2DibY((LMaxY + LMinY) / 2 + RelY, (LMaxX + LMinX) / 2 + RelX)
 
                 ' For open lines, the label moves to the on-screen vertex nearest the box centre.
                 ' Squared distances are enough for the comparison. MaxX is reused as the best
@@ -380,7 +381,7 @@ Partial Public Class SAIGView
                 ' Nothing is drawn when the screen box is 4 px or less in either direction.
                 If Gx <= 4 Or Gy <= 4 Then Exit Sub
 
-                Vis = ObjetoVisible(LMaxX, LMaxY, LMinX, LMinY)
+                Vis = ObjetoVisible(LMinX, LMinY, LMaxX, LMaxY)
                 If Vis = False Then Exit Sub
 
                 ReDim Pts(ContPun)
@@ -696,9 +697,8 @@ Partial Public Class SAIGView
                 End Get
                 Set(value As Capa)
                     Cap = value
-                    ' The layer's font is taken only when none is set yet, which requires a
-                    ' non-null layer.
-                    If IsNothing(Fuen) Then Fuen = Cap.Fuente
+                    ' The layer's font is taken only when none is set yet and a layer is given.
+                    If IsNothing(Fuen) AndAlso Not IsNothing(Cap) Then Fuen = Cap.Fuente
                     CamCONF = True
                 End Set
             End Property
