@@ -884,6 +884,8 @@ Partial Public Class SAIGView
             'Debemos hacer la apertura y grabación de los archivos
             ReDim NFile(CampsEXP.Length - 1)
 
+            Try
+
             For i = 0 To CampsEXP.Length - 1
 
                 ' One file per field: NomFile "mapa" with field "Riesgo" gives "mapa[Riesgo].grd".
@@ -1075,6 +1077,18 @@ Partial Public Class SAIGView
                 FileClose(NFile(j))
 
             Next
+
+            Catch
+                For j = 0 To NFile.Length - 1
+                    If NFile(j) > 0 Then
+                        Try
+                            FileClose(NFile(j))
+                        Catch
+                        End Try
+                    End If
+                Next
+                Throw
+            End Try
 
             'Retornamos el número verdadero
             Return True
