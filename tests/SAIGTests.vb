@@ -62,6 +62,7 @@ Public Class SAIGTests
             Cap.CapPoliLineas.Add(Pol)
         Next
         Cap.CalLimites()
+        Cap.AplicarDatos()
         SAIGView.Capas.Add(Cap)
         Dim Primera As SAIGView.Capa.PoliLinea = Cap.CapPoliLineas(0)
         Dim Segunda As SAIGView.Capa.PoliLinea = Cap.CapPoliLineas(1)

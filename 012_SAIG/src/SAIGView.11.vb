@@ -36,6 +36,8 @@ Partial Public Class SAIGView
 
             If EnUso = False Then
                 EnUso = True
+                Pregunta = ActivarREDIB
+                Try
                 Exito = False
                 ' No generar elementos en las paletas
                 PalCOL.GenEvento = False
@@ -219,7 +221,7 @@ Partial Public Class SAIGView
                                                                 .Lapiz = PalCOL.Lapiz(Ra)
                                                             End If
                                                         End With
-                                                    ElseIf xytb = 5 Then
+                                                    ElseIf xytb = 4 Then
                                                         ' Color de borde
                                                         With Temporal
                                                             .Lapiz = PalCOL.Lapiz(Ra)
@@ -242,7 +244,7 @@ Otro:
                             ' both are 0.
                             If ValMinIndi = ValMaxIndi Then
                                 If ValMaxIndi <> 0 Then
-                                    ValMaxIndi = 1.1 * ValMaxIndi
+                                    ValMaxIndi = ValMaxIndi + 0.1 * Math.Abs(ValMaxIndi)
                                 Else
                                     ValMaxIndi = 1
                                 End If
@@ -284,12 +286,14 @@ Otro:
                 ' whatever the loop set.
                 PalCOL.Visible = CType(((IDCampoColor >= 0 Or IDCampoBorde >= 0) And EsVis), YesNo)
                 PalESC.Visible = CType((IDCampoEsc >= 0 And EsVis), YesNo)
+                Finally
                 ' Generar eventos en la paleta y no propagar los anteriores
                 PalCOL.GenEvento = True
                 PalESC.GenEvento = True
                 EnviarMensaje("")
                 EnUso = False
                 ActivarREDIB = Pregunta
+                End Try
             End If
             AplicarDatos = Exito
         End Function
