@@ -254,7 +254,9 @@ Partial Public Class SAIGView
                     G1.DrawString(Desc, Fuen, Brushes.Black, TopTereo, LeftTereo)
                 End If
                 '-- Resto
+                Dim ImgAnt As Image = BorPal.Image
                 BorPal.Image = Bit1
+                If Not IsNothing(ImgAnt) Then ImgAnt.Dispose()
                 'Ajusto a Bordes
                 If BorPal.Left < 0 Then
                     BorPal.Left = 0
@@ -277,6 +279,7 @@ Partial Public Class SAIGView
                 Bit1 = Nothing
                 G1.Dispose()
                 G1 = Nothing
+                Pen1.Dispose()
                 Return True
             End Function
             Public Sub Dispose()
@@ -567,7 +570,7 @@ Partial Public Class SAIGView
                 Next
             End Sub
             Public Sub Dispose()
-                For II = 0 To UBound(ACirculos)
+                For II = 0 To Count
                     ACirculos(II).Dispose()
                 Next
                 ACirculos = Nothing
