@@ -120,6 +120,7 @@ Partial Public Class SAIGView
                 ' Priority is raised only for the tracing and set back to Normal at Salir.
                 Dim Hilo As Thread = Thread.CurrentThread
                 Hilo.Priority = ThreadPriority.AboveNormal
+                Try
                 CapIso.CapPoliLineas.Clear()
                 ' Node spacing along X (NumDX counts intervals); FinX - IniX = 100 and NumDX = 10 give 10.
                 DeltaX = (ObjVis.FinX - ObjVis.IniX) / NumDX
@@ -136,8 +137,9 @@ Partial Public Class SAIGView
                     If modManFiles.KeyStatus(Keys.Escape) Then GoTo Salir
                     NumNiv += 1
                     ' ReDim Preserve can only resize the last dimension, so the level is the last
-                    ' index and the first dimension stays fixed at NumDX * NumDY point slots.
-                    ReDim Preserve Puntos(NumDX * NumDY, NumNiv)
+                    ' index and the first dimension stays fixed, one slot per cell midpoint that
+                    ' the two passes can give.
+                    ReDim Preserve Puntos((NumDX + 1) * (NumDY + 1), NumNiv)
                     ReDim Preserve NumPuntos(NumNiv)
                     NumPuntos(NumNiv) = -1
                     ReDim Preserve Niveles(NumNiv)
@@ -314,6 +316,11 @@ Partial Public Class SAIGView
                         If modManFiles.KeyStatus(Keys.Escape) Then GoTo Salir
                         Linea = CapIso.CapPoliLineas(j)
                         ReDim Suave(Linea.TotalPuntos)
+                        ' Ends within DistMax make a closed line: it is smoothed across its ends and
+                        ' closed after. A line of one point has no ends to join.
+                        Dist = (Linea(0).X - Linea(Linea.TotalPuntos).X) ^ 2
+                        Dist = Dist + (Linea(0).Y - Linea(Linea.TotalPuntos).Y) ^ 2
+                        If Linea.TotalPuntos = 0 Then Dist = Single.PositiveInfinity
                         ' Half-width of the smoothing window is 5% of TotalPuntos, at least 1;
                         ' with TotalPuntos = 60 it is 3, averaging up to 7 points.
                         Idx = CInt(Linea.TotalPuntos * 0.05)
@@ -367,8 +374,8 @@ Partial Public Class SAIGView
                     Next
                     IniLinea = CapIso.CapPoliLineas.Count + 1
                 Next
-' Escape jumps here, so cleanup, priority restore and ActivarREDIB restore always run; lines
-' traced before Escape stay in CapIso.
+' Escape jumps here, so cleanup always runs; lines traced before Escape stay in CapIso. The
+' Finally sets the priority and ActivarREDIB back even after an error.
 Salir:
                 NumPuntos = Nothing
                 Puntos = Nothing
@@ -379,9 +386,11 @@ Salir:
                 CapIso.CalLimites()
                 CapIso.Dibujar_ID = YesNo.No
                 CapIso.Dibujar_TAG = YesNo.Yes
+                Finally
                 Hilo.Priority = ThreadPriority.Normal
                 Hilo = Nothing
                 ActivarREDIB = EstadoRedib
+                End Try
             End If
         End Sub
 
