@@ -50,6 +50,7 @@ Partial Public Class SAIGView
                     With Threading.Thread.CurrentThread
                         .Priority = Threading.ThreadPriority.AboveNormal
                     End With
+                    Try
                     EnviarMensaje(My.Resources.ContRes.ContSAIGTxt38 & ObjVis.NomEscenario(ObjVis.Escenario))
                     EnviarAvance(0)
                     EnviarAvance(0.01)
@@ -126,9 +127,11 @@ Partial Public Class SAIGView
                     Call CalcularFondo()
 
                     'FIN DE LA RUTINA
+                    Finally
                     With Threading.Thread.CurrentThread
                         .Priority = Threading.ThreadPriority.Normal
                     End With
+                    End Try
                 End If
             End If
         End Sub
@@ -251,7 +254,7 @@ Partial Public Class SAIGView
 
                                 For ix = CInt(ColIni) To CInt(ColFin) Step CInt(Avk)
                                     Rango = CSng(ColFin - ColIni)
-                                    If Rango > 0 Then EnviarAvance(ix / Rango)
+                                    If Rango > 0 Then EnviarAvance((ix - ColIni) / Rango)
                                     d2gdx = CDbl(ObjVis.IniX + (ix - 0.5) * d2gx)
                                     ' The screen X is computed once per column from row
                                     ' FilIni, and every cell in that column uses it.
