@@ -25,7 +25,7 @@ Partial Public Class SAIGView
             ByRef PasoX As Single, ByRef PasoY As Single, ByRef IniX As Single, ByRef IniY As Single,
             ByRef fInX As Single, ByRef fInY As Single)
 
-            Dim Publicar As Boolean
+            Dim Publicar As Boolean = True
             Dim PtoDib As New Drawing.Rectangle(0, 0, 1, 1)
             Dim Valores(3) As Single
             Dim X, Y As Single
@@ -88,7 +88,7 @@ Partial Public Class SAIGView
                         loI = 0
                         l_Of = W
                         If X + loI < 0 Then
-                            loI = CInt(X)
+                            loI = -CInt(X)
                         End If
                         ' Stops the columns at the right edge of the drawing area.
                         If X + l_Of > AreaPlano.Width Then
@@ -203,6 +203,7 @@ SigCell:
 
             Archivo = FreeFile()
             FileOpen(Archivo, NomFile, OpenMode.Binary, OpenAccess.Write)
+            Try
 
             ' This first header only reserves space. cellSize, i, vMin and vMax still hold 0, 0,
             ' 1E25 and -1E25 here, and the real values are written after the data.
@@ -258,10 +259,12 @@ SigCell:
             FilePut(Archivo, vMin) ' min data
             FilePut(Archivo, vMax) ' max data
 
-            FileClose(Archivo)
-            ObjVis.Escenario = oldEsc
-            ObjVis.Momento = oldMom
-            ObjVis.Intensidad = oldInt
+            Finally
+                FileClose(Archivo)
+                ObjVis.Escenario = oldEsc
+                ObjVis.Momento = oldMom
+                ObjVis.Intensidad = oldInt
+            End Try
 
             Return True
         End Function
