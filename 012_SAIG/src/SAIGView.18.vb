@@ -218,6 +218,7 @@ Partial Public Class SAIGView
             End If
         End Sub
         Public Function Contains(ByVal Cap As Capa) As Boolean
+            If ACapas Is Nothing Then Return False
             For Each Capa As Capa In ACapas
                 If Capa Is Cap Then
                     Return True
@@ -271,9 +272,9 @@ Partial Public Class SAIGView
                 If Not IsNothing(ACapas) Then
                     Dim i As Integer
                     For i = 0 To ACapas.Length - 1
-                        ' The setter matches on ID, not on Nombre as the getter does. With no
-                        ' match nothing changes.
-                        If ACapas(i).ID = IDBusca Then
+                        ' Case-insensitive match on Nombre, as in the getter. With no match
+                        ' nothing changes.
+                        If LCase(ACapas(i).Nombre) = LCase(IDBusca) Then
                             ACapas(i) = Value
                             Exit Property
                         End If
@@ -410,7 +411,7 @@ Partial Public Class SAIGView
         Public Sub AlFondo(ByVal IndiceCapa As Integer)
             ' A swap, not a shift: the entry at position IndiceCapa moves to the back, and the
             ' former back entry takes its place.
-            If OrdenRedib(0) <> IndiceCapa Then
+            If IndiceCapa <> 0 Then
                 Dim Pasar As Integer = OrdenRedib(0)
                 OrdenRedib(0) = OrdenRedib(IndiceCapa)
                 OrdenRedib(IndiceCapa) = Pasar
@@ -440,7 +441,7 @@ Partial Public Class SAIGView
 
         Public Sub AlFrente(ByVal IndiceCapa As Integer)
             ' A swap with the last position, as in AlFondo.
-            If OrdenRedib(UBound(OrdenRedib)) <> IndiceCapa Then
+            If IndiceCapa <> UBound(OrdenRedib) Then
                 Dim Pasar As Integer = OrdenRedib(UBound(OrdenRedib))
                 OrdenRedib(UBound(OrdenRedib)) = OrdenRedib(IndiceCapa)
                 OrdenRedib(IndiceCapa) = Pasar
@@ -545,6 +546,11 @@ Partial Public Class SAIGView
             ' + 1. With no layers the result is True.
             If i <= Count Then
                 ReDim Preserve ACapas(i - 1)
+                Dim n As Integer = 0
+                For k As Integer = 0 To UBound(OrdenRedib)
+                    If OrdenRedib(k) < i Then OrdenRedib(n) = OrdenRedib(k) : n += 1
+                Next k
+                ReDim Preserve OrdenRedib(i - 1)
                 Inter = False
             Else
                 Inter = True
@@ -609,6 +615,7 @@ Partial Public Class SAIGView
         'Metodo que devuelve un valor booleano que permite identificar si el grupo
         'Objeto pasado como parámetro efectivamente está en el vector de grillas 
         Public Function Contains(ByVal Grid As Grilla) As Boolean
+            If AGrillas Is Nothing Then Return False
             For Each Grilla As Grilla In AGrillas
                 If Grilla Is Grid Then
                     Return True
