@@ -163,8 +163,8 @@ Partial Public Class SAIGView
             If My.Computer.Network.IsAvailable = False Then Return False
 
             Try
-                Using Cliente As Object = New System.Net.WebClient()
-                    Using Flujo As Object = Cliente.OpenRead("http://www.google.com")
+                Using Cliente As System.Net.WebClient = New System.Net.WebClient()
+                    Using Flujo As System.IO.Stream = Cliente.OpenRead("http://www.google.com")
                         Return True
                     End Using
                 End Using
@@ -201,7 +201,7 @@ Partial Public Class SAIGView
         End Function
 
         Private Sub TimeRed_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
-            Dim NTmpFile As String = My.Computer.FileSystem.GetTempFileName
+            Dim NTmpFile As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName())
             Dim VerBond As New Rectangle(0, 0, Ancho + 20, Alto + 30)
             ' Static flag that keeps a second tick from working while one is in progress, since
             ' DoEvents in the Catch can dispatch new ticks.
@@ -247,6 +247,7 @@ Partial Public Class SAIGView
                         MapaActual = Nothing
                         MapaActual = CType(Trans.Clone, Bitmap)
                         Graf.Dispose()
+                        Trans.Dispose()
                         GC.Collect()
 
                         MapaActual.Save(NTmpFile)
@@ -256,6 +257,7 @@ Partial Public Class SAIGView
                             Then
                             If FileLen(TmpFile) = FileLen(NTmpFile) Then
                                 MapaActual.Save(TmpFile)
+                                System.IO.File.Delete(NTmpFile)
                                 TimeRed.Enabled = False
                                 EndUpdate = True
                                 RaiseEvent EndLoading()
@@ -264,12 +266,14 @@ Partial Public Class SAIGView
                             End If
                         End If
 
+                        System.IO.File.Delete(NTmpFile)
                         MapaActual.Save(TmpFile)
                     End If
                     ' Raised after every tick that completes without error, even when idfinal is
                     ' not present.
                     RaiseEvent ImageChange()
                 Catch
+                    System.IO.File.Delete(NTmpFile)
                     GoogleMapsControl.Stop()
                     GC.Collect()
                     Application.DoEvents()
