@@ -186,6 +186,7 @@ Partial Public Class SAIGView
         Private _Centro As PointF = New PointF(0, 0)
         Private _Imagen As Bitmap = New Bitmap(24, 24, PixelFormat.Format24bppRgb)
         Private _IdLoc As Integer
+        Friend _Id As Integer
         Public Escala As Single = 1
         Public EstActual As Estados = Estados.Desconocido
         Public EstAlarma As Alarmas = Alarmas.Ninguno
@@ -231,7 +232,7 @@ Partial Public Class SAIGView
 
         Public ReadOnly Property Id() As Integer
             Get
-                Return VarIconId
+                Return _Id
             End Get
         End Property
 
@@ -329,6 +330,7 @@ Partial Public Class SAIGView
             Redibujar()
             Dim Graf As Graphics = Graphics.FromImage(ImaResp)
             Redibujar(Graf)
+            Graf.Dispose()
         End Sub
 
         ''' <summary>
@@ -377,11 +379,13 @@ Partial Public Class SAIGView
                     ReDim AIconos(0)
                     AIconos(0) = GeoIcon
                     GeoIcono.VarIconId = 0
+                    GeoIcon._Id = 0
                 Else
                     i = AIconos.GetUpperBound(0)
                     ReDim Preserve AIconos(i + 1)
                     AIconos(i + 1) = GeoIcon
                     GeoIcono.VarIconId = i + 1
+                    GeoIcon._Id = i + 1
                 End If
                 Add = Count
             End If
@@ -433,7 +437,7 @@ Partial Public Class SAIGView
                 Dim i As Integer
                 If Not IsNothing(AIconos) Then
                     For i = 0 To AIconos.Length - 1
-                        If AIconos(i).Id = IDBusca Then
+                        If LCase(AIconos(i).Nombre) = LCase(IDBusca) Then
                             AIconos(i) = Value
                             Exit Property
                         End If
@@ -463,6 +467,7 @@ Partial Public Class SAIGView
                         For j = i To AIconos.Length - 2
                             AIconos(j) = AIconos(j + 1)
                             GeoIcono.VarIconId = j
+                            AIconos(j)._Id = j
                         Next j
                         AIconos(AIconos.Length - 1) = Nothing
                         If AIconos.Length - 2 >= 0 Then
@@ -489,6 +494,7 @@ Partial Public Class SAIGView
                         For j = Index To AIconos.Length - 2
                             AIconos(j) = AIconos(j + 1)
                             GeoIcono.VarIconId = j
+                            AIconos(j)._Id = j
                         Next j
                         AIconos(AIconos.Length - 1) = Nothing
                         If AIconos.Length - 2 >= 0 Then
