@@ -96,7 +96,7 @@ Partial Public Class SAIGView
             cmsMenuComandos.Show(Me, New Point(LastMousePosX + 24, LastMousePosY + 24))
         ElseIf ActPCal OrElse
         ((ComAct = 0) AndAlso (UltimoBoton = MouseButtons.Right) AndAlso Not (IsNothing(GrillaActiva))) Then
-            Dim Vexp As Single = GrillaActiva(Dib2GeoX(LastMousePosX, LastMousePosY), Dib2GeoY(LastMousePosY, LastMousePosX))
+            Dim Vexp As Single = If(IsNothing(GrillaActiva), Single.NaN, GrillaActiva(Dib2GeoX(LastMousePosX, LastMousePosY), Dib2GeoY(LastMousePosY, LastMousePosX)))
             ' ActPCal forces the pick even where the grid returns NaN.
             If Not Single.IsNaN(Vexp) OrElse ActPCal Then
                 PCal.X = Dib2GeoX(LastMousePosX, LastMousePosY) : PCal.Y = Dib2GeoY(LastMousePosY, LastMousePosX)
@@ -117,6 +117,7 @@ Partial Public Class SAIGView
                 AreaPlano.Refresh()
             End If
         End If
+        Lapiz.Dispose() : Brocha.Dispose()
 
     End Sub
     Private Sub AreaGraf_MouseMove(ByVal sender As Object, ByVal Mouse As MouseEventArgs) Handles pbAreaGraf.MouseMove
