@@ -239,7 +239,11 @@ Partial Public Class SAIGView
                 ' The bitmap constructor rejects zero sizes, so a collapsed control keeps its old
                 ' image.
                 If AltoGraf > 0 And AnchoGraf > 0 Then
+                    Dim ImaAnt As Image = .Image
+                    If Not IsNothing(Graficos) Then Graficos.Dispose()
                     .Image = New Bitmap(AnchoGraf, AltoGraf, Imaging.PixelFormat.Format24bppRgb)
+                    ' After Close, ImaResp is this same image; Redibujar releases it then.
+                    If Not IsNothing(ImaAnt) AndAlso ImaAnt IsNot ImaResp Then ImaAnt.Dispose()
                     Graficos = Graphics.FromImage(.Image)
                     Graficos.Clear(.BackColor)
                 End If
@@ -260,7 +264,8 @@ Partial Public Class SAIGView
 
     Private Sub tmEvenInfo_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmEvenInfo.Tick
         ' The tooltip is dropped while a command is active or the pointer is outside the control.
-        If ComAct <> 0 Or LastMousePosX < 0 Or LastMousePosY < 0 Or LastMousePosX > pbAreaGraf.Width Or LastMousePosY > pbAreaGraf.Height Or MousePosition.X < Me.Left Or MousePosition.X > Me.Width + Me.Left Or MousePosition.Y < Me.Top Or MousePosition.Y > Me.Height + Me.Top Then ApagarMensaje() : Exit Sub
+        Dim PunCtl As Point = Me.PointToClient(MousePosition)
+        If ComAct <> 0 Or LastMousePosX < 0 Or LastMousePosY < 0 Or LastMousePosX > pbAreaGraf.Width Or LastMousePosY > pbAreaGraf.Height Or PunCtl.X < 0 Or PunCtl.X > Me.Width Or PunCtl.Y < 0 Or PunCtl.Y > Me.Height Then ApagarMensaje() : Exit Sub
         Static OldMouseX As Integer
         Static OldMouseY As Integer
         Static ConEven As Integer
