@@ -554,8 +554,8 @@ Partial Public Class SAIGView
         'for I
         '  R = Dis(Origen.X, Origen.Y, X,Y)
         '  A = Angulo((X-Origen.X), (Y-Origen.Y)) + Angle
-        '  X = R * Cos (A)
-        '  Y = R * Sin (A)
+        '  X = Origen.X + R * Cos (A)
+        '  Y = Origen.Y + R * Sin (A)
         'next
         Dim R As Single
         Dim A As Single
@@ -566,8 +566,8 @@ Partial Public Class SAIGView
                 ' them, not from the new .X. Angulo is in radians, as CalAngulo returns.
                 A = CalAngulo(Origen, Puntos(I1)) + Angulo
                 R = (((Puntos(I1).X - Origen.X) ^ 2 + (Puntos(I1).Y - Origen.Y) ^ 2)) ^ 0.5
-                .X = R * Math.Cos(A)
-                .Y = R * Math.Sin(A)
+                .X = Origen.X + R * Math.Cos(A)
+                .Y = Origen.Y + R * Math.Sin(A)
             End With
         Next
     End Sub
