@@ -133,6 +133,9 @@ Partial Public Class SAIGView
                 Graficos.Clear(AreaPlano.BackColor)
                 AreaPlano.Refresh()
 
+                ' Close leaves ImaResp on the live image itself, which must stay.
+                If ImaResp IsNot Nothing AndAlso ImaResp IsNot AreaPlano.Image Then ImaResp.Dispose()
+                If ImaResp2 IsNot Nothing Then ImaResp2.Dispose()
                 ImaResp = AreaPlano.Image.Clone
                 ImaResp2 = AreaPlano.Image.Clone
 
@@ -215,17 +218,19 @@ Partial Public Class SAIGView
 
 
                         Graficos.FillRectangle(BrsE, AreaPlano.ClientSize.Width - (2 * AncEsc + 23) - 2, AreaPlano.ClientSize.Height - 28 - widthChrFrom.Height, 2 * AncEsc + 22, 21 + widthChrFrom.Height)
-                        Graficos.DrawRectangle(New Pen(Color.Black), AreaPlano.ClientSize.Width - (2 * AncEsc + 23) - 2, AreaPlano.ClientSize.Height - 28 - widthChrFrom.Height, 2 * AncEsc + 22, 21 + widthChrFrom.Height)
+                        Graficos.DrawRectangle(Pens.Black, AreaPlano.ClientSize.Width - (2 * AncEsc + 23) - 2, AreaPlano.ClientSize.Height - 28 - widthChrFrom.Height, 2 * AncEsc + 22, 21 + widthChrFrom.Height)
 
-                        Graficos.DrawString(My.Resources.ContRes.ContSAIGTxt15, New Font("Arial", 7), BrsN, AreaPlano.ClientSize.Width - (2 * AncEsc + 23), AreaPlano.ClientSize.Height - 26 + 7)
+                        Using fontEsc As New Font("Arial", 7)
+                            Graficos.DrawString(My.Resources.ContRes.ContSAIGTxt15, fontEsc, BrsN, AreaPlano.ClientSize.Width - (2 * AncEsc + 23), AreaPlano.ClientSize.Height - 26 + 7)
+                        End Using
 
                         Graficos.FillRectangle(BrsN, AreaPlano.ClientSize.Width - (AncEsc + 20), AreaPlano.ClientSize.Height - 26, AncEsc, 6)
                         Graficos.FillRectangle(BrsE, AreaPlano.ClientSize.Width - (2 * AncEsc + 20), AreaPlano.ClientSize.Height - 26, AncEsc, 6)
 
-                        Graficos.DrawLine(New Pen(Color.Black), AreaPlano.ClientSize.Width - (AncEsc + 20), AreaPlano.ClientSize.Height - 26, AreaPlano.ClientSize.Width - (AncEsc + 20), AreaPlano.ClientSize.Height - 28)
-                        Graficos.DrawLine(New Pen(Color.Black), AreaPlano.ClientSize.Width - (2 * AncEsc + 20), AreaPlano.ClientSize.Height - 26, AreaPlano.ClientSize.Width - (2 * AncEsc + 20), AreaPlano.ClientSize.Height - 28)
-                        Graficos.DrawLine(New Pen(Color.Black), AreaPlano.ClientSize.Width - 20, AreaPlano.ClientSize.Height - 26, AreaPlano.ClientSize.Width - 20, AreaPlano.ClientSize.Height - 28)
-                        Graficos.DrawRectangle(New Pen(Color.Black), AreaPlano.ClientSize.Width - (2 * AncEsc + 20), AreaPlano.ClientSize.Height - 26, 2 * AncEsc, 6)
+                        Graficos.DrawLine(Pens.Black, AreaPlano.ClientSize.Width - (AncEsc + 20), AreaPlano.ClientSize.Height - 26, AreaPlano.ClientSize.Width - (AncEsc + 20), AreaPlano.ClientSize.Height - 28)
+                        Graficos.DrawLine(Pens.Black, AreaPlano.ClientSize.Width - (2 * AncEsc + 20), AreaPlano.ClientSize.Height - 26, AreaPlano.ClientSize.Width - (2 * AncEsc + 20), AreaPlano.ClientSize.Height - 28)
+                        Graficos.DrawLine(Pens.Black, AreaPlano.ClientSize.Width - 20, AreaPlano.ClientSize.Height - 26, AreaPlano.ClientSize.Width - 20, AreaPlano.ClientSize.Height - 28)
+                        Graficos.DrawRectangle(Pens.Black, AreaPlano.ClientSize.Width - (2 * AncEsc + 20), AreaPlano.ClientSize.Height - 26, 2 * AncEsc, 6)
 
 
                         PosNivG = Math.Pow(10, IAncEsc) * zoomSteps(I)
@@ -262,7 +267,9 @@ Partial Public Class SAIGView
         AreaPlano.Refresh()
         ' The snapshots are taken after layers and scale bar but before the crosshair. Painting
         ' ImaResp back in DibujarVentana therefore erases the crosshair and any earlier selection
-        ' box.
+        ' box. Close leaves ImaResp on the live image itself, which is not disposed.
+        If ImaResp IsNot Nothing AndAlso ImaResp IsNot AreaPlano.Image Then ImaResp.Dispose()
+        If ImaResp2 IsNot Nothing Then ImaResp2.Dispose()
         ImaResp = AreaPlano.Image.Clone
         ImaResp2 = AreaPlano.Image.Clone
         DibPunCal()
@@ -309,6 +316,10 @@ Partial Public Class SAIGView
         RaiseEvent Redibujado()
 
         DIB_SHAPES = False
+
+        BrsE.Dispose()
+        BrsN.Dispose()
+        font.Dispose()
 
     End Sub
 
