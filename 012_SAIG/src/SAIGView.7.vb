@@ -65,9 +65,9 @@ Partial Public Class SAIGView
         CoordY = YBase
         If DisY > 0 Then CoordY = LastMousePosY
         DisY = Abs(DisY)
-        ' A purely horizontal or vertical drag gives an empty bounding rectangle, and the screen
-        ' is left as it was.
-        If DisX = 0 Or DisY = 0 Then Exit Sub
+        ' A drag that ends on the click point itself gives an empty bounding rectangle, and the
+        ' screen is left as it was.
+        If DisX = 0 And DisY = 0 Then Exit Sub
         Area = New Rectangle(CoordX, CoordY, DisX, DisY)
         If Not (ImaResp Is Nothing) Then
             ' Repainting the stored image first erases the previous measuring line before the new
@@ -110,7 +110,9 @@ Partial Public Class SAIGView
         Rec.Height = DibLab.Height
         ' The label is filled with the background colour so the line and the map underneath do not
         ' run through the text.
-        Graficos.FillRectangle(New SolidBrush(Me.pbAreaGraf.BackColor), Rec)
+        Using FondoBrush As New SolidBrush(Me.pbAreaGraf.BackColor)
+            Graficos.FillRectangle(FondoBrush, Rec)
+        End Using
         Graficos.DrawString(DisStr, Me.pbAreaGraf.Font, Brushes.Black, Rec.X, Rec.Y)
 
         ' The dirty rectangle is grown by the pen width plus 20 pixels on each side. This covers
@@ -214,7 +216,7 @@ Partial Public Class SAIGView
     ''' </summary>
     Protected Shared Sub CronosActual(Optional ByVal RedAhora As Boolean = False)
 
-        If DateAndTime.Timer - au > 1 Or RedAhora Then
+        If DateAndTime.Timer - au > 1 Or DateAndTime.Timer < au Or RedAhora Then
             AreaPlano.Refresh()
             Application.DoEvents()
             au = DateAndTime.Timer
@@ -345,12 +347,12 @@ Partial Public Class SAIGView
                     Area2.Height = Area.Height
                     Area2.Width = Area.Width
                     Grap.DrawImage(Grl.GrillPal.Imagen, Area, Area2, GraphicsUnit.Pixel)
-                    Grap.DrawRectangle(New Pen(Color.Black), Area)
+                    Grap.DrawRectangle(Pens.Black, Area)
                 End If
                 For I As Integer = 0 To Capas.Count
                     If Capas(I).PalCOLOR.Visible Then
-                        Area.X = Capas(I).PalCOLOR.Left + pbAreaGraf.Left
-                        Area.Y = Capas(I).PalCOLOR.Top + pbAreaGraf.Top
+                        Area.X = Capas(I).PalCOLOR.Left
+                        Area.Y = Capas(I).PalCOLOR.Top
                         Area.Height = Capas(I).PalCOLOR.Height
                         Area.Width = Capas(I).PalCOLOR.Width
                         Area2.X = 0
@@ -358,10 +360,13 @@ Partial Public Class SAIGView
                         Area2.Height = Area.Height
                         Area2.Width = Area.Width
                         Grap.DrawImage(Capas(I).PalCOLOR.Imagen, Area, Area2, GraphicsUnit.Pixel)
-                        Grap.DrawRectangle(New Pen(Color.Black), Area)
+                        Grap.DrawRectangle(Pens.Black, Area)
                     End If
                 Next
             End If
+            Grap.Dispose()
+            Img.Dispose()
+            bpt.Dispose()
             Return ImaRes
         End Get
         Set(ByVal Valor As Image)
@@ -439,7 +444,7 @@ Partial Public Class SAIGView
                 Area2.Height = Area.Height
                 Area2.Width = Area.Width
                 Grap.DrawImage(Grl.GrillPal.Imagen, Area, Area2, GraphicsUnit.Pixel)
-                Grap.DrawRectangle(New Pen(Color.Black), Area)
+                Grap.DrawRectangle(Pens.Black, Area)
             End If
             For I As Integer = 0 To Capas.Count
                 If Capas(I).PalCOLOR.Visible Then
@@ -452,7 +457,7 @@ Partial Public Class SAIGView
                     Area2.Height = Area.Height
                     Area2.Width = Area.Width
                     Grap.DrawImage(Capas(I).PalCOLOR.Imagen, Area, Area2, GraphicsUnit.Pixel)
-                    Grap.DrawRectangle(New Pen(Color.Black), Area)
+                    Grap.DrawRectangle(Pens.Black, Area)
                 End If
                 If Capas(I).PalESCALA.Visible Then
                     Area.X = Capas(I).PalESCALA.Left + pbAreaGraf.Left
@@ -464,7 +469,7 @@ Partial Public Class SAIGView
                     Area2.Height = Area.Height
                     Area2.Width = Area.Width
                     Grap.DrawImage(Capas(I).PalESCALA.Imagen, Area, Area2, GraphicsUnit.Pixel)
-                    Grap.DrawRectangle(New Pen(Color.Black), Area)
+                    Grap.DrawRectangle(Pens.Black, Area)
                 End If
             Next
             If EXPAer And Not IsNothing(VistaAerea) Then
@@ -492,7 +497,7 @@ Partial Public Class SAIGView
                 Area.X = ImaRes.Width - Area.Width - pbAreaGraf.Left - 5
                 Area.Y = pbAreaGraf.Top + 5
                 Grap.DrawImage(VistaAerea.Imagen, Area)
-                Grap.DrawRectangle(New Pen(Color.Black), Area)
+                Grap.DrawRectangle(Pens.Black, Area)
             End If
             'Generamos la marca de agua
             Dim WaterFont As New Font("Arial", 12, FontStyle.Bold)
@@ -518,10 +523,14 @@ Partial Public Class SAIGView
                 Grap.FillEllipse(psb, DibX - 2, DibY - 2, 4, 4)
                 Grap.DrawEllipse(bpt, DibX - 2, DibY - 2, 4, 4)
             End If
-            ' Only the local pen and brush are disposed. The returned bitmap stays with the
+            ' The local drawing objects are disposed. The returned bitmap stays with the
             ' caller.
             bpt.Dispose()
             psb.Dispose()
+            WaterFont.Dispose()
+            drawBrush.Dispose()
+            Grap.Dispose()
+            Img.Dispose()
             Return ImaRes
         End Get
     End Property
