@@ -74,6 +74,8 @@ Partial Public Class SAIGView
                     GrafAereo.Clear(ControlGraf.BackColor)
                 End If
                 CrearVisAerea()
+                MenuConVis = New ContextMenuStrip
+                MenuConVis.ImageList = Iconos
             End If
         End Sub
 
@@ -170,7 +172,7 @@ Partial Public Class SAIGView
             Dim VisPalEsc() As Boolean
 
             ' ImaResp is cloned here and reassigned at the end, so whatever the redraw leaves in
-            ' it does not survive this pass.
+            ' it does not survive this pass and is disposed then.
             If Not IsNothing(SAIGView.ImaResp) Then
                 ImaResp2 = SAIGView.ImaResp.Clone
                 activarREDIBorig = SAIGView.ActivarREDIB
@@ -222,6 +224,7 @@ Partial Public Class SAIGView
                 SAIGView.Redibujar(False, False, False, False, False)
                 ' PlanoAereo is the overview without the visible-area highlight; DibAreaVis starts
                 ' from it on every call.
+                If Not IsNothing(PlanoAereo) Then PlanoAereo.Dispose()
                 PlanoAereo = ControlGraf.Image.Clone
                 SAIGView.CancelUndo = False
 
@@ -254,6 +257,7 @@ Partial Public Class SAIGView
                 SAIGView.ActivarREDIB = activarREDIBorig
                 SAIGView.LastMousePosX = LastMousePosXorig
                 SAIGView.LastMousePosY = LastMousePosYorig
+                If SAIGView.ImaResp IsNot SAIGView.AreaPlano.Image Then SAIGView.ImaResp.Dispose()
                 SAIGView.ImaResp = ImaResp2
                 ImaResp2 = Nothing
                 SAIGView.CancelarUndo = False
@@ -334,6 +338,7 @@ Partial Public Class SAIGView
 
                         ' The coordinate strip is refilled in white, which clears the pointer text
                         ' until the next mouse move.
+                        ABrush.Dispose()
                         ABrush = New SolidBrush(Color.FromArgb(255, 255, 255))
                         RectAux = New Rectangle(0, AltGraf, AncGraf, 10)
                         GrafAereo.FillRectangle(ABrush, RectAux)
@@ -362,11 +367,11 @@ Partial Public Class SAIGView
                 Return ControlGraf
             End Get
             Set(ByVal Value As PictureBox)
+                ControlGraf = Value
                 AltGraf = ControlGraf.ClientSize.Height - 10
                 AncGraf = ControlGraf.ClientSize.Width
-                ControlGraf = Value
                 If (AltGraf > 0) And (AncGraf > 0) Then
-                    ControlGraf.Image = New Bitmap(AncGraf, AltGraf, Imaging.PixelFormat.Format24bppRgb)
+                    ControlGraf.Image = New Bitmap(AncGraf, AltGraf + 10, Imaging.PixelFormat.Format24bppRgb)
                     GrafAereo = Graphics.FromImage(ControlGraf.Image)
                     GrafAereo.Clear(ControlGraf.BackColor)
                 End If
@@ -460,10 +465,10 @@ Partial Public Class SAIGView
                     ' The text is centred vertically in the 10-pixel strip below the drawing area.
                     GrafAereo.DrawString(NomEstez, ControlGraf.Font, ABrush, 0, AltGraf + (10 - Dimension.Height) / 2)
                     ControlGraf.Refresh()
-                    ABrush.Dispose()
-                    ResetBrush.Dispose()
                 End If
             End If
+            ABrush.Dispose()
+            ResetBrush.Dispose()
         End Sub
 
         ''' <summary>
