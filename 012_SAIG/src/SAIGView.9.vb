@@ -49,12 +49,17 @@ Partial Public Class SAIGView
             ' Bitmap rejects a zero or negative size, so a collapsed control keeps its old image.
             ' CrearVisAerea still runs either way.
             If AltGraf > 0 And AncGraf > 0 Then
+                Dim ImgAnt As Image = ControlGraf.Image
                 ControlGraf.Image = New Bitmap(AncGraf, AltGraf + 10, PixelFormat.Format24bppRgb)
 
                 ' The old Graphics draws on the replaced image, so it is released before a new one
                 ' is bound to the new bitmap.
                 If Not IsNothing(GrafAereo) Then
                     GrafAereo.Dispose()
+                End If
+
+                If Not IsNothing(ImgAnt) Then
+                    ImgAnt.Dispose()
                 End If
 
                 GrafAereo = Graphics.FromImage(ControlGraf.Image)
@@ -388,7 +393,7 @@ Partial Public Class SAIGView
                 Cap = Valor
                 ' A font is taken from the layer only when none is set, so an explicit font
                 ' survives a layer change.
-                If IsNothing(Fuen) Then Fuen = Cap.Fuente
+                If IsNothing(Fuen) AndAlso Not IsNothing(Cap) Then Fuen = Cap.Fuente
                 CamCONF = True
             End Set
         End Property
