@@ -553,6 +553,7 @@ Partial Public Class SAIGView
             Catch ex As Exception
             End Try
         Next
+        Conexion.Dispose()
         Return ""
     End Function
 
@@ -574,11 +575,11 @@ Partial Public Class SAIGView
         CapObjs.Nombre = "Objetos adicionales"
         ' These cursors load as embedded resources located by this type's namespace; a missing or
         ' renamed resource makes the constructor throw.
-        CurVacio = New Cursor(Me.GetType, "Vacio.cur")
-        CurZoom = New Cursor(Me.GetType, "ZoomDina2.cur")
-        CurZoom2 = New Cursor(Me.GetType, "ZoomDina.cur")
-        MovVen = New Cursor(Me.GetType, "MoverVentana.cur")
-        MovVen2 = New Cursor(Me.GetType, "MoverVentana2.cur")
+        If CurVacio Is Nothing Then CurVacio = New Cursor(Me.GetType, "Vacio.cur")
+        If CurZoom Is Nothing Then CurZoom = New Cursor(Me.GetType, "ZoomDina2.cur")
+        If CurZoom2 Is Nothing Then CurZoom2 = New Cursor(Me.GetType, "ZoomDina.cur")
+        If MovVen Is Nothing Then MovVen = New Cursor(Me.GetType, "MoverVentana.cur")
+        If MovVen2 Is Nothing Then MovVen2 = New Cursor(Me.GetType, "MoverVentana2.cur")
         ' Image indices 0 to 12 follow the SetKeyName order in InitializeComponent. Reordering
         ' that image list changes which icon each menu item shows. Indices 13 to 16 are not used
         ' here.
