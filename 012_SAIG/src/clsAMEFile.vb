@@ -350,6 +350,8 @@ Public Class clsAMEFile
 
     Private Sub Leyendo()
         LecFin = False
+        LecOK = False
+        Close()
 
         'Lee el archivo objeto
         Try
