@@ -102,6 +102,9 @@ Public Class SAIGTests
         SAIGView.Redibujar()
         ' The top right node holds 8, the top of range 8 (7.11..8)
         Assert.Equal(Gri.Paleta.Brocha(8).Color.ToArgb, Pixel(39, 19).ToArgb)
+        ' A point takes the value of its nearest node.
+        Assert.Equal(8, Gri(40, 20))
+        Assert.Equal(0, Gri(8, 2))
     End Sub
 
     ' The view saved to a project file and opened again: the shapefile layer comes back with its

@@ -225,9 +225,9 @@ Public Class clsGRDFile
                 rpx = (PunX - MinGRDX) / PasoX
                 rpy = (PunY - MinGRDY) / PasoY
 
-                ' Rounds up to the next whole index, and an exact index is kept.
-                If Fix(rpx) < rpx Then cx = Fix(rpx) + 1 Else cx = Fix(rpx)
-                If Fix(rpy) < rpy Then cy = Fix(rpy) + 1 Else cy = Fix(rpy)
+                ' Rounds down to the whole index below, and an exact index is kept.
+                cx = Fix(rpx)
+                cy = Fix(rpy)
 
                 ' Clamped so the +1 candidates never pass the last index NumFil or NumCol.
                 If cy >= NumFil Then cy = NumFil - 1
@@ -258,8 +258,8 @@ Public Class clsGRDFile
                 IdBin = FreeFile()
                 FileOpen(IdBin, NomFile, OpenMode.Binary)
                 I = Len(ValLeido)
-                ' A Single is 4 bytes, so cxb=2, cyb=1, NumCol=9 seeks to 57+(2+9)*4=101.
-                I = 57 + (cxb + cyb * NumCol) * I
+                ' A Single is 4 bytes, so cxb=2, cyb=1, NumCol=9 seeks to 57+(2+10)*4=105.
+                I = 57 + (cxb + cyb * (NumCol + 1)) * I
 
                 Seek(IdBin, I)
 
