@@ -28,6 +28,10 @@ Public Class SAIGTests
         Assert.Equal(2, Pun.CapCirculos.Count)
         Assert.Equal(-1, Pun.CapPoliLineas.Count)
         Assert.Equal(9, Pun.LMaxY)
+        Dim Tri As New SAIGView.Capa(Shapefile(IO.Path.Combine(Dir, "triangulo"), ShapeRecord.ShapeTypes.Polygon,
+                                                   {({New PointType(0, 0, 0), New PointType(0, 10, 0), New PointType(10, 0, 0), New PointType(0, 0, 0)})}))
+        Assert.True(Tri.ShapeAsoc.PuntoDentro(0, New PointF(2, 2)))
+        Assert.False(Tri.ShapeAsoc.PuntoDentro(0, New PointF(6, 6)))
     End Sub
 
     ' Redibujar fills each polygon with the layer's colour; a zoom onto the second square moves

@@ -377,9 +377,9 @@ Public Class clsShapeFile
                     If PCen.Y > Math.Min(P0.Y, ArrP(tot).Y) Then
                         If PCen.Y <= Math.Max(P0.Y, ArrP(tot).Y) Then
                             If PCen.X <= Math.Max(P0.X, ArrP(tot).X) Then
-                                If PCen.Y <> ArrP(tot).Y Then
-                                    Rx = (PCen.Y - PCen.Y) * (ArrP(I - ptIni).X - PCen.X) / (ArrP(tot).Y - PCen.Y) + PCen.X
-                                    If PCen.X = ArrP(tot).X Or PCen.X <= Rx Then
+                                If P0.Y <> ArrP(tot).Y Then
+                                    Rx = (PCen.Y - P0.Y) * (ArrP(tot).X - P0.X) / (ArrP(tot).Y - P0.Y) + P0.X
+                                    If P0.X = ArrP(tot).X Or PCen.X <= Rx Then
                                         NumCortes += 1
                                     End If
                                 End If
@@ -494,6 +494,7 @@ SiguientePunto:
         ' Rebinds the attribute table to another DBF; the data folder becomes the provider's Data
         ' Source and the file's base name the table name.
         If Not ArchivoExiste(BaseDatos) Then Return False
+        Dim ArcPedido As String = BaseDatos
 
         If Not IsNothing(SQLComan) Then SQLComan.Dispose()
         If Not IsNothing(BaseCon) Then BaseCon.Dispose()
@@ -526,6 +527,8 @@ SiguientePunto:
             BaseCon.ConnectionString = BaseDatos
             BaseCon.Open()
             SQLComan.Connection = BaseCon
+            AdaDATOS = New OleDbDataAdapter("SELECT * FROM [" & NomDBF & "]", BaseCon)
+            SetDATOS = New DataSet
 
             ' Resets the row filter, which loads the table if it is not loaded yet; any exception
             ' falls to the Catch below.
@@ -534,7 +537,7 @@ SiguientePunto:
             ' On failure the DBF named after the shape file is tried instead, and False is still
             ' returned.
             Dim ID As String = Mid(NomArc, 1, Len(NomArc) - 3) & "dbf"
-            If UCase(ID) <> UCase(BaseDatos) Then Call OrigenDatos(ID)
+            If UCase(ID) <> UCase(ArcPedido) Then Call OrigenDatos(ID)
             Return False
         End Try
 
@@ -587,10 +590,18 @@ SiguientePunto:
 
         SETDA = New DataSet
         SETDA.Clear()
-        ADAP.Fill(SETDA, Base)
+        Try
+            ADAP.Fill(SETDA, Base)
+        Catch
+            SETDA.Dispose()
+            ADAP.Dispose()
+            CONTA.Close()
+            CONTA.Dispose()
+            Throw
+        End Try
 
-        ' New columns start at the old column count, so column j takes source column j - NUMERO +
-        ' ColIni; with 5 columns and ColIni 1, column 5 takes source column 1.
+        ' New columns start at the old column count, and column j takes the source column named as
+        ' it is without Sufijo, so a column skipped as already present shifts no other.
         NUMERO = SetDATOS.Tables(0).Columns.Count
 
         If SETDA.Tables(0).Columns.Count > 0 Then
@@ -617,7 +628,7 @@ SiguientePunto:
                 If H > SETDA.Tables(0).Rows.Count - 1 Then Exit For
                 FILA.BeginEdit()
                 For j = NUMERO To SetDATOS.Tables(0).Columns.Count - 1
-                    FILA(j) = SETDA.Tables(0).Rows(H)(j - NUMERO + ColIni)
+                    FILA(j) = SETDA.Tables(0).Rows(H)(Mid(SetDATOS.Tables(0).Columns(j).ColumnName, 1, Len(SetDATOS.Tables(0).Columns(j).ColumnName) - Len(Sufijo)))
                 Next j
                 FILA.EndEdit()
                 H += 1
@@ -757,6 +768,7 @@ SiguientePunto:
             If (NumShape > TotalShxShape) Then
                 TotalShxShape = TotalShxShape + 1.2 * NumShape
                 ReDim Preserve PosShape(1, TotalShxShape)
+                AmpliarIndMaxMin(TotalShxShape)
             End If
 
             Puntero = Lector.ReadBytes(4)
@@ -876,7 +888,7 @@ SiguientePunto:
         Dim HiloActual As Threading.Thread = Threading.Thread.CurrentThread
         HiloActual.Priority = Threading.ThreadPriority.AboveNormal
 
-        If Not ArchivoExiste(FileShape) Then Return False
+        If Not ArchivoExiste(FileShape) Then HiloActual.Priority = Threading.ThreadPriority.Normal : Return False
 
         RaiseEvent Avance(0)
 
@@ -897,7 +909,11 @@ SiguientePunto:
         'Bytes 1-4 del file Header and los leemos
         Puntero = Lector.ReadBytes(4)
         'Descartamos Tipo_GLOBAL de Archivo: Si es diferente de 9994, se sale
-        If Me.IntBIG2IntLIT(Puntero) <> 9994 Then Return False
+        If Me.IntBIG2IntLIT(Puntero) <> 9994 Then
+            Me.Close()
+            HiloActual.Priority = Threading.ThreadPriority.Normal
+            Return False
+        End If
 
         'Leemos del Byte 5 al 24 y los descartamos
 
@@ -909,7 +925,11 @@ SiguientePunto:
         LongARC = Me.IntBIG2IntLIT(Puntero)
 
         'Leemos dos next integers, shape version and the shape Tipo_GLOBAL.
-        If Lector.ReadInt32 <> 1000 Then Return False
+        If Lector.ReadInt32 <> 1000 Then
+            Me.Close()
+            HiloActual.Priority = Threading.ThreadPriority.Normal
+            Return False
+        End If
         Tipo_GLOBAL = Lector.ReadInt32
 
 
@@ -958,6 +978,7 @@ SiguientePunto:
             If (NumShape > lngCounter) Then
                 lngCounter = lngCounter + 1.2 * NumShape
                 ReDim Preserve PosShape(1, lngCounter)
+                AmpliarIndMaxMin(CInt(lngCounter))
                 With Capa
                     If Tipo_GLOBAL = TipoShape.Point Or Tipo_GLOBAL = TipoShape.PointM Or Tipo_GLOBAL = TipoShape.PointZ Then
                         .CapCirculos.Dimensionar(lngCounter)
@@ -1078,6 +1099,15 @@ SiguientePunto:
     Private Function WGS84toGoogleLon(Lon As Double) As Double
         Return 1
     End Function
+
+    Private Sub AmpliarIndMaxMin(ByVal UltInd As Integer)
+        Dim Ini As Integer = IndMaxMinShape.Length
+        Dim K As Integer
+        ReDim Preserve IndMaxMinShape(UltInd)
+        For K = Ini To UltInd
+            IndMaxMinShape(K) = -1
+        Next K
+    End Sub
 
     '************************************************************************************
     'Descripción: Instruye para que el objeto vuelva a recargar la tabla DBF asociada
@@ -1255,8 +1285,11 @@ SiguientePunto:
                 PMax.X = CSng(Lector.ReadDouble)         'MaxX: 8 bytes
                 PMax.Y = CSng(Lector.ReadDouble)         'MaxY: 8 bytes
 
-                'Partes (contornos)
-                Lector.ReadInt32()            'TotPartes: 4 bytes
+                'Partes (contornos); un MultiPoint no las tiene
+                If lngCounter <> TipoShape.MultiPoint And lngCounter <> TipoShape.MultiPointZ _
+                   And lngCounter <> TipoShape.MultiPointM Then
+                    Lector.ReadInt32()            'TotPartes: 4 bytes
+                End If
                 'Leemos el total de puntos del contorno
                 TotalPun = Lector.ReadInt32 - 1 'TotPuntos: 4 bytes
             End If
@@ -1417,10 +1450,9 @@ SiguientePunto:
                 Next lngCounter
 
                 ntotP = Me.Lector.ReadInt32 - 1
-                ntotP = Me.Lector.ReadInt32
 
                 'Los puntos tienen que caber en la longitud del registro
-                If ntotP < -1 OrElse 44L + 16L * (ntotP + 1) > Me.PosShape(1, Ind) * 2 Then
+                If ntotP < -1 OrElse 40L + 16L * (ntotP + 1) > Me.PosShape(1, Ind) * 2 Then
                     Partes = New Integer() {}
                     Return TipoShape.Null_Shape
                 End If
@@ -1513,13 +1545,12 @@ SeguirBusque2:
                 End If
             Next
             If I <= SetDATOS.Tables(0).Columns.Count - 1 Then
-                TEXT = NomIdCOL & CARADIVAL(J)
+                TEXT = NomIdVIS & CARADIVAL(J)
                 J += 1
                 If J > 50 Then
                     J = 0
                     NomIdVIS = TEXT
                 End If
-                J += 1
                 GoTo SeguirBusque2
             End If
             NomIdVIS = TEXT
