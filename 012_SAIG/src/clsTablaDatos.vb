@@ -256,9 +256,9 @@ Public Class clsTablaDatos
                             If PCen.Y <= Math.Max(Pb.Y, puntos(i).Y) Then
                                 If PCen.X <= Math.Max(Pb.X, puntos(i).X) Then
                                     'ya se determina si es un punto por encima y a la derecha, lo normal es que lo pase
-                                    If PCen.Y <> puntos(i).Y Then  'Pc almacena el punto donde se intersecta la recta
-                                        cx = (PCen.Y - PCen.Y) * (puntos(j - ii1).X - PCen.X) / (puntos(i).Y - PCen.Y) + PCen.X
-                                        If PCen.X = puntos(i).X Or PCen.X <= cx Then Num += 1
+                                    If Pb.Y <> puntos(i).Y Then  'Pc almacena el punto donde se intersecta la recta
+                                        cx = (PCen.Y - Pb.Y) * (puntos(i).X - Pb.X) / (puntos(i).Y - Pb.Y) + Pb.X
+                                        If Pb.X = puntos(i).X Or PCen.X <= cx Then Num += 1
                                     End If
                                 End If  'ok decide si esta o no enclosure del mismo lado
                             End If  'ok decide si esta o no enclosure
@@ -337,7 +337,7 @@ Public Class clsTablaDatos
         Close()
     End Sub
     Public Function OrigenDatos(BaseDatos As String) As Boolean
-        Dim NomBAK As String
+        Dim NomBAK As String, NomOrg As String = BaseDatos
         If Not ArchivoExiste(BaseDatos) Then Return False
         'Cerrar recurso de tablas
         If Not IsNothing(SQLComan) Then SQLComan.Dispose()
@@ -368,14 +368,17 @@ Public Class clsTablaDatos
                         ";Extended Properties=dBASE IV;User ID=Admin;Password= "
             BaseCon.Close() : BaseCon.ConnectionString = BaseDatos : BaseCon.Open()
             SQLComan.Connection = BaseCon
+            AdaDATOS = New OleDbDataAdapter("SELECT * FROM [" & NomDBF & "]", BaseCon)
+            SetDATOS = New DataSet
             AplicarFILTRO()
         Catch
             ' If the connection fails, the DBF beside the shape file is tried instead.
             NomBAK = Mid(NomArc, 1, Len(NomArc) - 3) & "dbf"
-            If UCase(NomBAK) <> UCase(BaseDatos) Then OrigenDatos(NomBAK)
+            If UCase(NomBAK) <> UCase(NomOrg) Then OrigenDatos(NomBAK)
             Return False
         End Try
         RaiseEvent CambioOrigen()
+        Return True
     End Function
     ''' <summary>Une la tabla de datos con una que se le pasa, evita que se repitan las columnas de datos en sentido contrario</summary>
     ''' <param name="BaseDatos">Es el directorio de los datos por pegar</param>
@@ -396,14 +399,19 @@ Public Class clsTablaDatos
         NomArch = NombreRAIZ(NombreFILE(BaseDatos))   'Obten el nombre del archivo.dbf origen 
 
         ConOle = New OleDbConnection
-        Conex = """" & NomBase & """"
-        Conex = "Provider=" & BaseMotor & ";Data Source=" & Conex & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
-        ConOle.Close() : ConOle.ConnectionString = Conex : ConOle.Open()
-        Adaptad = New OleDbDataAdapter("SELECT * FROM [" & NomArch & "]", ConOle)
+        Try
+            Conex = """" & NomBase & """"
+            Conex = "Provider=" & BaseMotor & ";Data Source=" & Conex & ";Extended Properties=dBASE IV;User ID=Admin;Password= "
+            ConOle.Close() : ConOle.ConnectionString = Conex : ConOle.Open()
+            Adaptad = New OleDbDataAdapter("SELECT * FROM [" & NomArch & "]", ConOle)
 
-        BaseSEC = New DataSet
-        BaseSEC.Clear()
-        Adaptad.Fill(BaseSEC, NomArch)
+            BaseSEC = New DataSet
+            BaseSEC.Clear()
+            Adaptad.Fill(BaseSEC, NomArch)
+        Catch
+            ConOle.Close() : ConOle.Dispose()
+            Throw
+        End Try
 
         ' ColNom marks the first column that the join appends.
         ColNom = SetDATOS.Tables(0).Columns.Count
@@ -432,7 +440,7 @@ Public Class clsTablaDatos
                 If i > BaseSEC.Tables(0).Rows.Count - 1 Then Exit For
                 RowA.BeginEdit()
                 For j = ColNom To SetDATOS.Tables(0).Columns.Count - 1
-                    RowA(j) = BaseSEC.Tables(0).Rows(i)(j - ColNom + ColIni)
+                    RowA(j) = BaseSEC.Tables(0).Rows(i)(Mid(SetDATOS.Tables(0).Columns(j).ColumnName, 1, Len(SetDATOS.Tables(0).Columns(j).ColumnName) - Len(Sufijo)))
                 Next
                 RowA.EndEdit()
                 i += 1
@@ -676,7 +684,7 @@ Public Class clsTablaDatos
             Next
             ' A line is marked closed when its first and last vertices are within 0.0001 in
             ' both X and Y.
-            If Math.Abs(Capa.CapPoliLineas(i)(0).X - Capa.CapPoliLineas(i)(Capa.CapPoliLineas(i).TotalPuntos).X) < 0.0001 Then
+            If Tipo_GLOBAL = TipoShape.Polygon AndAlso Math.Abs(Capa.CapPoliLineas(i)(0).X - Capa.CapPoliLineas(i)(Capa.CapPoliLineas(i).TotalPuntos).X) < 0.0001 Then
                 If Math.Abs(Capa.CapPoliLineas(i)(0).Y - Capa.CapPoliLineas(i)(Capa.CapPoliLineas(i).TotalPuntos).Y) < 0.0001 Then
                     Capa.CapPoliLineas(i).Cerrado = True
                 End If
@@ -820,9 +828,13 @@ Public Class clsTablaDatos
         Else
             PMin.X = Lector.ReadDouble : PMin.Y = Lector.ReadDouble
             PMax.X = Lector.ReadDouble : PMax.Y = Lector.ReadDouble
-            ' The part count is skipped. TotalPun becomes the last zero-based point index, and
-            ' points report 0.
-            Lector.ReadInt32() : TotalPun = Lector.ReadInt32()
+            ' The part count, when present, is skipped. TotalPun becomes the last zero-based
+            ' point index, and points report 0.
+            If MaxMinSHAPE = TipoShape.MultiPoint Or MaxMinSHAPE = TipoShape.MultiPointZ Or MaxMinSHAPE = TipoShape.MultiPointM Then
+                TotalPun = Lector.ReadInt32()
+            Else
+                Lector.ReadInt32() : TotalPun = Lector.ReadInt32()
+            End If
             TotalPun = TotalPun - 1
         End If
         '*****************************************************************************************
@@ -1014,9 +1026,8 @@ Public Class clsTablaDatos
                 If UCase(SetDATOS.Tables(0).Columns(x).ColumnName) = UCase(Etiqueta) Then Exit For
             Next
             If x > SetDATOS.Tables(0).Columns.Count - 1 Then Exit Do
-            Etiqueta = NomIdCOL & CARADIVAL(cont) : cont += 1
+            Etiqueta = NomIdVIS & CARADIVAL(cont) : cont += 1
             If cont > 50 Then cont = 0 : NomIdVIS = Etiqueta
-            cont += 1
         Loop : NomIdVIS = Etiqueta
         'Si el proceso $$$ llego aca $$ esque ya encontro una con el nombre $$$ crealo entonces 
         Col = New DataColumn(NomIdVIS)    'Cree un nuevo objeto pero no lo empiece a usar ''' 
