@@ -179,6 +179,7 @@ Partial Public Class frmPrincipal
         With New frmConfCAL
             .ContHOJA = If(sender Is mnuEXPAme, 4, 2)
             .ShowDialog(Me)
+            .Dispose()
         End With
         WinLibre()
     End Sub
