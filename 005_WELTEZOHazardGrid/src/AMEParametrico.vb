@@ -328,6 +328,7 @@ Public Class AMEParametrico
 
         ' Loads scenario 1 so that the default header property Me(i, j) has a scenario to
         ' refer to right after opening.
+        mvarCurrentScenarioNumber = 0
         ReadScenario(1)
 
         mvarRandomType = TipoDistribucion.Lognormal
