@@ -106,6 +106,7 @@ Partial Public Class SAIGView
                             If Sel = TipoSelección.Side Then
                                 DibP = LapSelec
                                 DibLap = True
+                                DibBr = Dib
                             ElseIf Sel = TipoSelección.Background Then
                                 DibFondo = True
                                 DibBr = BrocSelec
