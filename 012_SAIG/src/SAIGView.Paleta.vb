@@ -171,7 +171,9 @@ Partial Public Class SAIGView
                 G1.DrawString(Format(Rango(i), FRM), Fuen, Brushes.Black, 24, Y + (AltRan - AltTit) / 2)
             Next
             G1.Dispose()
+            Dim ImgAnt As Image = BorPal.Image
             BorPal.Image = Bit1
+            If Not IsNothing(ImgAnt) Then ImgAnt.Dispose()
             BorPal.Refresh()
         End Sub
 
