@@ -978,7 +978,7 @@ SiguientePunto:
             If (NumShape > lngCounter) Then
                 lngCounter = lngCounter + 1.2 * NumShape
                 ReDim Preserve PosShape(1, lngCounter)
-                AmpliarIndMaxMin(CInt(lngCounter))
+                AmpliarIndMaxMin(lngCounter)
                 With Capa
                     If Tipo_GLOBAL = TipoShape.Point Or Tipo_GLOBAL = TipoShape.PointM Or Tipo_GLOBAL = TipoShape.PointZ Then
                         .CapCirculos.Dimensionar(lngCounter)
