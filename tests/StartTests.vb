@@ -109,9 +109,14 @@ Public Class StartTests
             F.LoadFiles({Grd})
             Dim Conf As New frmVenConf With {.ObjEdit = SAIGView.Grillas(0)}
             Dim Varios As New frmObjMul With {.ObjAsoc = {New Objeto, New Objeto}, .IntObj = 1}
-            Dim Pantallas As Form() = {New frmConfCAL, Conf, New frmResultados, New frmExpVul, New frmAniAME,
-                New frmCalCam, New frmEscCal, Varios, New frmFecha, New frmVenHerr, New frmMetEdit, New FrmLicencia, New frmRunCAPRA}
-            For Each P As Form In Pantallas
+            ' Each screen is made just before it opens: the run window starts its calculation 1.5 s
+            ' after it is made.
+            Dim Pantallas As Func(Of Form)() = {Function() New frmConfCAL, Function() Conf, Function() New frmResultados,
+                Function() New frmExpVul, Function() New frmAniAME, Function() New frmCalCam, Function() New frmEscCal,
+                Function() Varios, Function() New frmFecha, Function() New frmVenHerr, Function() New frmMetEdit,
+                Function() New FrmLicencia, Function() New frmRunCAPRA}
+            For Each Crear As Func(Of Form) In Pantallas
+                Dim P As Form = Crear()
                 P.Show(F)
                 Application.DoEvents()
                 Assert.True(P.Visible AndAlso P.ClientSize.Width > 100 AndAlso P.ClientSize.Height > 10, P.Name)
