@@ -28,6 +28,10 @@ Public Class SAIGTests
         Assert.Equal(2, Pun.CapCirculos.Count)
         Assert.Equal(-1, Pun.CapPoliLineas.Count)
         Assert.Equal(9, Pun.LMaxY)
+        Dim Tri As New SAIGView.Capa(Shapefile(IO.Path.Combine(Dir, "triangulo"), ShapeRecord.ShapeTypes.Polygon,
+                                                   {({New PointType(0, 0, 0), New PointType(0, 10, 0), New PointType(10, 0, 0), New PointType(0, 0, 0)})}))
+        Assert.True(Tri.ShapeAsoc.PuntoDentro(0, New PointF(2, 2)))
+        Assert.False(Tri.ShapeAsoc.PuntoDentro(0, New PointF(6, 6)))
     End Sub
 
     ' Redibujar fills each polygon with the layer's colour; a zoom onto the second square moves
@@ -62,6 +66,7 @@ Public Class SAIGTests
             Cap.CapPoliLineas.Add(Pol)
         Next
         Cap.CalLimites()
+        Cap.AplicarDatos()
         SAIGView.Capas.Add(Cap)
         Dim Primera As SAIGView.Capa.PoliLinea = Cap.CapPoliLineas(0)
         Dim Segunda As SAIGView.Capa.PoliLinea = Cap.CapPoliLineas(1)
@@ -101,6 +106,9 @@ Public Class SAIGTests
         SAIGView.Redibujar()
         ' The top right node holds 8, the top of range 8 (7.11..8)
         Assert.Equal(Gri.Paleta.Brocha(8).Color.ToArgb, Pixel(39, 19).ToArgb)
+        ' A point takes the value of its nearest node.
+        Assert.Equal(8, Gri(40, 20))
+        Assert.Equal(0, Gri(8, 2))
     End Sub
 
     ' The view saved to a project file and opened again: the shapefile layer comes back with its
