@@ -76,6 +76,18 @@ Public Class FormatDBFTests
         Assert.Equal("Luis", Filas(1)("NOMBRE:C"))
         Assert.Equal("", Filas(1)("VALOR:N"))
         Assert.Equal(0, CInt(Filas(1)("ACTIVO:N")))
+
+        ' A table with fields and no records is left as it was. A temporary copy that is gone is
+        ' made again, and the check that a file is free keeps what it holds.
+        Dim Vacia As String = Path.Combine(Carpeta, "vacia.dbf"), Proc As New clProcesar
+        EscribeDBF(Vacia, {"NOMBRE,C,10,0"}, {})
+        Dim Antes As Byte() = File.ReadAllBytes(Vacia)
+        Assert.False(Proc.FormatDBF(Vacia))
+        Assert.Equal(Antes, File.ReadAllBytes(Vacia))
+        File.Delete(Proc.NomSeguroDBF(Archivo))
+        Assert.True(File.Exists(Proc.NomSeguroDBF(Archivo)))
+        Assert.True(Proc.FileDisponible(Vacia))
+        Assert.Equal(Antes, File.ReadAllBytes(Vacia))
     End Sub
 
     <Fact>

@@ -51,6 +51,10 @@ Public Class GeneralClassesTests
                 Assert.Equal(If(i Mod 2 = 1, 5.0, 7.0), esc(i).Magnitud, 12)
                 Assert.Equal(esperado, esc(i).FrecuenciaAnual, 9)
             Next
+            ' The older generation: magnitudes 4, 16/3, 20/3 and 8, weighted 1, 2, 2, 1 by half a
+            ' step of 4/3 on the density 2·2·e^-2(m − 4).
+            esc = h.GeneraEscenariosAntiguo(0)
+            Assert.Equal(4 / 3 * 2 * (1 + 2 * System.Math.Exp(-8 / 3) + 2 * System.Math.Exp(-16 / 3) + System.Math.Exp(-8)), esc.Skip(1).Sum(Function(E) E.FrecuenciaAnual), 6)
 
             ' Beta as a Gamma variable of cv 0.2 goes to two concentrations with its mean 2 and
             ' variance (0.2·2)².

@@ -39,6 +39,11 @@ Public Class GeometryTests
 		Assert.Equal(1, Poligono.InsideArrayOfPolygons(P(0.5, 0.5), polis, False))
 		Assert.Equal(0, Poligono.InsideArrayOfPolygons(P(1.5, 1.5), polis, False))
 		Assert.Equal(-1, Poligono.InsideArrayOfPolygons(P(0.5, 0.5), {New Poligono(0)}, False))
+		' The main program's angle-sum test on the same L, given as a flat x,y array
+		Dim Dentro = GetType(CAPRAGIS.frmPrincipal).Assembly.GetType("CAPRAGIS.ModPrincipal").GetMethod("DentroPolilinea")
+		Dim L As Double() = {0, 0, 2, 0, 2, 1, 1, 1, 1, 2, 0, 2}
+		Assert.True(Dentro.Invoke(Nothing, {L, 0.5F, 1.5F}))
+		Assert.False(Dentro.Invoke(Nothing, {L, 1.5F, 1.5F}))
 	End Sub
 
 	<Fact>

@@ -20,6 +20,7 @@ Public Class MainWindowTests
     Public Sub ProyectoConCapasGuardadoAbiertoYExportado()
         Dim Shp As String = Zonas(), Grd As String = Malla()
         IO.File.WriteAllText(IO.Path.Combine(Dir, "zonasB.txt"), "ajeno")
+        IO.File.WriteAllText(IO.Path.Combine(Dir, "zonas_1.txt"), "resultado")
         F.LoadFiles({Shp, Grd})
         Assert.Equal(0, SAIGView.Capas.Count)
         Assert.Equal(0, SAIGView.Grillas.Count)
@@ -59,8 +60,8 @@ Public Class MainWindowTests
         Dim Carpeta As String = IO.Path.Combine(Dir, "carpeta")
         Assert.True(F.ExportarProyecto(Carpeta, False))
         Dim Salida As String = IO.Path.Combine(Dir, "salida")
-        Modulo.Assembly.GetType("CAPRAGIS.modZIPs").GetMethod("UnZip").Invoke(Nothing, {Zip, Salida})
-        Dim Esperados = {"proyecto.cpv", "zonas.shp", "zonas.shx", "zonas.dbf", "zonas.xml", "amenazas/malla.grd"}
+        Assert.True(Modulo.Assembly.GetType("CAPRAGIS.modZIPs").GetMethod("UnZip").Invoke(Nothing, {Zip, Salida}))
+        Dim Esperados = {"proyecto.cpv", "zonas_1.txt", "zonas.shp", "zonas.shx", "zonas.dbf", "zonas.xml", "amenazas/malla.grd"}
         For Each Destino As String In {Salida, Carpeta}
             Assert.Equal(Esperados.OrderBy(Function(X) X), IO.Directory.GetFiles(Destino, "*", IO.SearchOption.AllDirectories).Select(Function(X) X.Substring(Destino.Length + 1).Replace("\", "/")).OrderBy(Function(X) X))
             For Each A As String In Esperados

@@ -164,6 +164,11 @@ Public Class PanelsTests
             Assert.Equal({1.0, 2.0}, Valores(IO.Path.Combine(Dir, Base)))
         Next
         Assert.Equal({"VALOR", "1", "2"}, IO.File.ReadAllLines(IO.Path.Combine(Dir, "tabla.csv")).Select(Function(L) L.Split(";"c)(1).Trim(""""c)))
+        ' The check that a file is free, made before each export, keeps what the file holds; the
+        ' tabs' alphabetical order compares letter by letter.
+        Assert.True(modManFiles.FileDisponible(IO.Path.Combine(Dir, "tabla.csv")))
+        Assert.Equal(3, IO.File.ReadAllLines(IO.Path.Combine(Dir, "tabla.csv")).Length)
+        Assert.True(modManFiles.OrdenAlf("AC", "AB"))
 
         Responde("MessageBoxForm", Nothing, DialogResult.Yes)
         Llama("btCapaColor_Click", C("btElimCol"), Nothing)

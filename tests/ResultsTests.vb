@@ -52,7 +52,8 @@ Public Class ResultsTests
     End Sub
 
     ' Page 3 under Spanish: Max(PAE_FIS) of the result table by zone (the first holding (0,0) and
-    ' (1,1), the second (2,0)) is 3.5 and 21; the layer lending its shapes keeps them.
+    ' (1,1), the second (2,0)) is 3.5 and 21, and SDev is 1.237 and, for the single value, 0; the
+    ' layer lending its shapes keeps them.
     <Fact>
     Public Sub AgrupacionDeResultados()
         Dim A As frmConfCAL = Asistente(True)
@@ -61,14 +62,16 @@ Public Class ResultsTests
         Dim Zonas As String = ZonasDeRiesgo(Dir)
         GetType(frmConfCAL).GetField("NomShaReunion2", Inst).SetValue(A, Zonas)
         WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) WizardTests.Formula(D, "MAXIMO", "cbEstad2", "2!PAE_FIS"))
+        WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape2").PerformClick(), Sub(D) WizardTests.Formula(D, "DESV", "cbEstad4", "2!PAE_FIS"))
         EnIdioma("es-CO", Sub() W(A, "btAplicarFun2").PerformClick())
         Assert.Equal({3.5, 21}, WizardTests.Columna(Zonas, "MAXIMO"))
+        Assert.Equal({1.237, 0}, WizardTests.Columna(Zonas, "DESV").Select(Function(V) Math.Round(V, 3)))
         Assert.Equal(IO.Path.Combine(Dir, "edificios.shp"), SAIGView.Capas(0).ShapeAsoc.Archivo)
         A.Close()
     End Sub
 
     ' Page 3 under Spanish: a column computed on the loaded exposure layer (MEDIO = VALFIS * 0.5) is
-    ' in its .dbf once the project is saved.
+    ' in its .dbf once the project is saved; so is one of two aggregates, Max(VALFIS) - Min(VALFIS).
     <Fact>
     Public Sub ColumnaGuardada()
         Dim A As frmConfCAL = Asistente(False)
@@ -76,18 +79,23 @@ Public Class ResultsTests
         Llama(A, "Actualizar_Hoja")
         WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) WizardTests.Formula(D, "MEDIO", "0!VALFIS", "btOpeMat3", "btNum0", "btOpeMat6", "btNum5"))
         EnIdioma("es-CO", Sub() W(A, "btAplicarFun1").PerformClick())
+        WizardTests.Dialogo(Of frmCalCam)(Sub() W(A, "btCalShape1").PerformClick(), Sub(D) WizardTests.Formula(D, "RANGO", "cbEstad2", "0!VALFIS", "btOpeMat2", "cbEstad3", "0!VALFIS"))
+        W(A, "btAplicarFun1").PerformClick()
         A.Close()
         C("mnuGuarProy").PerformClick()
         Assert.Equal({500.0, 1000, 2000}, WizardTests.Columna(IO.Path.Combine(Dir, "edificios.dbf"), "MEDIO"))
+        Assert.Equal({3000.0, 3000, 3000}, WizardTests.Columna(IO.Path.Combine(Dir, "edificios.dbf"), "RANGO"))
     End Sub
 
-    ' A formula's numbers under Spanish: PI() and the typed "0.5" keep their decimals.
+    ' A formula's numbers under Spanish: PI() and the typed "0.5" keep their decimals; the E of EXP
+    ' is no exponent.
     <Fact>
     Public Sub FormulaEnEspanol()
         Dim Resultado As Double, Fallo As modManFiles.TipErrorEvaluar
         EnIdioma("es-CO", Sub() Resultado = modManFiles.Evaluar("PI() * 0.5", 0, Fallo))
         Assert.Equal(Math.PI / 2, Resultado, 10)
         Assert.Equal(modManFiles.TipErrorEvaluar.Ninguno, Fallo)
+        Assert.Equal(21.0, modManFiles.Evaluar("EXP(0) + 2E1", 0, Fallo), 10)
     End Sub
 
     ' Temporary copies of tables made one after another each get a name of their own.

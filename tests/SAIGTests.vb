@@ -32,6 +32,7 @@ Public Class SAIGTests
                                                    {({New PointType(0, 0, 0), New PointType(0, 10, 0), New PointType(10, 0, 0), New PointType(0, 0, 0)})}))
         Assert.True(Tri.ShapeAsoc.PuntoDentro(0, New PointF(2, 2)))
         Assert.False(Tri.ShapeAsoc.PuntoDentro(0, New PointF(6, 6)))
+        Assert.Equal({New PointF(0, 0), New PointF(0, 10), New PointF(10, 0), New PointF(0, 0)}, Tri.CapPoliLineas(0).PuntosExt)
     End Sub
 
     ' Redibujar fills each polygon with the layer's colour; a zoom onto the second square moves
@@ -112,7 +113,8 @@ Public Class SAIGTests
     End Sub
 
     ' The view saved to a project file and opened again: the shapefile layer comes back with its
-    ' name, fill and line colours, and its colour palette with its ranges and colours.
+    ' name, fill and line colours, its colour palette with its ranges and colours, and its text
+    ' with its tag. Its texts cleared, it is saved again.
     <Fact>
     Public Sub ProyectoGuardadoYAbiertoConservaCapaYPaleta()
         Dim Cap As New SAIGView.Capa(Zonas(Dir))
@@ -121,6 +123,8 @@ Public Class SAIGTests
         Cap.Nombre = "Zonas"
         Cap.PalCOLOR.Rangos = New Single() {0, 1, 2, 3, 4, 5, 6, 7, 8, 9.5F}
         Cap.PalCOLOR.Brocha(3).Color = Color.Blue
+        Dim Txt As New SAIGView.Capa.Texto("Centro", 5, 5, 0, 1) With {.CapaPadre = Cap, .Tag = "etiqueta"}
+        Cap.CapTextos.Add(Txt)
         SAIGView.Capas.Add(Cap)
         Dim Arch As String = IO.Path.Combine(Dir, "plano.saig")
         Vista.Save(Arch, 1)
@@ -133,6 +137,10 @@ Public Class SAIGTests
         Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb, Leida.Color.ToArgb)
         Assert.Equal(9.5F, CType(Leida.PalCOLOR.Rangos, Single())(9))
         Assert.Equal(Color.Blue.ToArgb, Leida.PalCOLOR.Brocha(3).Color.ToArgb)
+        Assert.Equal({"etiqueta", "Centro"}, {Leida.CapTextos(0).Tag, Leida.CapTextos(0).Contenido})
+        Leida.CapTextos.Clear()
+        Assert.Equal(-1, Leida.CapTextos.Count)
+        Vista.Save(Arch, 1)
     End Sub
 
 End Class

@@ -141,6 +141,18 @@ Public Class TablesToolsTests
         C("NumClases").Value = 2
         Assert.Equal("1.00", C("txMinEst").Text)
         Assert.Empty(Errores)
+
+        ' A blank VALOR is left out of the values.
+        Dim Blanco As String = IO.Path.Combine(Dir, "blanco"), S As New Shape
+        S.OpenCreate(Blanco, ShapeRecord.ShapeTypes.Point, {Nothing, New DBFFieldDescriptor("VALOR", "N"c, 10, 2)})
+        For Each V As Object In New Object() {3.0, Nothing}
+            Dim R As New ShapeRecord(ShapeRecord.ShapeTypes.Point), D As New DBFRecord(True, 1)
+            R.AddPoint(New PointType(0, 0, 0), 0)
+            D.Valor(1) = V
+            S.AddRecord(D, R)
+        Next
+        S.Close()
+        Assert.Equal({3.0}, Modulo.GetMethod("ValoresDBF").Invoke(Nothing, {Blanco & ".dbf", "VALOR"}))
     End Sub
 
     ' A program added to the risk group appears in its menu; Remove all empties the group. The

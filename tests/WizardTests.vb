@@ -67,7 +67,7 @@ Public Class WizardTests
     End Function
 
     ' A formula typed in frmCalCam: the field's name, then its buttons (a step "n!FIELD" chooses
-    ' table n's field and presses Enter; a step "cbEstadN" ticks that statistic first).
+    ' table n's field and presses Enter; a step "cbEstadN" ticks that statistic alone first).
     Friend Shared Sub Formula(ByVal D As frmCalCam, ByVal Campo As String, ByVal ParamArray Pasos() As String)
         W(D, "tbNomCampo").Text = Campo
         W(D, "btOK").PerformClick()
@@ -77,7 +77,9 @@ Public Class WizardTests
                 W(D, "cbCampo").SelectedItem = P.Split("!"c)(1)
                 W(D, "btAplicar").PerformClick()
             ElseIf P.StartsWith("cbEstad") Then
-                W(D, P).Checked = True
+                For i As Integer = 1 To 6
+                    W(D, "cbEstad" & i).Checked = (P = "cbEstad" & i)
+                Next
             Else
                 CType(D.Controls.Find(P, True)(0), Button).PerformClick()
             End If

@@ -1287,7 +1287,7 @@ Public Function Table2MDB(ByRef Tabla As DataTable, ByVal NomTabla As String, By
     
     NumF = Tabla.Rows.Count
 
-    ' A table with no rows leaves an Access table with no columns and still returns True.
+    ' A table with no rows leaves an Access table with no columns and returns False.
     If NumF <= 0 Then
         FrmPrin.EstadoMensaje.Text = "No existen campos a exportar. Proceso cancelado"
         ConexionOLE.Close()
@@ -1295,7 +1295,7 @@ Public Function Table2MDB(ByRef Tabla As DataTable, ByVal NomTabla As String, By
         ConexionOLE.Dispose()
         ComandoOLE.Dispose()
 
-        Table2MDB = True
+        Table2MDB = False
         Exit Function
     Else
         ReDim Preserve CampoTmp(Tabla.Columns.Count - 1)
@@ -1585,6 +1585,8 @@ Public Function ValoresDBF(ByVal Archivo As String, ByVal Campo As String) As Do
     ' example, upper bound 1000 becomes 1502.
     ReDim Result(1000)
     Do While DatosRead.Read
+        ' Blank cells are skipped.
+        If IsDBNull(DatosRead.GetValue(0)) Then Continue Do
         S += 1
         Result(S) = DatosRead.GetValue(0)
         
@@ -2497,12 +2499,11 @@ End Function
 
 ''' <summary>
 ''' Angle-sum test for whether a point lies inside a polygon. Puntos is a flat x,y array. The
-''' vertices are sorted by their polar angle around the point. The angles that consecutive sorted
-''' vertices subtend at the point are then summed, closing the last vertex back to the first. The
-''' point counts as inside when the sum equals 2π within 1e-6. Because of the sort, the input order
-''' of the vertices does not matter. For example, with the unit square (0,0),(1,0),(1,1),(0,1) and
-''' the point (0.5,0.5), four right angles sum to 2π, so the result is True. For (2,0.5) the sum
-''' falls short of 2π, so the result is False.
+''' angles that consecutive vertices subtend at the point, signed by their turn, are summed in the
+''' polygon's order, closing the last vertex back to the first. The point counts as inside when the
+''' sum is ±2π within 1e-6. For example, with the unit square (0,0),(1,0),(1,1),(0,1) and the point
+''' (0.5,0.5), four right angles sum to 2π, so the result is True. For (2,0.5) the turns cancel to
+''' 0, so the result is False.
 ''' </summary>
 Public Function DentroPolilinea(ByRef Puntos() As Double, ByVal X1 As Single, ByVal Y1 As Single) As Boolean
     Dim I, J As Integer
@@ -2520,50 +2521,27 @@ Public Function DentroPolilinea(ByRef Puntos() As Double, ByVal X1 As Single, By
     UltIndPunto = Puntos.Length / 2 - 1
 
     Dim PcTmp(UltIndPunto) As PointF
-    Dim OrderCOT(UltIndPunto) As Integer
-    Dim AngulosCALC(UltIndPunto) As Single
 
     For I = 0 To UltIndPunto
         
         PcTmp(I).X = Puntos(2 * I)
         PcTmp(I).Y = Puntos(2 * I + 1)
-
-        OrderCOT(I) = I
-        AngulosCALC(I) = CalAngulo(P0, PcTmp(I))
-    Next I
-
-    '-Ordenar puntos
-    For I = 0 To UltIndPunto
-        For J = I + 1 To PcTmp.Length - 1
-            If AngulosCALC(I) > AngulosCALC(J) Then
-                Tmp = AngulosCALC(J)
-                AngulosCALC(J) = AngulosCALC(I)
-                AngulosCALC(I) = Tmp
-
-                Tmp = OrderCOT(J)
-                OrderCOT(J) = OrderCOT(I)
-                OrderCOT(I) = Tmp
-            End If
-        Next J
     Next I
 
     Res = 0
     
     For I = 0 To UltIndPunto
-        If I = PcTmp.Length - 1 Then
-            Res = Res + CalAngTriangulo(P0, PcTmp(OrderCOT(I)), PcTmp(OrderCOT(0)))
-        Else
-            Res = Res + CalAngTriangulo(P0, PcTmp(OrderCOT(I)), PcTmp(OrderCOT(I + 1)))
-        End If
+        ' J is the next vertex, and the sign of the cross product gives the turn's direction.
+        J = If(I = PcTmp.Length - 1, 0, I + 1)
+        Tmp = (PcTmp(I).X - X1) * (PcTmp(J).Y - Y1) - (PcTmp(I).Y - Y1) * (PcTmp(J).X - X1)
+        Res = Res + Math.Sign(Tmp) * CalAngTriangulo(P0, PcTmp(I), PcTmp(J))
     Next I
 
     ' A vertex that coincides with the point adds 0 for both of its pairs, because CalAngTriangulo
     ' returns 0 when a distance is zero.
-    Res = Math.Abs(2 * Math.PI - Res)
+    Res = Math.Abs(2 * Math.PI - Math.Abs(Res))
 
     PcTmp = Nothing
-    OrderCOT = Nothing
-    AngulosCALC = Nothing
 
     If Res < 0.000001 Then
         DentroPolilinea = True

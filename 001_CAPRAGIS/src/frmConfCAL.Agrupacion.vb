@@ -280,10 +280,12 @@ Partial Public Class frmConfCAL
                                             ' Sample deviation, dividing by n - 1. Example: 2, 4
                                             ' and 6 give mean 4 and squared deviations 4 + 0 + 4 =
                                             ' 8; 8 / 2 = 4, so the result is 2.
+                                            ' A single value leaves the slot at 0.
                                             If intCont > 1 Then
                                                 varValor = Math.Sqrt(ValorCampo / (intCont - 1))
                                             Else
                                                 intCont = 0
+                                                varValor = 0
                                             End If
                                             DescFuns(i).Campos(m).Estad(j) = varValor
                                         Case 4  'Sumatoria

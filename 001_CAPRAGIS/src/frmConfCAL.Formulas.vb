@@ -291,13 +291,14 @@ Partial Public Class frmConfCAL
 
                             ' The aggregate is now a constant in the formula, so its token is
                             ' dropped from the list by shifting later columns left, leaving only
-                            ' per-row tokens.
+                            ' per-row tokens. The token moved into i is looked at next.
                             For k = i To UBound(NomColaborador, 2) - 1
                                 For j = 0 To 5
                                     NomColaborador(j, k) = NomColaborador(j, k + 1)
                                 Next
                             Next
                             ReDim Preserve NomColaborador(5, UBound(NomColaborador, 2) - 1)
+                            i = i - 1
 
                             Exit For
                         End If
@@ -333,8 +334,8 @@ Partial Public Class frmConfCAL
 
 
                         ' Link type 0 pairs rows by position, so a main row past the end of the
-                        ' linked table keeps its token.
-                        If ConfVinc(0, k) = 0 Then
+                        ' linked table keeps its token. A table with no link (k = -1) keeps it too.
+                        If k >= 0 AndAlso ConfVinc(0, k) = 0 Then
                             ' Si es de "1 MUchos" debe copiar los valores todo el tiempo
                             If i < TabColaborador(NomColaborador(1, j)).Rows.Count Then
                                 b = BuscaReemplaza(b, NomColaborador(0, j), Convert.ToString(TabColaborador(NomColaborador(1, j)).Rows(i).Item(NomColaborador(2, j)), Globalization.CultureInfo.InvariantCulture))

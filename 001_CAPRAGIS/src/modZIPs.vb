@@ -9,8 +9,8 @@ Module modZIPs
             ' Skips the core-properties part and the relationship parts that System.IO.Packaging
             ' adds itself.
             If Path.GetExtension(relativePath) <> ".psmdcp" AndAlso relativePath.IndexOf("_rels") <= -1 Then
-                ' Reverses the space-to-underscore swap made when packing.
-                relativePath = relativePath.Replace("_", " ")
+                ' Undoes the escaping of the part name made when packing.
+                relativePath = Uri.UnescapeDataString(relativePath)
                 relativePath = relativePath.Replace("/", "\")
                 NewFile = strLocation & "\" & relativePath
                 Dim baseFull As String = Path.GetFullPath(strLocation & "\")
@@ -21,13 +21,13 @@ Module modZIPs
                 ' containing ".." cannot write elsewhere.
                 If Not Path.GetFullPath(NewFile).StartsWith(baseFull, StringComparison.OrdinalIgnoreCase) Then Continue For
                 Dim outStream As Stream = part.GetStream()
-                Dim inBuffer(outStream.Length() - 1) As Byte
-                outStream.Read(inBuffer, 0, inBuffer.Length)
+                Dim inBuffer As Byte() = New BinaryReader(outStream).ReadBytes(outStream.Length())
                 If My.Computer.FileSystem.DirectoryExists(NombreDIR(NewFile)) = False Then My.Computer.FileSystem.CreateDirectory(NombreDIR(NewFile))
                 System.IO.File.WriteAllBytes(strLocation & "\" & relativePath, inBuffer)
             End If
         Next
         package.Close()
+        Return True
     End Function
     Public Function MakeZip(strFileNames() As String, PathDestino() As String, ByVal strZipFileName As String, Optional ByRef Progreso As System.Windows.Forms.ProgressBar = Nothing) As Boolean
         Try
@@ -37,7 +37,6 @@ Module modZIPs
             For i = 0 To strFileNames.Length - 1
                 strFileNames(i) = Trim(strFileNames(i))
                 PathDestino(i) = BuscaReemplaza(Trim(PathDestino(i)), "\", "/")
-                PathDestino(i) = BuscaReemplaza(PathDestino(i), " ", "_")
                 AddToArchive(package, strFileNames(i), PathDestino(i))
                 ' With 4 files the bar shows 0, 25, 50 and 75.
                 If IsNothing(Progreso) = False Then Progreso.Value = 100 * i / strFileNames.Length
@@ -52,13 +51,13 @@ Module modZIPs
     End Function
     Private Sub AddToArchive(zip As Packaging.Package, fileToAdd As String, Optional DirLoc As String = "")
         Dim uriFileName As Uri
-        Dim zipFileName As String = fileToAdd.Replace(" ", "_")
+        Dim zipFileName As String = fileToAdd
         If DirLoc <> "" Then
             ' Adds the trailing slash so the folder and file name join correctly.
             If Mid(DirLoc, Len(DirLoc)) <> "/" Then DirLoc = DirLoc & "/"
-            uriFileName = New Uri("/" & DirLoc & Path.GetFileName(zipFileName), UriKind.Relative)
+            uriFileName = Packaging.PackUriHelper.CreatePartUri(New Uri("/" & DirLoc & Path.GetFileName(zipFileName), UriKind.Relative))
         Else
-            uriFileName = New Uri("/" & Path.GetFileName(zipFileName), UriKind.Relative)
+            uriFileName = Packaging.PackUriHelper.CreatePartUri(New Uri("/" & Path.GetFileName(zipFileName), UriKind.Relative))
         End If
         Dim contentType As String = System.Net.Mime.MediaTypeNames.Application.Zip
         Dim zipPackagePart As Packaging.PackagePart = zip.CreatePart(uriFileName, contentType, Packaging.CompressionOption.Normal)

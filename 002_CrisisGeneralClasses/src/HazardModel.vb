@@ -329,9 +329,10 @@ Public Class HazardModel
                 M0 = Reg(I).DatPoiss.M0
                 Mu = Reg(I).DatPoiss.Emu
                 Beta = Reg(I).DatPoiss.EBeta
-                ' For Poisson regions FP = Lambda0·Beta, so each rate below is
-                ' DeltaM·Lambda0·Beta·exp(−Beta·M).
-                FP = Lambda0 * Beta
+                ' For Poisson regions FP = Lambda0·Beta·exp(Beta·M0)/2, so each rate below is
+                ' DeltaM·Lambda0·Beta·exp(−Beta·(M − M0))/2; the half makes the 1, 2, 2, 1 step
+                ' weights below the trapezoid rule, as in the characteristic branch.
+                FP = Lambda0 * Beta * System.Math.Exp(Beta * M0) / 2
             Else
                 D1 = 1 / Reg(I).DatCarac.EMt
                 M0 = Reg(I).DatCarac.M0
@@ -432,9 +433,9 @@ Public Class HazardModel
                         ' Names look like Zone_SF3_M=5.25. Format uses the current culture's
                         ' decimal separator.
                         Cortinas(K2 + SHY).Nombre = Reg(I).NombreReg & "_SF" & K1 & "_M=" & Format(Mk(J), "0.00")
-                        ' Each focus gets its Peso divided by the region area as its share of the
-                        ' rate.
-                        Peso = SubRec.Focos(K1).Peso / Reg(I).Area
+                        ' Each focus's Peso is already its share of the region area, so its share
+                        ' of the rate.
+                        Peso = SubRec.Focos(K1).Peso
                         Cortinas(K2 + SHY).FrecuenciaAnual = LambdaMki(J) * Peso
                         Cortinas(K2 + SHY).RegionOrigen = I
                     Next J
@@ -707,8 +708,7 @@ Public Class HazardModel
                         Cortinas(KT + K1).Foco = SubRec.Focos(J)
                         Cortinas(KT + K1).Magnitud = Mk(K)
                         Cortinas(KT + K1).Nombre = Reg(I).NombreReg & "_SF" & J & "_M=" & Format(Mk(K), "0.00")
-                        ' Peso is used directly here, whereas GeneraEscenariosAntiguo divides it
-                        ' by the region area.
+                        ' Peso is the focus's share of the region area (SubRecursiva.ObtieneFocos).
                         Cortinas(KT + K1).FrecuenciaAnual = LambdaMk(K) * SubRec.Focos(J).Peso
                         Cortinas(KT + K1).RegionOrigen = I
                         Cortinas(KT + K1).Active = True

@@ -148,8 +148,8 @@ Public Class clProcesar
         Dim campos As String, valors As String, info() As Boolean = Nothing
         Dim NomCadena() As String = {" ", "_", "-", "(", ")", ".", ",", ";"}
         Dim v As Integer
-        ' FileDisponible creates and deletes Archivo, so after a successful check the file no
-        ' longer exists and the template below is always copied.
+        ' FileDisponible leaves an existing Archivo as it is, so without SobreEscribir that
+        ' database is reused.
         If Not FileDisponible(Archivo) Then Table2MDB = False : Exit Function
         If (SobreEscribir) Or Not My.Computer.FileSystem.FileExists(Archivo) Then
             If My.Computer.FileSystem.FileExists(Archivo) Then My.Computer.FileSystem.DeleteFile(Archivo)
@@ -182,9 +182,9 @@ Public Class clProcesar
         Catch
         End Try
         Ln = Tabla.Rows.Count
-        ' An empty table still counts as success; the Access table is created but no columns are
-        ' added.
-        If Ln <= 0 Then Conec.Close() : Coman.Cancel() : Conec.Dispose() : Coman.Dispose() : Table2MDB = True : Exit Function
+        ' An empty table fails, since its columns would be lost; the Access table is created but
+        ' no columns are added.
+        If Ln <= 0 Then Conec.Close() : Coman.Cancel() : Conec.Dispose() : Coman.Dispose() : Table2MDB = False : Exit Function
         ReDim Preserve info(Tabla.Columns.Count - 1)
         '
         'crea una tabla en MDB
@@ -315,11 +315,11 @@ Continua:
         If Len(d) > 12 Or InStr(d, " ") > 0 Or True Then
             'mira en la tabla temporal de zeguro para ver si ya tiene la equivalencia del nombre original con el generado
             Info = My.Computer.FileSystem.GetFileInfo(Original)
-            ' A cached copy is reused only when both the path and the last write time match;
-            ' otherwise i ends past UBound.
+            ' A cached copy is reused only when both the path and the last write time match and
+            ' the copy is still there; otherwise i ends past UBound.
             For i = 0 To UBound(Temp, 2)
                 If UCase(Temp(0, i)) = UCase(Original) Then
-                    If UCase(Temp(2, i)) = UCase(Info.LastWriteTime.ToOADate) Then
+                    If UCase(Temp(2, i)) = UCase(Info.LastWriteTime.ToOADate) AndAlso My.Computer.FileSystem.FileExists(Temp(1, i)) Then
                         NomSeguroDBF = Temp(1, i)
                         Exit For
                     End If
@@ -411,11 +411,12 @@ Continua:
         If Not NomFileValido(Nombre) Then FileDisponible = False : Exit Function
         Cadena = FreeFile()
         Try
-            ' Opening for Output creates or truncates the file, and the delete below removes it,
-            ' so any existing content is lost.
-            FileOpen(Cadena, Nombre, OpenMode.Output)
+            ' Opening for Append keeps the content of an existing file; a file made by the check
+            ' is deleted again.
+            Dim Existia As Boolean = My.Computer.FileSystem.FileExists(Nombre)
+            FileOpen(Cadena, Nombre, OpenMode.Append)
             FileClose(Cadena)
-            My.Computer.FileSystem.DeleteFile(Nombre)
+            If Not Existia Then My.Computer.FileSystem.DeleteFile(Nombre)
             FileDisponible = True
         Catch ex As Exception
             FileDisponible = False

@@ -266,8 +266,9 @@ Partial Public Class SAIGView
             End Function
 
             Public Sub Clear()
-                ' Keeps the length, so Count does not change. Every slot becomes Nothing.
+                ' Every slot becomes Nothing and the array goes, so Count is -1.
                 If Not IsNothing(ATextos) Then System.Array.Clear(ATextos, 0, ATextos.Length)
+                ATextos = Nothing
             End Sub
 
             ''' <summary>

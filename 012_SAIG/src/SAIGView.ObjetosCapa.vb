@@ -505,7 +505,7 @@ Partial Public Class SAIGView
             ''' </summary>
             Protected Friend Sub Save(Archivo As Integer)
                 FilePut(Archivo, ID) 'Guarda el ID
-                FilePut(Archivo, Tag) 'Guarda la etiqueta
+                GuardaSTR(Archivo, Tag) 'Guarda la etiqueta
                 FilePut(Archivo, InX) 'Coordenadas geográficas del objeto al insertar
                 FilePut(Archivo, InY)
                 GuardaSTR(Archivo, Cadena)
@@ -541,7 +541,7 @@ Partial Public Class SAIGView
             ''' </summary>
             Protected Friend Sub Open(Archivo As Integer)
                 FileGet(Archivo, ID) 'Abre el ID
-                FileGet(Archivo, Tag) 'Abre la  etiqueta
+                Tag = LeerSTR(Archivo) 'Abre la  etiqueta
                 Dim GeoX As Single
                 FileGet(Archivo, GeoX) 'Coordenadas geográficas del objeto al insertar
                 InX = GeoX
@@ -850,7 +850,7 @@ Partial Public Class SAIGView
                         If Partes.Length > 1 Then
                             PosParte = Partes(1)
                         Else
-                            PosParte = Partes.Length - 1
+                            PosParte = ContPun
                         End If
                         For Cont = 0 To PosParte
                             ElemPuntos(Cont).X = CSng(PuntosPol(2 * Cont))

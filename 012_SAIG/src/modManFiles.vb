@@ -61,12 +61,13 @@ Public Module modManFiles
         End If
         Dim fNum As Integer = FreeFile()
         Try
-            ' Output mode creates the file or truncates an existing one. On success the file is
-            ' then deleted, so a True result leaves no file at Nombre. Any exception (locked,
-            ' denied, bad path) gives False.
-            FileOpen(fNum, Nombre, OpenMode.Output)
+            ' Append mode creates the file or opens an existing one without changing it. A file
+            ' made by the check is then deleted again. Any exception (locked, denied, bad path)
+            ' gives False.
+            Dim Existia As Boolean = My.Computer.FileSystem.FileExists(Nombre)
+            FileOpen(fNum, Nombre, OpenMode.Append)
             FileClose(fNum)
-            My.Computer.FileSystem.DeleteFile(Nombre)
+            If Not Existia Then My.Computer.FileSystem.DeleteFile(Nombre)
             Return True
         Catch ex As Exception
             Return False
@@ -507,12 +508,11 @@ Public Module modManFiles
     End Function
 
     Public Function OrdenAlf(Str1 As String, Str2 As String) As Boolean
-        Dim z, J As Integer
-        For z = 1 To Len(Str1) ' Recorre las letras de Str1
-            For J = 1 To Len(Str2) ' Recorre las letras de Str2
-                If Asc(Mid(Str1, z, 1)) < Asc(Mid(Str2, J, 1)) Then Return False
-                If Asc(Mid(Str1, z, 1)) > Asc(Mid(Str2, J, 1)) Then Return True
-            Next J
+        Dim z As Integer
+        ' Each letter is compared with the letter at the same place in Str2.
+        For z = 1 To Math.Min(Len(Str1), Len(Str2)) ' Recorre las letras de Str1 y Str2
+            If Asc(Mid(Str1, z, 1)) < Asc(Mid(Str2, z, 1)) Then Return False
+            If Asc(Mid(Str1, z, 1)) > Asc(Mid(Str2, z, 1)) Then Return True
         Next z
     End Function
 
@@ -762,6 +762,9 @@ Public Module modManFiles
         ' once.
         i = InStr(Code, "E")
         Do While i > 0
+            ' Only an E right after a digit or "." starts an exponent; the E of a name such as EXP
+            ' is passed over.
+            If Not Mid(Code, i - 1, 1) Like "[0-9.]" Then i = InStr(i + 1, Code, "E") : Continue Do
             For j = i + 1 To Len(Code)
                 Dim chr = Mid(Code, j, 1)
                 If chr <> "+" Or j <> i + 1 Then 'check for "+" as the first character in sciNot
