@@ -142,7 +142,7 @@ Public Class TablesToolsTests
         Assert.Equal("1.00", C("txMinEst").Text)
         Assert.Empty(Errores)
 
-        ' A blank VALOR is left out of the values.
+        ' A blank VALOR is left out of the values and matches no search.
         Dim Blanco As String = IO.Path.Combine(Dir, "blanco"), S As New Shape
         S.OpenCreate(Blanco, ShapeRecord.ShapeTypes.Point, {Nothing, New DBFFieldDescriptor("VALOR", "N"c, 10, 2)})
         For Each V As Object In New Object() {3.0, Nothing}
@@ -153,6 +153,7 @@ Public Class TablesToolsTests
         Next
         S.Close()
         Assert.Equal({3.0}, Modulo.GetMethod("ValoresDBF").Invoke(Nothing, {Blanco & ".dbf", "VALOR"}))
+        Assert.Equal({0}, Modulo.GetMethod("IdFiltroDBF").Invoke(Nothing, {Blanco & ".dbf", "VALOR", "Diferente de", "4"}))
     End Sub
 
     ' A program added to the risk group appears in its menu; Remove all empties the group. The

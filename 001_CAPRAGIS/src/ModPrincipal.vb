@@ -1692,6 +1692,8 @@ Public Function IdFiltroDBF(ByVal Archivo As String, ByVal Campo As String, ByVa
         S += 1
 
         ValTmp = DatosRead.GetValue(0)
+        ' A blank cell matches no condition.
+        If IsDBNull(ValTmp) Then Continue Do
         If VarType(ValTmp) = VariantType.String Then
             ValTmp = UCase(ValTmp)
         End If
@@ -1781,6 +1783,7 @@ Public Function IdFiltroTABLE(ByVal Origen As DataTable, ByVal ColId As Integer,
     For FilaNumb = 0 To Origen.Rows.Count - 1
         
         ValTmp = Origen.Rows(FilaNumb)(ColId)
+        If IsDBNull(ValTmp) Then Continue For
         If VarType(ValTmp) = VariantType.String Then
             ValTmp = UCase(ValTmp)
         End If
