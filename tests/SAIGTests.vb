@@ -53,7 +53,7 @@ Public Class SAIGTests
     End Sub
 
     ' A polygon removed from a layer drawn in memory (as the grid's isolines are) is no longer in
-    ' it and no longer drawn; the other one still is.
+    ' it and no longer drawn; the other one still is. A point inserted beyond it widens its limits.
     <Fact>
     Public Sub QuitarUnaPolilineaLaSacaDeLaCapa()
         Dim Cap As New SAIGView.Capa
@@ -78,6 +78,8 @@ Public Class SAIGTests
         SAIGView.Redibujar()
         Assert.NotEqual(Color.Red.ToArgb, Pixel(5, 5).ToArgb)
         Assert.Equal(Color.Red.ToArgb, Pixel(25, 5).ToArgb)
+        Segunda.InsertTo(1, New PointF(50, 5))
+        Assert.Equal(50.0F, Segunda.MaxX)
     End Sub
 
     ' A Surfer grid: its palette spreads the ranges linearly from the data minimum to the

@@ -261,13 +261,13 @@ Sub Main()
     ' Plantillas folder. Later entries shift down one slot, and IntCOM is stepped back so the same
     ' slot is checked again. For example, A, B (missing), C becomes A, C and an empty third slot.
     IntCOM = 1
-    FilCOM = UCase(DIR_APP & "\Plantillas")
+    FilCOM = UCase(Replace(DIR_APP & "\Plantillas", "/", "\"))
 
     Do
         DirProyTmp = GetSetting("CAPRASIG", "PROYECTOS", "PROY" & IntCOM, "")
         If DirProyTmp = "" Then Exit Do
 
-        If Not (My.Computer.FileSystem.FileExists(DirProyTmp) And FilCOM <> UCase(modManFiles.NombreDIR(DirProyTmp))) Then
+        If Not (My.Computer.FileSystem.FileExists(DirProyTmp) And FilCOM <> UCase(Replace(modManFiles.NombreDIR(DirProyTmp), "/", "\"))) Then
             I = IntCOM
             Do
                 SigProy = GetSetting("CAPRASIG", "PROYECTOS", "PROY" & I, "")

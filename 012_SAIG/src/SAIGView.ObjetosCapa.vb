@@ -910,6 +910,10 @@ Partial Public Class SAIGView
                         Puntos(Cont) = Puntos(Cont - 1)
                     Next
                     Puntos(Indice) = Punto
+                    If Punto.X < LMinX Then LMinX = Punto.X
+                    If Punto.X > LMaxX Then LMaxX = Punto.X
+                    If Punto.Y < LMinY Then LMinY = Punto.Y
+                    If Punto.Y > LMaxY Then LMaxY = Punto.Y
                 End If
             End Sub
 
